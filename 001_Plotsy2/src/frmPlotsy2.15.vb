@@ -1,0 +1,4 @@
+Partial Public Class frmPlotsy2
+    Inherits Form
+
+End Class

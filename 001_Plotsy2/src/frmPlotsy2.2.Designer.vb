@@ -1,0 +1,56 @@
+Partial Class frmPlotsy2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents chkPointJoin As System.Windows.Forms.CheckBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents cmbPointYAxis As System.Windows.Forms.ComboBox
+    Friend WithEvents tabBar As System.Windows.Forms.TabPage
+    Friend WithEvents grpBar As System.Windows.Forms.GroupBox
+    Friend WithEvents chkBarStack As System.Windows.Forms.CheckBox
+    Friend WithEvents grpTheme As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdThemeFilterEdit As System.Windows.Forms.Button
+    Friend WithEvents cmbPaletteTheme As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdThemeDelete As System.Windows.Forms.Button
+    Friend WithEvents cmdAddTheme As System.Windows.Forms.Button
+    Friend WithEvents cmdThemeDown As System.Windows.Forms.Button
+    Friend WithEvents cmdThemeUp As System.Windows.Forms.Button
+    Friend WithEvents cmdRange As System.Windows.Forms.Button
+    Friend WithEvents lstTheme As System.Windows.Forms.ListBox
+    Friend WithEvents mnuToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbSaveGraph As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbs1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbs2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbs4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbs3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents mntFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmOpenGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmOpenDataSource As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmOpenGraphTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmMonitorFolder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmImportData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmsFile1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmSaveGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmSaveGraphTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmExportGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmExportData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmsFile2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmPageSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmPrintGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmPrintPreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmsFile3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmRecentFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmsFile4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mntEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmSaveScreenLayoutDefaults As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mntHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmHelpContents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmHelpIndex As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmsHelp1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblPointJoin3 As System.Windows.Forms.Label
+    Friend WithEvents tsbPanelShow As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,61 @@
+Partial Class frmPlotsy2
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents tsbPanelHide As ToolStripButton
+    Friend WithEvents diaPageSetup As PageSetupDialog
+    Friend WithEvents timDraw As Timer
+    Friend WithEvents tabAxis As TabPage
+    Friend WithEvents grpAxisGrid As GroupBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents chkGridOn As CheckBox
+    Friend WithEvents lblInches As Label
+    Friend WithEvents Label27 As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents Label28 As Label
+    Friend WithEvents grpAxisScale As GroupBox
+    Friend WithEvents chkLockScaleX As CheckBox
+    Friend WithEvents lblScaleMin As Label
+    Friend WithEvents chkMinMax As CheckBox
+    Friend WithEvents numScaleMin As NumericUpDown
+    Friend WithEvents numScaleMax As NumericUpDown
+    Friend WithEvents lblScaleMax As Label
+    Friend WithEvents grpAxisSize As GroupBox
+    Friend WithEvents lblAxisSize As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents grpAxislabels As GroupBox
+    Friend WithEvents cmbFormat As ComboBox
+    Friend WithEvents lblDivisor As Label
+    Friend WithEvents lblScaleAuto As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Label32 As Label
+    Friend WithEvents Label33 As Label
+    Friend WithEvents numScaleStep As NumericUpDown
+    Friend WithEvents grpAxisTitle As GroupBox
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label19 As Label
+    Friend WithEvents Label18 As Label
+    Friend WithEvents cmbMinor As ComboBox
+    Friend WithEvents numTickSizeRight As NumericUpDown
+    Friend WithEvents cmbLineStyleAG As ComboBox
+    Friend WithEvents cmbColorAG As ComboBox
+    Friend WithEvents numTickSizeLeft As NumericUpDown
+    Friend WithEvents numAxisSize As NumericUpDown
+    Friend WithEvents cmbDivisor As ComboBox
+    Friend WithEvents cmbColorAS As ComboBox
+    Friend WithEvents cmbFontAS As ComboBox
+    Friend WithEvents cmbColorAT As ComboBox
+    Friend WithEvents txtAxisTitle As TextBox
+    Friend WithEvents cmbFontAT As ComboBox
+    Friend WithEvents tabTitle As TabPage
+    Friend WithEvents grpInfo As GroupBox
+    Friend WithEvents lblpath As Label
+    Friend WithEvents lblFileNamePath As Label
+    Friend WithEvents lblFilename As Label
+    Friend WithEvents lblFileNameCap As Label
+    Friend WithEvents txtGraphName As TextBox
+    Friend WithEvents lblSavedOn As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label1 As Label
+End Class

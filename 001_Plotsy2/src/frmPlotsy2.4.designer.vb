@@ -1,0 +1,62 @@
+Partial Class frmPlotsy2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblGraphAppType As System.Windows.Forms.Label
+    Friend WithEvents lblGraphApp As System.Windows.Forms.Label
+    Friend WithEvents grpTitle As System.Windows.Forms.GroupBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblTitle4 As System.Windows.Forms.Label
+    Friend WithEvents lblTitle3 As System.Windows.Forms.Label
+    Private WithEvents numTitleHeight As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblTitle2 As System.Windows.Forms.Label
+    Private WithEvents cmbFontTitle As System.Windows.Forms.ComboBox
+    Private WithEvents cmbColorTitle As System.Windows.Forms.ComboBox
+    Private WithEvents txtGraphTitle As System.Windows.Forms.TextBox
+    Friend WithEvents lblTitle1 As System.Windows.Forms.Label
+    Friend WithEvents tabLegend As System.Windows.Forms.TabPage
+    Friend WithEvents grpLegend As System.Windows.Forms.GroupBox
+    Private WithEvents numLegType As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblAppType As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents chkApplicationType As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLegCellBorders As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLegTableHeader As System.Windows.Forms.CheckBox
+    Friend WithEvents optOverlayNone As System.Windows.Forms.RadioButton
+    Friend WithEvents optOverlayCol As System.Windows.Forms.RadioButton
+    Friend WithEvents optOverlayDS As System.Windows.Forms.RadioButton
+    Private WithEvents numLegSpace As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Private WithEvents numLegHdrHeight As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Private WithEvents numLegTitleWidth As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Private WithEvents numLegRowHt As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Private WithEvents numLegLabelWidth As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents tabInfo As System.Windows.Forms.TabPage
+    Friend WithEvents chkGraphOnly As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdColumnPalette As System.Windows.Forms.Button
+    Friend WithEvents cmdThemePallete As System.Windows.Forms.Button
+    Friend WithEvents hlp As System.Windows.Forms.HelpProvider
+    Friend WithEvents grpThemeEdit As System.Windows.Forms.GroupBox
+    Friend WithEvents lblThemeAxis As System.Windows.Forms.Label
+    Friend WithEvents cmbThemeSymbol As System.Windows.Forms.ComboBox
+    Friend WithEvents lblThemeSymbol As System.Windows.Forms.Label
+    Friend WithEvents numThemeSymbolSize As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblThemeSymbolSize As System.Windows.Forms.Label
+    Friend WithEvents lblThemeLabel As System.Windows.Forms.Label
+    Private WithEvents txtThemeLabel As System.Windows.Forms.TextBox
+    Private WithEvents cmbThemeLineStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents lblThemeColour As System.Windows.Forms.Label
+    Private WithEvents cmbThemeColour As System.Windows.Forms.ComboBox
+    Friend WithEvents lblThemeLineStyle As System.Windows.Forms.Label
+    Friend WithEvents grpRowFilter As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdRowFilterDelete As System.Windows.Forms.Button
+
+End Class

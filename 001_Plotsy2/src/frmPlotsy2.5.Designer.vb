@@ -1,0 +1,53 @@
+Partial Class frmPlotsy2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmdRowFilterEdit As System.Windows.Forms.Button
+    Friend WithEvents cmdRowFilter As System.Windows.Forms.Button
+    Friend WithEvents lstRowFilter As System.Windows.Forms.CheckedListBox
+    Friend WithEvents splitDS As System.Windows.Forms.SplitContainer
+    Friend WithEvents cmdSwitchDS As System.Windows.Forms.Button
+    Friend WithEvents traOvOpacity As System.Windows.Forms.TrackBar
+    Friend WithEvents butEditGraphTypeOV As System.Windows.Forms.Button
+    Friend WithEvents chkBarAllRows As System.Windows.Forms.CheckBox
+    Friend WithEvents chkBarGroupRows As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdDSSplit As System.Windows.Forms.Button
+    Friend WithEvents datInfo As System.Windows.Forms.DataGridView
+    Friend WithEvents cmbLabelColour As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbLabelFont As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents cmdSelectedNone As System.Windows.Forms.Button
+    Friend WithEvents chkOvOverlay As System.Windows.Forms.CheckBox
+    Friend WithEvents diaPrint As System.Windows.Forms.PrintDialog
+    Friend WithEvents docPrint As System.Drawing.Printing.PrintDocument
+    Friend WithEvents diaPrintPreview As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents chkThemeFill As System.Windows.Forms.CheckBox
+    Friend WithEvents chkThemeStack As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents pnlAXIS As System.Windows.Forms.Panel
+    Friend WithEvents optAxisIndividual As System.Windows.Forms.RadioButton
+    Private WithEvents txtAxisGroupName As System.Windows.Forms.TextBox
+    Friend WithEvents optAxisGroup As System.Windows.Forms.RadioButton
+    Friend WithEvents optAxisByUnits As System.Windows.Forms.RadioButton
+    Friend WithEvents imgTab As System.Windows.Forms.ImageList
+    Friend WithEvents tsmNav As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsnHome As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnLinear As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnScattergram As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnBar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnAxisX As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnAxisY As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnAxisY2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnTitle As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnLegend As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsnInfo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdCopy As System.Windows.Forms.Button
+    Friend WithEvents tsbPageSetup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPrintPreview As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbCustom As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSingle As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmTIPSY
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmSiteTools
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents diaPrint As System.Windows.Forms.PrintDialog
+    Friend WithEvents prnTable As System.Drawing.Printing.PrintDocument
+    Friend WithEvents diaPageSetup As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents tsbPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPrintPreview As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbCopyReport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPlotsy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents timRefresh As System.Windows.Forms.Timer
+    Friend WithEvents lstAxisX As System.Windows.Forms.CheckedListBox
+    Friend WithEvents lstAxisY As System.Windows.Forms.CheckedListBox
+    Friend WithEvents lblAxisY As System.Windows.Forms.Label
+    Friend WithEvents diaOpen As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents lstOutput As System.Windows.Forms.CheckedListBox
+    Friend WithEvents cmsAxis As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuAxisAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAxisEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAxisRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents grpCalc As System.Windows.Forms.GroupBox
+    Friend WithEvents lblDevelopedFor As System.Windows.Forms.Label
+    Friend WithEvents cmbAllSpecies As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdBottom As System.Windows.Forms.Button
+    Friend WithEvents cmdDown As System.Windows.Forms.Button
+    Friend WithEvents cmdUp As System.Windows.Forms.Button
+    Friend WithEvents cmdTop As System.Windows.Forms.Button
+    Friend WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmReportPDF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmReportSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmReportCSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblLocation As System.Windows.Forms.Label
+    Friend WithEvents cmbLocation As System.Windows.Forms.ComboBox
+    Friend WithEvents lblRegen As System.Windows.Forms.Label
+    Friend WithEvents cmbRegen As System.Windows.Forms.ComboBox
+    Friend WithEvents optAgeTotal As System.Windows.Forms.RadioButton
+    Friend WithEvents optAgeBH As System.Windows.Forms.RadioButton
+    Friend WithEvents chkRecommendGI As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRecommend As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdNotesGI2 As System.Windows.Forms.Button
+    Friend WithEvents lblSICruve2 As System.Windows.Forms.Label
+    Friend WithEvents cmdNotes2 As System.Windows.Forms.Button
+    Friend WithEvents lblGIcurve As System.Windows.Forms.Label
+    Friend WithEvents lblSpecies2 As System.Windows.Forms.Label
+    Friend WithEvents txtCurveGI As System.Windows.Forms.TextBox
+    Friend WithEvents txtCurve As System.Windows.Forms.TextBox
+    Friend WithEvents lblGICurve2 As System.Windows.Forms.Label
+    Friend WithEvents txtDevelopedFor As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,8 @@
+namespace CBMSIT
+{
+    public enum InventoryFileType
+    {
+        Inventory,
+        InitializedInventory
+    }
+}

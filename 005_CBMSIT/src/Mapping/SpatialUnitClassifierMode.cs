@@ -1,0 +1,12 @@
+using System;
+
+namespace CBMSIT.Mapping
+{
+    [Serializable]
+    public enum SpatialUnitClassifierMode
+    {
+        SingleDefaultSpatialUnit,
+        JoinedAdminEcoClassifier,
+        SeperateAdminEcoClassifiers
+    }
+}

@@ -1,0 +1,14 @@
+namespace CBMSIT.TextImport
+{
+    public class EligibilityParser
+    {
+        public void ParseEligibiltyFile()
+        {
+        }
+
+
+        private void ParseEligibilty()
+        {
+        }
+    }
+}
