@@ -60,8 +60,8 @@ Module modMain
             ShowUsage()
             Console.WriteLine()
             Console.WriteLine("ERROR: " & My.Application.CommandLineArgs.Count.ToString("0") & " command line arguments, expecting 3")
-            ' ReadKey keeps the console open so the message can be read before exit.
-            Console.ReadKey()
+            ' ReadKey keeps the console open so the message can be read before exit; input from a script has no key to wait for.
+            If Not Console.IsInputRedirected Then Console.ReadKey()
             End
         End If
         ' Mode matching ignores case and surrounding spaces.
@@ -72,20 +72,20 @@ Module modMain
             Case Else
                 ShowUsage()
                 Console.WriteLine("ERROR: The first argument must be either LIDAR, CONV, or AGE, didn't recognize: " & sMode)
-                Console.ReadKey()
+                If Not Console.IsInputRedirected Then Console.ReadKey()
                 Exit Sub
         End Select
 
         'Make sure input file exists
         If IO.File.Exists(sFileInput) = False Then
             Console.WriteLine("Input file not found: " & sFileInput)
-            Console.ReadKey()
+            If Not Console.IsInputRedirected Then Console.ReadKey()
             Exit Sub
         End If
         ' An existing output file is never overwritten. The run stops instead.
         If IO.File.Exists(sFileOutput) = True Then
             Console.WriteLine("Ouput file already exists: " & sFileOutput)
-            Console.ReadKey()
+            If Not Console.IsInputRedirected Then Console.ReadKey()
             Exit Sub
         End If
         ' The species table must be loaded before any mode runs, because every row looks species

@@ -112,7 +112,7 @@ Friend Module modSINDEX
     ''' </summary>
     Friend sEstimate() As String = {"Iterate", "Direct"}
 
-    Private Sindex_Dll As String = "sindex64.dll"
+    Friend Sindex_Dll As String = "sindex64.dll"
     ''' <summary>
     ''' Nothing means the log is off. Every helper tests for Nothing before appending, so either log
     ''' can be switched at any time.
