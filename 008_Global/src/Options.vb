@@ -180,7 +180,7 @@ Public NotInheritable Class Options
     ''' <summary>
     ''' Opened by fillAssumptions and fillSimRunStandScection and closed at the end of each.
     ''' </summary>
-    Private currentDbConnection As System.Data.OleDb.OleDbConnection
+    Private currentDbConnection As Object ' from DBUtil.connectDb: its OleDb type name is ambiguous here beside the Jet stand-in (stubs/OleDb)
 
 #Region "Input and Output Db Path and Filename"
     Private _nodeInputDBFileName As XmlNode
@@ -1500,7 +1500,7 @@ Public NotInheritable Class Options
 
         'verify that the path passed in is a relative path, not a full path. If it contains the full root
         'directory it will return true.
-        If pathValue.IndexOf(Path.DirectorySeparatorChar) <> -1 And Not Path.IsPathRooted(value) Then
+        If pathValue.IndexOf("\") <> -1 And Not Path.IsPathRooted(value) And Not value Like "?:\*" Then
 
             'this implies the path starts with something other than '.C:\mydirect \ '
             'strip all the slashes and periods and begin path correction.  
