@@ -730,9 +730,9 @@ Private Sub optOutputNameCustom_CheckedChanged(sender As Object, e As EventArgs)
     ' writes the setting once.
     If DirectCast(sender, RadioButton).Checked Then
         If optBatchCustom.Checked Then
-            cSettingItems(modSettings.eSETid.txtBatchOutputSpec).SetValue("Specify")
+            cSettingItems(modSettings.enumSettings.eOutputMode).SetValue("Specify")
         ElseIf optBatchAppend.Checked Then
-            cSettingItems(modSettings.eSETid.txtBatchOutputSpec).SetValue("Append")
+            cSettingItems(modSettings.enumSettings.eOutputMode).SetValue("Append")
         End If
         Call UpdateFileNames()
     End If

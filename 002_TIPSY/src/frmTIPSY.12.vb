@@ -557,11 +557,11 @@ Partial Public Class frmTIPSY
                 lst = cCompRun.cComposerGroup(c).lst
 
             Else
-                e = Me.cCompRun.cBaseGroup.ent
-                txt = Me.cCompRun.cBaseGroup.txt
-                col = Me.cCompRun.cBaseGroup.cCompFields
+                e = cCompRun.cBaseGroup.ent
+                txt = cCompRun.cBaseGroup.txt
+                col = cCompRun.cBaseGroup.cCompFields
                 cCols = ViewIDsToHeader(col, e, -1)
-                lst = Me.cCompRun.cBaseGroup.lst
+                lst = cCompRun.cBaseGroup.lst
 
             End If
 

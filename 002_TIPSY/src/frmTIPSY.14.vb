@@ -148,7 +148,7 @@ Partial Public Class frmTIPSY
         group.txt = txtTable
         Dim cols As enTable.clsTableColumn() =
             ViewIDsToHeader(group.cCompFields, group.ent, -1)
-        Dim f As clsCompCol() = cCompRun.cBaseGroup.cCompFields
+        Dim f As clsComposerField() = cCompRun.cBaseGroup.cCompFields
         Dim lines As String() = txtTable.Lines
         UpdateRowsFromText(cols, entCompBase, lines)
 

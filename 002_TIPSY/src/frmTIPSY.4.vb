@@ -2,6 +2,7 @@ Option Compare Text
 Imports System.IO
 Imports System.Math
 Imports Microsoft.Web.WebView2.Core
+Imports TIPSY.enTable
 
 Partial Public Class frmTIPSY
     Inherits System.Windows.Forms.Form
@@ -161,7 +162,7 @@ Partial Public Class frmTIPSY
                 AddMsg("Header row can not be read!  (File may already be open in another application which has a read lock on it)", eMsgTyp.err)
             Else
                 Call ProcessHeader(lns(iHdrRow), bTass)
-                Call modInputTIPSY5.Buildcolumns(iTreatmentUnits:=curImport.eTreatmentUnits, iSiteIndex:=curImport.eSiteIndex, maxSpecies:=curImport.maxSpecies)
+                Call modInputTIPSY5.Buildcolumns(eTU:=curImport.eTreatmentUnits, eSI:=curImport.eSiteIndex, amtSpecies:=curImport.maxSpecies)
                 Call SetupInCol()
             End If
         End If

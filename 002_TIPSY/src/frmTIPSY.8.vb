@@ -626,7 +626,7 @@ Partial Public Class frmTIPSY
                                     End If
                                 Next
                                 x += 1
-                                rows(x) = New enTable.clsTableRow(data2, , row)
+                                rows(x) = New enTable.clsTableRow(data2, Nothing, row)
                             Next
                         End If
                     Next
@@ -655,7 +655,7 @@ Partial Public Class frmTIPSY
                     Next
                 Next
 
-                rows(0) = New enTable.clsTableRow(data, , 0)
+                rows(0) = New enTable.clsTableRow(data, Nothing, 0)
             Case enumReportType.standard
                 Dim d As clsData = cSpecificReport.dataStand
                 ReDim rows(d.data.GetUpperBound(0))
@@ -670,7 +670,7 @@ Partial Public Class frmTIPSY
                             data(y) = d.data(row, y).ToString(fmt(y))
                         End If
                     Next
-                    rows(row) = New enTable.clsTableRow(data, , row)
+                    rows(row) = New enTable.clsTableRow(data, Nothing, row)
                 Next
         End Select
 

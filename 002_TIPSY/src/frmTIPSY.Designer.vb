@@ -22,8 +22,8 @@ Partial Public Class frmTIPSY
     Private bGraphStands As Bitmap
     Private gGraphStands As System.Drawing.Graphics
 
-    Friend AppFolderName As String
-    Friend EditColID As Integer
+    Friend AppFolderName As String = "BatchTIPSY Composer"
+    Friend EditColID As Integer = -1
     Private clr() As Integer
     Private brLightGrounds() As Brush
     Private brDarkColour() As Brush

@@ -163,9 +163,9 @@ Partial Public Class frmTIPSY
             pathStartup &= "\"
         End If
         pathExe = Application.ExecutablePath
-        ' Cut after the last backslash and keep it, so "X:\Tool\app.exe" becomes "X:\Tool\" and
-        ' matches the other paths that end in a slash.
-        pathExe = pathExe.Substring(0, pathExe.LastIndexOf("\"c) + 1)
+        ' Cut after the last directory separator and keep it, so "X:\Tool\app.exe" becomes "X:\Tool\"
+        ' and matches the other paths that end in a slash.
+        pathExe = pathExe.Substring(0, pathExe.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
         pathDB = pathExe & "Database\"
         pathHelp = pathExe & "Help\"
@@ -455,7 +455,7 @@ Partial Public Class frmTIPSY
         Dim dbMax(dbFn.GetUpperBound(0)) As Integer
         Dim iNdx As Integer = 0
         For n = 0 To dbFn.GetUpperBound(0)
-            Dim s As String = dbFn(n).Substring(dbFn(n).LastIndexOf("\"c) + 1)
+            Dim s As String = IO.Path.GetFileName(dbFn(n))
 
             ' Assumes a three-character extension: "abcdefghij.tab" gives s = "abcdefghij".
             Dim cExt As String = s.Substring(s.Length - 3)

@@ -3,6 +3,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Text
+Imports TIPSY.enTable
 
 Module modBTCfile
 

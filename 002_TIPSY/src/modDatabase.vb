@@ -394,6 +394,16 @@ Module modDatabase
         dbRowID = 11
         dbOffset = 12
         last = 12
+        'older names of the columns above
+        Proj_Age = Stand_Age
+        Age_Lt = BH_Age
+        Ht_Dom = HeightSindex
+        Ht_Dom_Act = Height
+        Corr_Fact_Ht5Sph = Height
+        Vol_Gen = GWgain
+        Vol_Mer = FertGain
+        EarlyOAF = OAFimpact
+        BA_Act = OAFremoval
     End Enum
     Public Enum enumColUtil
         AutoUtil = 0
@@ -428,6 +438,7 @@ Module modDatabase
         Delta = 7
         ProRate = 8
         ProRate250 = 9
+        ProRate125 = ProRate
     End Enum
 
     ''' <summary>
@@ -765,7 +776,7 @@ Module modDatabase
         FullCalc 'Obtainable only from the full table data via a calculation
         Choose 'Generally a base and a full column that the user picks the default, or on the graph they pick which one they want
     End Enum
-    Public Enum enumFileType
+    Public Enum enumDBFileType
         none
         base
         full
@@ -889,7 +900,7 @@ Module modDatabase
     End Class
     Public Class clsTASSfile
         Friend bLoaded As Boolean = False
-        Friend eFileType As enumFileType = enumFileType.none
+        Friend eFileType As enumDBFileType = enumDBFileType.none
         Friend iPCTht As Integer = 0
         Friend iCTht As Integer = 0
         Friend sTitle As String = ""
@@ -972,7 +983,7 @@ Module modDatabase
     Friend sColSpeciesName() As String = {"All", "Conifer", "Deciduous", "Non Com."}
     Friend sColSpeciesTitle() As String = {"", "Conifer", "Deciduous", "Non Com."}
 
-    Friend sFileType() As String = {"none", "Base", "Full"} 'Matches enumFileType
+    Friend sFileType() As String = {"none", "Base", "Full"} 'Matches enumDBFileType
 
     ''' <summary>
     ''' We start with a simple index in iDensityStems to convert number of stems to density ID or offset from desnity ID.
@@ -1363,7 +1374,7 @@ Module modDatabase
                 If cAllColumns(colEnum).eCalcOperation = 0 Then
                     'Nothing to do
                 Else
-                    Call CalculateDBcolumns(retData, colID, colEnum, enumFileType.full, retData.GetUpperBound(1), retData)
+                    Call CalculateDBcolumns(retData, colID, colEnum, enumDBFileType.full, retData.GetUpperBound(1), retData)
                 End If
             Next
         Else
@@ -1372,7 +1383,7 @@ Module modDatabase
                 If cAllColumns(colEnum).eCalcOperation = 0 Then
                     'Nothing to do
                 Else
-                    Call CalculateDBcolumns(retData, colID, colEnum, enumFileType.base, retData.GetUpperBound(1), retData)
+                    Call CalculateDBcolumns(retData, colID, colEnum, enumDBFileType.base, retData.GetUpperBound(1), retData)
                 End If
 
             Next
@@ -1786,7 +1797,7 @@ Module modDatabase
     ''' actually read. It is called at each new RUN line and at end of file. It does nothing before
     ''' the first run.
     ''' </summary>
-    Private Sub ResizeandFix(cSI As clsTASSsi, cRun As clsTASSrun, eFileType As enumFileType, curRow As Integer, cF As clsTASSfile)
+    Private Sub ResizeandFix(cSI As clsTASSsi, cRun As clsTASSrun, eFileType As enumDBFileType, curRow As Integer, cF As clsTASSfile)
         If Not cRun Is Nothing Then
             'Extend this file if needed for tipsy.exe point
             'Extend is based upon the 0-based point value at dExtend(x) for each type of extension 
@@ -1813,7 +1824,7 @@ Module modDatabase
                     cSI.dExtended(eType) = dExtend(eType)
                 End If
                 Select Case eFileType
-                    Case enumFileType.base
+                    Case enumDBFileType.base
                         ' When the last row's height (column 1) is below the extension height, a
                         ' copy of that row is appended with the extension height and year 999. The
                         ' row capacity of 51 set at the RUN line must leave room for it.
@@ -1825,7 +1836,7 @@ Module modDatabase
                             cRun.baseData(1, curRow) = dExtend(eType)
                             cRun.baseData(0, curRow) = 999
                         End If
-                    Case enumFileType.full
+                    Case enumDBFileType.full
                         If cRun.fullData(1, lastRow) < dExtend(eType) Then
                             curRow += 1
                             For i As Integer = 0 To 27
@@ -1839,11 +1850,11 @@ Module modDatabase
             End If
             'cleanup the data lines
             Select Case eFileType
-                Case enumFileType.base
+                Case enumDBFileType.base
                     ' The row count becomes curRow + 1. This works because rows are the last
                     ' dimension.
                     ReDim Preserve cRun.baseData(27, curRow)
-                Case enumFileType.full
+                Case enumDBFileType.full
                     ReDim Preserve cRun.fullData(219, curRow)
             End Select
         End If
@@ -1937,13 +1948,13 @@ Module modDatabase
         Dim cFile As New clsTASSfile
         Dim sFileName As String = IO.Path.GetFileNameWithoutExtension(filename)
         Dim sExtension As String = IO.Path.GetExtension(filename)
-        cFile.eFileType = enumFileType.none
+        cFile.eFileType = enumDBFileType.none
         Select Case sExtension.Trim.ToLower
-            Case ".tab" : cFile.eFileType = enumFileType.base
-            Case ".taf" : cFile.eFileType = enumFileType.full
+            Case ".tab" : cFile.eFileType = enumDBFileType.base
+            Case ".taf" : cFile.eFileType = enumDBFileType.full
             Case Else
         End Select
-        If cFile.eFileType = enumFileType.none Then
+        If cFile.eFileType = enumDBFileType.none Then
             errProject.Add("Database File Type", "Load Database - Can't read this file type: " & filename, enumErrorType.ErrorHideResults, Nothing, 0)
             Exit Sub
         End If
@@ -1980,7 +1991,7 @@ Module modDatabase
                 If cFile.iPCTht > 0 Then
                     PCTtoload += 1
                     bLoadNow = True
-                ElseIf cFile.eFileType = enumFileType.full Then
+                ElseIf cFile.eFileType = enumDBFileType.full Then
                     FulltoLoad += 1
                     bLoadNow = True
                 End If
@@ -2005,7 +2016,7 @@ Module modDatabase
                 For Each cR As modDatabase.clsTASSregen In cS.cRegen
                     For Each cSI As modDatabase.clsTASSsi In cR.cSI
                         For Each cF As modDatabase.clsTASSfile In cSI.cTASSfile
-                            If cF.bLoaded = False AndAlso cF.iPCTht = 0 AndAlso cF.eFileType = enumFileType.full Then
+                            If cF.bLoaded = False AndAlso cF.iPCTht = 0 AndAlso cF.eFileType = enumDBFileType.full Then
                                 loadedCount += 1
                                 frmTIPSY.tooProgress.Value = loadedCount
                                 loadDatabaseFile(cSI, cF)
@@ -2138,8 +2149,8 @@ Module modDatabase
                     Select Case cF.eFileType
                         ' Each RUN line allocates 51 rows (0 to 50), replacing any rows already
                         ' held in this file type's array for that run.
-                        Case enumFileType.base : ReDim cRun.baseData(enumBaseColumns.last, 50)
-                        Case enumFileType.full : ReDim cRun.fullData(enumFullColumns.last, 50)
+                        Case enumDBFileType.base : ReDim cRun.baseData(enumBaseColumns.last, 50)
+                        Case enumDBFileType.full : ReDim cRun.fullData(enumFullColumns.last, 50)
                     End Select
 
                 End If
@@ -2196,12 +2207,12 @@ Module modDatabase
                         If DataPts.GetUpperBound(0) > 5 Then
                             curRow += 1
                             Select Case cF.eFileType
-                                Case enumFileType.base
+                                Case enumDBFileType.base
                                     For i As Integer = 0 To Math.Min(enumBaseColumns.last, DataPts.GetUpperBound(0))
                                         ' A field that fails to parse is stored as 0.
                                         Double.TryParse(DataPts(i), cRun.baseData(i, curRow))
                                     Next
-                                Case enumFileType.full
+                                Case enumDBFileType.full
                                     For i As Integer = 0 To Math.Min(enumFullColumns.last, DataPts.GetUpperBound(0))
                                         Double.TryParse(DataPts(i), cRun.fullData(i, curRow))
                                     Next
@@ -2222,7 +2233,7 @@ Module modDatabase
             For Each cRun In cSI.cTASSrun
                 If Not cRun Is Nothing Then
                     Select Case cF.eFileType
-                        Case enumFileType.base
+                        Case enumDBFileType.base
                             If cRun.bBaseCalculated = False Then
                                 cRun.bBaseCalculated = True
                                 For colID As enumBaseColumns = 0 To enumBaseColumns.last
@@ -2230,12 +2241,12 @@ Module modDatabase
                                     If cAllColumns(colEnum).eCalcOperation = 0 Then
                                         'Nothing to do
                                     Else
-                                        Call CalculateDBcolumns(cRun.baseData, colID, colEnum, enumFileType.base, cRun.baseData.GetUpperBound(1), cRun.baseData)
+                                        Call CalculateDBcolumns(cRun.baseData, colID, colEnum, enumDBFileType.base, cRun.baseData.GetUpperBound(1), cRun.baseData)
                                     End If
 
                                 Next
                             End If
-                        Case enumFileType.full
+                        Case enumDBFileType.full
                             If cRun.bFullCalculated = False Then
                                 cRun.bFullCalculated = True
                                 For colID As enumFullColumns = 0 To enumFullColumns.last
@@ -2243,7 +2254,7 @@ Module modDatabase
                                     If cAllColumns(colEnum).eCalcOperation = 0 Then
                                         'Nothing to do
                                     Else
-                                        Call CalculateDBcolumns(cRun.fullData, colID, colEnum, enumFileType.full, cRun.baseData.GetUpperBound(1), cRun.baseData)
+                                        Call CalculateDBcolumns(cRun.fullData, colID, colEnum, enumDBFileType.full, cRun.baseData.GetUpperBound(1), cRun.baseData)
                                     End If
                                 Next
                             End If
@@ -2262,19 +2273,19 @@ Module modDatabase
     ''' <remarks>
     ''' Some of these columns are calculated.
     ''' </remarks>
-    Private Sub CalculateDBcolumns(ByRef data(,) As Double, colID As Integer, eAC As enumAllColumns, eFileType As enumFileType, NumRows As Integer, ByRef baseData(,) As Double)
+    Private Sub CalculateDBcolumns(ByRef data(,) As Double, colID As Integer, eAC As enumAllColumns, eFileType As enumDBFileType, NumRows As Integer, ByRef baseData(,) As Double)
         'translate the column ID from full/base to all columns which numbers them all and makes it easier to talk about them in manaing functions
         Dim ffColID As Integer = -1
         Select Case eFileType 'We translate from the conglomerated enumeration value to the native column ID
             ' eCalcColA is an enumAllColumns value. Subtracting the start of this file's section
             ' gives the native column, e.g. Biomass_Live_Wood 128 - 49 = 79 in fullData.
-            Case enumFileType.full : ffColID = cAllColumns(eAC).eCalcColA - enumAllColumns.YearTASS_Full
-            Case enumFileType.base : ffColID = cAllColumns(eAC).eCalcColA - enumAllColumns.YearTASS_Base
+            Case enumDBFileType.full : ffColID = cAllColumns(eAC).eCalcColA - enumAllColumns.YearTASS_Full
+            Case enumDBFileType.base : ffColID = cAllColumns(eAC).eCalcColA - enumAllColumns.YearTASS_Base
         End Select
 
         Dim colB As Integer = -1
         Dim baseColCcalc As Integer = -1
-        If eFileType = enumFileType.full Then
+        If eFileType = enumDBFileType.full Then
             If cAllColumns(eAC).eCalcColB <> enumAllColumns.none Then
                 colB = cAllColumns(eAC).eCalcColB - enumAllColumns.YearTASS_Full
                 ' A negative result means column B lies in the Base section, before YearTASS_Full.
@@ -2285,7 +2296,7 @@ Module modDatabase
                     baseColCcalc = cAllColumns(eAC).eCalcColB - enumAllColumns.YearTASS_Base
                 End If
             End If
-        ElseIf eFileType = enumFileType.base Then
+        ElseIf eFileType = enumDBFileType.base Then
             If cAllColumns(eAC).eCalcColB <> enumAllColumns.none Then
                 colB = cAllColumns(eAC).eCalcColB - enumAllColumns.YearTASS_Base
             End If

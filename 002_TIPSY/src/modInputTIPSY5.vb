@@ -54,6 +54,7 @@ Module modInputTIPSY5
     End Class
     Public Enum enumTU
         StandOnly
+        tuOne = StandOnly
         Natural_Planted
         TU2
         TU3

@@ -812,10 +812,10 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
           ' '33'.
           sb.AppendLine(sKey & "-comp" & vbTab & (.dCalcProportionFactor100 * 100).ToString("0"))
           sb.AppendLine(sKey & "-site_index" & vbTab & .dAdjustedSiteIndex.ToString)
-          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(eFieldSpecies.iHeightStock, "", True)))
+          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(enumStandSpecies.StockHeightCM, "", True)))
           sb.AppendLine(sKey & "-Identity" & vbTab & .cSpecVRI.sName)
           sb.AppendLine(sKey & "-Regen" & vbTab & sPNC(cS.cLargestTU.ePNC))
-          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(eFieldTU.iRegenDelay, "0", False)))
+          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False)))
 
         End With
       Next iSp
@@ -1009,10 +1009,10 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
           sb.AppendLine(sKey & "-SindexCode" & vbTab & .cSpecVRI.sSINDEX(cS.eCalcCstInt))
           sb.AppendLine(sKey & "-comp" & vbTab & (.dCalcProportionFactor100 * 100).ToString("0"))
           sb.AppendLine(sKey & "-site_index" & vbTab & .dAdjustedSiteIndex.ToString)
-          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(eFieldSpecies.iHeightStock, "", True)))
+          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(enumStandSpecies.StockHeightCM, "", True)))
           sb.AppendLine(sKey & "-Identity" & vbTab & .cSpecVRI.sName)
           sb.AppendLine(sKey & "-Regen" & vbTab & sPNC(cS.cLargestTU.ePNC))
-          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(eFieldTU.iRegenDelay, "0", False)))
+          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False)))
 
         End With
       Next iSp
@@ -1067,7 +1067,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     For Each cTU As clsTreatmentUnit In cS.cTreatmentUnit
       If cTU IsNot Nothing AndAlso Not cTU.bExcludedTU AndAlso cTU.ePNC = enumPNC._default Then
         iPlant += 1
-        Dim sYear As String = rembrac(cTU.GetValue(eFieldTU.iRegenDelay, "0", False))
+        Dim sYear As String = rembrac(cTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False))
         ' The planting year is the unit's regen delay without brackets. SPH is rounded to whole
         ' stems, so 1599.6 gives 1600.
         sb.AppendLine("PLANT" & iPlant.ToString("0") & vbTab & vbTab & "YES" & vbTab & sYear & vbTab & "1" & vbTab & "SPH=" & cTU.dCalcInitialSPH.ToString("0"))
@@ -1086,12 +1086,12 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
         If cTU.ePNC = enumPNC._default Then
           For Each cSp As clsSpecies In cTU.cSpecies
             If cSp IsNot Nothing AndAlso Not cSp.bExcludeSpecies Then
-              Dim sGain As String = cSp.GetValue(eFieldSpecies.iGeneticGain, "", True)
+              Dim sGain As String = cSp.GetValue(enumStandSpecies.GWgain, "", True)
               ' Only a gain above zero adds a TreeImp row. Double.Parse uses the current culture,
               ' and a gain that is not a number raises FormatException out of this method.
               If sGain <> "" AndAlso Double.Parse(rembrac(sGain)) > 0 Then
                 iTreeImp += 1
-                sb.AppendLine("TreeImp" & iTreeImp.ToString("0") & vbTab & vbTab & "YES" & vbTab & rembrac(cTU.GetValue(eFieldTU.iRegenDelay, "", False)) & vbTab & "1" & vbTab & "SPH=" & cTU.GetValue(eFieldTU.iInitialDensity, "", False))
+                sb.AppendLine("TreeImp" & iTreeImp.ToString("0") & vbTab & vbTab & "YES" & vbTab & rembrac(cTU.GetValue(enumStandTreatmentUnit.iDelay, "", False)) & vbTab & "1" & vbTab & "SPH=" & cTU.GetValue(enumStandTreatmentUnit.StemsHaTotal, "", False))
               End If
             End If
           Next cSp
@@ -1360,8 +1360,8 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
       Dim iTU_SPec_ID As Integer = (cst.tmpSpID + 1) * 1000 + (cst.tmpTUID + 1) * 10000 'TU an sp id offset
       Dim lLogs() As enumAllColumns =
           {enumAllColumns.Year,
-           (enumAllColumns.Logs_D + iTU_SPec_ID), (enumAllColumns.Logs_F + iTU_SPec_ID), (enumAllColumns.Logs_H + iTU_SPec_ID), (enumAllColumns.Logs_I + iTU_SPec_ID),
-           (enumAllColumns.Logs_J + iTU_SPec_ID), (enumAllColumns.Logs_U + iTU_SPec_ID), (enumAllColumns.Logs_X + iTU_SPec_ID), (enumAllColumns.Logs_Y + iTU_SPec_ID)}
+           (enumAllColumns.Logs_Grade_D + iTU_SPec_ID), (enumAllColumns.Logs_Grade_F + iTU_SPec_ID), (enumAllColumns.Logs_Grade_H + iTU_SPec_ID), (enumAllColumns.Logs_Grade_I + iTU_SPec_ID),
+           (enumAllColumns.Logs_Grade_J + iTU_SPec_ID), (enumAllColumns.Logs_Grade_U + iTU_SPec_ID), (enumAllColumns.Logs_Grade_X + iTU_SPec_ID), (enumAllColumns.Logs_Grade_Y + iTU_SPec_ID)}
       sb.AppendLine("*Product")
       sb.AppendLine("Logs" & vbTab & Spec)
       sb.AppendLine("Link" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs" & vbTab & "Logs")
@@ -1424,7 +1424,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
           sb.AppendLine(sKey & "-comp" & vbTab & (.dCalcProportionFactor100 * 100).ToString("0"))
           sb.AppendLine(sKey & "-site_index" & vbTab & .dAdjustedSiteIndex.ToString)
 
-          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(eFieldSpecies.iHeightStock, "", True)))
+          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(enumStandSpecies.StockHeightCM, "", True)))
           'User defined curves 
           If .cSpecVRI Is Nothing Then
             sb.AppendLine(sKey & "-Identity" & vbTab & .cUserCurve.sCurveName)
@@ -1432,7 +1432,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
             sb.AppendLine(sKey & "-Identity" & vbTab & .cSpecVRI.sName)
           End If
           sb.AppendLine(sKey & "-Regen" & vbTab & sPNC(cS.cLargestTU.ePNC))
-          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(eFieldTU.iRegenDelay, "0", False)))
+          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False)))
 
         End With
       Next iSp
@@ -1513,7 +1513,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
           sb.AppendLine(sKey & "-comp" & vbTab & (.dCalcProportionFactor100 * 100).ToString("0"))
           sb.AppendLine(sKey & "-site_index" & vbTab & .dAdjustedSiteIndex.ToString)
 
-          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(eFieldSpecies.iHeightStock, "", True)))
+          sb.AppendLine(sKey & "-Stock_Height" & vbTab & rembrac(.GetValue(enumStandSpecies.StockHeightCM, "", True)))
           'User defined curves 
           If .cSpecVRI Is Nothing Then
             sb.AppendLine(sKey & "-Identity" & vbTab & .cUserCurve.sCurveName)
@@ -1521,7 +1521,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
             sb.AppendLine(sKey & "-Identity" & vbTab & .cSpecVRI.sName)
           End If
           sb.AppendLine(sKey & "-Regen" & vbTab & sPNC(cS.cLargestTU.ePNC))
-          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(eFieldTU.iRegenDelay, "0", False)))
+          sb.AppendLine(sKey & "-RegenDly" & vbTab & rembrac(cS.cLargestTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False)))
 
         End With
       Next iSp

@@ -61,6 +61,10 @@ Module modPlotsy2
         regActivities = 53
         regShortHeader = 54
         regJobs = 55
+        FileInfo = 70
+        UserFields = 71
+        ProductOverrides = 72
+        regime = 74
 
     End Enum
 

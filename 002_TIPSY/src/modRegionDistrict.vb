@@ -97,6 +97,8 @@ Module modRegionDistrict
     End Sub
     Public Enum enumLocation
         not_set = 0
+        _none = not_set
+        notset = not_set
         Interior = 1
         Coast = 2
         ''' <summary>

@@ -374,7 +374,33 @@ Module modSettings
         ReportFooter
         ReportNewLines
         bSettingSaveDifferences
-        last = bSettingSaveDifferences
+        bTSRutilization
+        last = bTSRutilization
+        'older names of the settings above
+        GW = GenWorthtGainDefault
+        GWdefault = GenWorthtGainDefault
+        groundWater = GenWorthtGainDefault
+        GWselectage = GenWorthtSelectionAgeDefault
+        userSelectionAge = GenWorthtSelectionAgeDefault
+        GWrotationage = GenWorthtRotationAgeDefault
+        userRotationAge = GenWorthtRotationAgeDefault
+        inventoryDefault = PlantDelayDefault
+        inventoryNoControl = NaturalDelayDefault
+        DelayNatural = NaturalDelayDefault
+        minimumDelay = DelayMin
+        maximumDelay = DelayMax
+        SImin = OverrideMinimumSiteIndex
+        UnexpectedVal = bBelowMinStemsInDBerror
+        UnexpectedValMax = bAboveMaxStemsInDBerror
+        ErrorOnRows = bOutputErr
+        userUseSelectYes = AllowMultipleTreatmentUnits
+        upTSRutilization = bTSRutilization
+        oaf1Ied = bStandInitDensityNetOAF1
+        oaf1Ihd = bStandInitDensityNetOAF1
+        oaf2Ied = bStandInitDensityNetOAF2
+        oaf2Ihd = bStandInitDensityNetOAF2
+        Units = bUseEqualIntialSpeciesDensityStandInitMode
+        highAwE = bSettingSaveDifferences
     End Enum
 
     ''' <summary>
@@ -521,5 +547,6 @@ Module modSettings
         cSettingItems(enumSettings.ReportFooter) = New clsSettingItem("Report", "Stand Footer", "sStandFooter", "'----=== END %row%, %line%, '%id%' ===----", "str")
         cSettingItems(enumSettings.ReportNewLines) = New clsSettingItem("Report", "Rows Between Stands", "iRowsBetweenStands", "0", "numInt")
         cSettingItems(enumSettings.bSettingSaveDifferences) = New clsSettingItem("Settings", "Save Settings - Differences only.|The settings.txt file stored in the Users, 'BatchTIPSY Composer' folder should only save settings that are different than the VELVERO default setting.", "bSettingSaveDifferences", "True", "bool")
+        cSettingItems(enumSettings.bTSRutilization) = New clsSettingItem("TSR", "Use TSR input format for delimited text", "bTSRutilization", "False", "bool")
     End Sub
 End Module

@@ -90,7 +90,7 @@ Partial Module modStand
                 Dim bDone As Boolean = False
                 ' With setting 36 on, a known BEC zone decides the zone. A BEC of _none falls
                 ' through to the default location in setting 35.
-                If cSettingItems.Item(36).bVal Then
+                If cSettingItems(36).bVal Then
                     Select Case cStnd.eBEC
                         Case enumBEC._none
                         Case enumBEC.CDF, enumBEC.CWH, enumBEC.MH
@@ -102,7 +102,7 @@ Partial Module modStand
                     End Select
                 End If
                 If Not bDone Then
-                    Select Case setCoastInterior(CType(cSettingItems.Item(35).iVal, enumLocation))
+                    Select Case setCoastInterior(CType(cSettingItems(35).iVal, enumLocation))
                         Case enumCstInt._first
                             cStnd.eCalcCstInt = enumCstIntFIZ.Coast
                         Case Else
@@ -340,7 +340,7 @@ SkipDefault:
                 tu.dCalcProportion100 <> 0 Then
                 Dim bStockOK As Boolean = False
                 Dim BeetleStartSph As Double = 0
-                If cSettingItems.Item(23).bVal Then
+                If cSettingItems(23).bVal Then
                     If tu.iRefAge > 0 Then
 
                         BeetleStartSph = PrepStandInit(tu)
@@ -458,8 +458,8 @@ SkipDefault:
                                     ' setting 39 is positive and the site index is at least that
                                     ' value.
                                     If tSp.dAdjustedSiteIndex < oTcrMin.minSI AndAlso
-                                        cSettingItems.Item(39).iVal > 0 AndAlso
-                                        tSp.dAdjustedSiteIndex >= cSettingItems.Item(39).iVal Then
+                                        cSettingItems(39).iVal > 0 AndAlso
+                                        tSp.dAdjustedSiteIndex >= cSettingItems(39).iVal Then
                                         cTc1 = oTcrMin
                                     ElseIf tSp.dAdjustedSiteIndex > oTcrMax.maxSI Then
                                         tSp.err.Add("High Site Index", "Site Index " & tSp.dAdjustedSiteIndex.ToString("0.0") & ", reduced To maximum Site Index Of " & oTcrMax.maxSI.ToString & " For this volume curve ", enumErrorType.Warning, tSp, 0)

@@ -119,6 +119,24 @@ Partial Module modStand
     End Sub
 
     ''' <summary>
+    ''' The same for plain columns: each one is read with automatic utilization, all species and no
+    ''' OAF.
+    ''' </summary>
+    Friend Sub calcStandFile(ByRef cStnd As clsStand,
+                               ByVal curRange As modRangeNew.clsRange,
+                               ByVal iLastValidRow As Integer,
+                               ByVal cSpAgHt() As clsSpeciesAgeHtData,
+                               ByVal eAC() As modDatabase.enumAllColumns,
+                               ByRef sb As System.Text.StringBuilder,
+                               ByVal sNullValue As String)
+        Dim cPC(eAC.GetUpperBound(0)) As modOutput.clsPlotsyColumn
+        For i As Integer = 0 To eAC.GetUpperBound(0)
+            cPC(i) = New modOutput.clsPlotsyColumn(eAC(i))
+        Next
+        calcStandFile(cStnd, curRange, iLastValidRow, cSpAgHt, cPC, sb, sNullValue)
+    End Sub
+
+    ''' <summary>
     ''' For A_Divide_B columns, divides column A by column B row by row for one species. A zero
     ''' divisor gives NaN, and rows where either value is NaN are left unchanged in data. All other
     ''' columns are filled directly.
@@ -253,7 +271,7 @@ Partial Module modStand
                     Dim bRestartTaper As Boolean = False
 
                     For r As Integer = 0 To iLastValidRow
-                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth)) = False Then
+                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID)) = False Then
                             ' The switch to the second utilization column happens once: the first
                             ' row whose column 0 exceeds OldGrowthYear sets bRestartTaper, and
                             ' every later row keeps that column whatever its year.
@@ -267,8 +285,8 @@ Partial Module modStand
                             ' Convert.ToInt32 rounds to the nearest integer, and a fraction above
                             ' 0 also reads year iStartYr + 1. A fraction of -1 is written through
                             ' as -1.
-                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth))
-                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumAllColumns.Perc_Past_Mapped_Growth)
+                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID))
+                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbOffset)
                             If dPercAfterStart = -1 Then
                                 data(r, colID) = -1
                             Else
@@ -290,9 +308,9 @@ Partial Module modStand
                 Dim eBaseCol As modDatabase.enumBaseColumns = cOC.eAllColumn - 21
                 If cSpAgHt.baseData IsNot Nothing Then
                     For r As Integer = 0 To iLastValidRow
-                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth)) = False Then
-                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth))
-                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumAllColumns.Perc_Past_Mapped_Growth)
+                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID)) = False Then
+                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID))
+                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbOffset)
                             If dPercAfterStart = -1 Then
                                 data(r, colID) = -1
                             Else
@@ -312,9 +330,9 @@ Partial Module modStand
                 If cSpAgHt.fullData IsNot Nothing AndAlso cSpAgHt.fullData.GetUpperBound(1) <> -1 Then
                     Dim eFullCol As modDatabase.enumFullColumns = cOC.eAllColumn - 49
                     For r As Integer = 0 To iLastValidRow
-                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth)) = False Then
-                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth))
-                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumAllColumns.Perc_Past_Mapped_Growth)
+                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID)) = False Then
+                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID))
+                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbOffset)
                             If dPercAfterStart = -1 Then
                                 data(r, colID) = -1
                             Else
@@ -370,9 +388,9 @@ Partial Module modStand
                 Dim eTmpColID As modDatabase.enumFullColumns = modDatabase.enumFullColumns.Mortality_Stems
                 Dim dStems(iLastValidRow) As Double
                 For r As Integer = 0 To iLastValidRow
-                    If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth)) = False Then
-                        Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth))
-                        Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumAllColumns.Perc_Past_Mapped_Growth)
+                    If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID)) = False Then
+                        Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID))
+                        Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbOffset)
                         dStems(r) = cSpAgHt.fullData(eTmpColID, iStartYr)
                         If dPercAfterStart > 0 Then
                             dStems(r) += (cSpAgHt.fullData(eTmpColID, iStartYr + 1) - cSpAgHt.fullData(eTmpColID, iStartYr)) * dPercAfterStart
@@ -438,9 +456,9 @@ Partial Module modStand
                     Dim dTAge(curRange.dValues.GetUpperBound(0)) As Double
                     For r As Integer = 0 To iLastValidRow
                         dTAge(r) = Double.NaN
-                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth)) = False Then
-                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumAllColumns.Mapped_Growth))
-                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumAllColumns.Perc_Past_Mapped_Growth)
+                        If Double.IsNaN(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID)) = False Then
+                            Dim iStartYr As Integer = Convert.ToInt32(cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbRowID))
+                            Dim dPercAfterStart As Double = cSpAgHt.siteData(r, modDatabase.enumSiteColumns.dbOffset)
                             dTAge(r) = cSpAgHt.baseData(eBaseCol, iStartYr)
 
                             If dPercAfterStart > 0 Then

@@ -529,7 +529,7 @@ Partial Friend Module modStand
                         ' GeteSI returns -1 for a species with no productivity link, and other
                         ' values index the slots filled by fields 26-47. In _none mode a missing
                         ' link adds an error, but the later steps still run.
-                        Dim p As enumProductivity = GeteSI(cSpec.sSpeciesCode)
+                        Dim p As enumInputSI = GeteSI(cSpec.sSpeciesCode)
                         If p = -1 Then 'verify site index SITE through a translation...
                             cSpec.err.Add("No Provincial Site Productivity", "This species code '" & cSpec.sSpeciesCode & "' doesn't link to a Provincial Site Productivity site index!", enumErrorType.ErrorHideResults, cSpec, 0)
                         Else

@@ -553,6 +553,31 @@ Partial Friend Module modStand
         SECTION_TreatmentUnit3 = 3000
         SECTION_TreatmentUnit4 = 4000
         SECTION_TreatmentUnit5 = 5000
+        'older names of the fields above
+        Name = readonlyName
+        FileName = readonlyFileName
+        RowNumber = readonlyRowNumber
+        InterVeg = CstInt
+        IntactStandYear = Projected_Year
+        HarvestYear = YearEstablished
+        TotalAge = Age
+        Area = AreaHa
+        OAFarea = OAFarm
+        OAFdecid = OAFdsc
+        OAFdensity = OAFdsg
+        SiteIndex1 = _calcSiteIndex
+        calcCstInt = _calcCstInt
+        calcConifPercent = _ConifPercent
+        calcDecidPercent = _DecidPercent
+        calcNoComPercent = _NoComPercent
+        Full_Label = shp_Full_Label
+        Label_X = shp_Label_x
+        Label_Y = shp_Label_y
+        Label_w = shp_Label_wd
+        Label_h = shp_Label_ht
+        CentroidX = _shp_centroid_X
+        CentroidY = _shp_centroid_Y
+        calcArea = _shp_area
         '--
         max = 5999
     End Enum
@@ -620,6 +645,8 @@ Partial Friend Module modStand
         fertAdjResponse5
         FertResponsePerAbsUnit
         last = 37
+        fertResponseMode = FertResponsePerAbsUnit
+        fertAdjResponseMode = FertResponsePerAbsUnit
     End Enum
 
     ''' <summary>
@@ -659,6 +686,20 @@ Partial Friend Module modStand
         SECTION_Species5 = 500
         SECTION_Species6 = 600
         SECTION_Species7 = 700
+        'older names of the fields above
+        Area = AreaHa
+        InitDensity = StemsHaTotal
+        SiteIndex = dSiteIndex
+        PNC = ePNC
+        RegenDelay = iDelay
+        ConifPropn = PCT
+        PCTcalc = PCT
+        TrtDensity = PCTstemsHa
+        RefAge = ref_age
+        RefSPH = ref_stems
+        calcConifPercent = _ConifPercent
+        calcDecidPercent = _DecidPercent
+        calcNoComPercent = _NoComPercent
         SECTION_Species8 = 800
         max = 999
     End Enum

@@ -615,4 +615,10 @@ Module modTIP
         LoadTIP = myTIP
     End Function
 
+    ''' <summary>Reads n single-byte characters as they stand, nulls included.</summary>
+    Friend Function ReadChars(ByVal br As BinaryReader, ByVal n As Integer) As String
+        Dim b() As Byte = br.ReadBytes(n)
+        Return New String(Array.ConvertAll(b, Function(x) ChrW(x)))
+    End Function
+
 End Module

@@ -66,6 +66,7 @@ Module modTIPSY
         Planted = 1
         Natural = 2
         Clumped = 3
+        original = _first
         _last = 3
     End Enum
     ''' <summary>
@@ -169,6 +170,8 @@ Module modTIPSY
         Poor = 2
         Medium = 3
         Good = 4
+        _none = none
+        High = Good
     End Enum
 
     Friend Class clsSiteClass
@@ -217,6 +220,7 @@ Module modTIPSY
         calcSetFromReferenceSpecies = 5
         calcStandSiteClass = 6
         calcPoorSiteClass = 7
+        _none = automatic
     End Enum
 
     Public Enum enumOutputIdentifier
