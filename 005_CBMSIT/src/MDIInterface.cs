@@ -2,16 +2,12 @@ using System;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 
-using StringUtilities;
 using Interfaces;
 using CBMSIT;
 using CBMSIT.Views;
 using CBMSIT.Controllers;
-using CBMSIT.DataLogging;
 using CBMSIT.ProjectCreation;
 using CBMSIT.ProjectCreation.Writers;
-using CBMSIT.CoeffSearch;
-using CBMSIT.EventsImport;
 
 namespace CBMSIT{
 	// Summary: CBMSIT - ZENREMEX Standard Import Tool.

@@ -38,9 +38,9 @@ Public Class frmZENREMEX
             Dim fls As String() = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(1))
             Dim fs As Integer
             For fs = 0 To fls.GetUpperBound(0)
-                ' This leaves only the file name if pathTemp ends in a backslash; otherwise a
-                ' leading backslash remains.
-                fls(fs) = fls(fs).Substring(pathTemp.Length)
+                ' Only the file name is kept (under Mono the folder part need not be pathTemp's
+                ' text).
+                fls(fs) = IO.Path.GetFileName(fls(fs))
             Next
             ' The selection moves only when at least one file loaded, and that selection calls
             ' ShowRegime.

@@ -83,10 +83,10 @@ Module modProgram
 
 
         ' Nothing means the key is absent; a missing default value gives the empty default
-        ' instead.
+        ' instead (Mono gives the empty default for an absent key too), and both mean no install.
         Dim openCommand = My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\ZENREMEX Project File\shell\open\command", "", "")
         pathCBMroot = ""
-        If openCommand Is Nothing Then
+        If openCommand Is Nothing OrElse openCommand.ToString = "" Then
             'Absolute last ditch effort
             Dim defaultRoot = "C:\Program Files (x86)\Operational-Scale ZENREMEX-CFS3\"
             If Directory.Exists(defaultRoot) Then pathCBMroot = defaultRoot

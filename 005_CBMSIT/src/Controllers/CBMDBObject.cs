@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.IO;
 using System.Data.OleDb;
-using StringUtilities;
 using System.Text;
 
 namespace CBMSIT.Controllers

@@ -7,6 +7,7 @@ namespace CBMSIT.Mapping
     {
         SingleDefaultSpatialUnit,
         JoinedAdminEcoClassifier,
-        SeperateAdminEcoClassifiers
+        SeperateAdminEcoClassifiers,
+        UpdateUserValues
     }
 }

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using CBMSIT.UserData;
-using Global.Logging;
 
 namespace CBMSIT.ProjectCreation
 {

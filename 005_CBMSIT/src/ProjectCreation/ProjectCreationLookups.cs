@@ -4,7 +4,6 @@ using System.Linq;
 using System.Data;
 using CBMSIT.UserData;
 using CBMSIT.Mapping;
-using Log = Global.Log;
 
 
 namespace CBMSIT.ProjectCreation  {
@@ -391,6 +390,11 @@ namespace CBMSIT.ProjectCreation  {
 
             this.Log = Log;
             this.mapping = mapping;
+            // UpdateUserValues: the user's spatial unit classifier values are mapped onto default SPUs by name,
+            // which the writers handle as a joined admin-eco classifier.
+            if (mapping.SpatialUnitOptions.ClassifierMode == SpatialUnitClassifierMode.UpdateUserValues) {
+                mapping.SpatialUnitOptions.ClassifierMode = SpatialUnitClassifierMode.JoinedAdminEcoClassifier;
+            }
             this.userdata = userdata;
             this.defaultRowMapping = defaultRowMapping;
 

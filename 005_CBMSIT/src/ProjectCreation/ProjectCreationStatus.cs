@@ -2,9 +2,6 @@ namespace CBMSIT.ProjectCreation
 {
     using System.Text;
 
-    using LookupModelEver;
-    using LookupRotationPeriod;
-    using LookupModelFuture;
 
     using Interfaces;
     using UserData;

@@ -2,8 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using CBMSIT.UserData;
-using CBMSIT.DataLogging;
-using StringUtilities;
 
 namespace CBMSIT.TextImport
 {

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.IO;
 using CBMSIT.UserData;
-using StringUtilities;
 using CBMSIT.Controllers;
 
 namespace CBMSIT.TextImport

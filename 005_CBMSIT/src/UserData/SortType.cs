@@ -20,5 +20,6 @@ namespace CBMSIT.UserData
         MERCHCSORT_HW,
         SORT_BY_HW_AGE,
         YEARS_SINCE_ELIGIBLE_FOR_HW_HARVEST,
+        GHGOnly,
     }
 }

@@ -7,11 +7,7 @@ namespace CBMSIT.ProjectCreation.Writers
 
     using Interfaces;
 
-    using LookupModelEver;
-    using LookupModelFuture;
-    using LookupRotationPeriod;
 
-    using Maps;
 
     using UserData;
 

@@ -3,7 +3,6 @@ using System.Linq;
 using System.Data;
 
 using Global;
-using StringUtilities;
 using CBMSIT.UserData;
 using CBMSIT.Controllers;
 

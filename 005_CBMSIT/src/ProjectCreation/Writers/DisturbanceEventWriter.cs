@@ -5,7 +5,6 @@ using System.Text;
 using CBMSIT.Controllers;
 using CBMSIT.Mapping;
 using CBMSIT.UserData;
-using StringUtilities;
 
 namespace CBMSIT.ProjectCreation.Writers
 {
@@ -318,6 +317,7 @@ namespace CBMSIT.ProjectCreation.Writers
                 case SortType.MERCHCSORT_HW:
                 case SortType.SORT_BY_HW_AGE:
                 case SortType.YEARS_SINCE_ELIGIBLE_FOR_HW_HARVEST:
+                case SortType.GHGOnly:
                     return (int)sort;
 
                 default:

@@ -6,11 +6,7 @@ namespace CBMSIT.ProjectCreation.Writers
 
     using Interfaces;
 
-    using LookupModelEver;
-    using LookupRotationPeriod;
-    using LookupModelFuture;
 
-    using Maps;
 
     using Mapping;
     using UserData;

@@ -117,12 +117,12 @@ namespace CBMSIT.ProjectCreation.Writers
             }
 
             //this statement adds rows to the growth multiplier table for every classifier set
-            DataRow new_row = ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].NewRow();
-            new_row["RunGrowthMultiplierScenarioID"] = projectCreationLookups.RunGrowthMultiplierScenarioID;
-            new_row["GCGroupID"] = projectCreationLookups.ALLGCGroupID;
-            new_row["bioMaxMult"] = 1;
-            new_row["growthMult"] = 1;
-            ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].Rows.Add(new_row);
+            DataRow growthMultRow = ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].NewRow();
+            growthMultRow["RunGrowthMultiplierScenarioID"] = projectCreationLookups.RunGrowthMultiplierScenarioID;
+            growthMultRow["GCGroupID"] = projectCreationLookups.ALLGCGroupID;
+            growthMultRow["bioMaxMult"] = 1;
+            growthMultRow["growthMult"] = 1;
+            ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].Rows.Add(growthMultRow);
 
             foreach (DataRow row in projectCreationLookups.AddedSPUGroupGrowthScenarioRows)
             {
@@ -276,12 +276,12 @@ namespace CBMSIT.ProjectCreation.Writers
             }
 
             //this statement adds rows to the growth multiplier table for every classifier set
-            DataRow new_row = ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].NewRow();
-            new_row["RunGrowthMultiplierScenarioID"] = projectCreationLookups.RunGrowthMultiplierScenarioID;
-            new_row["GCGroupID"] = projectCreationLookups.ALLGCGroupID;
-            new_row["bioMaxMult"] = 1;
-            new_row["growthMult"] = 1;
-            ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].Rows.Add(new_row);
+            DataRow growthMultRow = ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].NewRow();
+            growthMultRow["RunGrowthMultiplierScenarioID"] = projectCreationLookups.RunGrowthMultiplierScenarioID;
+            growthMultRow["GCGroupID"] = projectCreationLookups.ALLGCGroupID;
+            growthMultRow["bioMaxMult"] = 1;
+            growthMultRow["growthMult"] = 1;
+            ProjectDataset[ZENREMEXProjectTables.tblRunGrowthMultScenarioLookup].Rows.Add(growthMultRow);
 
             projectCreationLookups.maxDistGroupID = ProjectDataset.GetMaxValue("DisturbanceGroupScenarioID", ZENREMEXProjectTables.tblDisturbanceGroupScenario);
 

@@ -4,7 +4,6 @@ namespace CBMSIT.ProjectCreation.Writers
     using System.Data;
 
     using Controllers;
-    using Maps;
     using UserData;
 
     public class ScenarioTableWriter : AbstractWriter
@@ -69,7 +68,7 @@ namespace CBMSIT.ProjectCreation.Writers
             //growth multiplier scenario
             this.projectCreationLookups.RunGrowthMultiplierScenarioID = this.WriteScenarioRow(
                 "RunGrowthMultiplierScenarioID",
-                ZENREMEXProjectTables.tblRunGrowthMultiplierScenario,
+                ZENREMEXProjectTables.tblRunGrowthMultScenario,
                 string.Format(RunGrowthMultiplierScenario, this.ProjectName),
                 DateTime.Now.ToString());            
 
@@ -89,7 +88,7 @@ namespace CBMSIT.ProjectCreation.Writers
             //historic growth curves
             this.projectCreationLookups.StandInitGCAssumptionID = this.WriteScenarioRow(
                 "StandInitGCAssumptionID",
-                ZENREMEXProjectTables.tblStandInitGCScenario,
+                ZENREMEXProjectTables.tblStandInitHistoricGCScenario,
                 string.Format(HistoricGrowthCurvesScenario, this.ProjectName),
                 DateTime.Now.ToString());
 
@@ -118,7 +117,7 @@ namespace CBMSIT.ProjectCreation.Writers
 
             this.projectCreationLookups.RunGrowthMultiplierScenarioID = this.WriteScenarioRow(
                 "RunGrowthMultiplierScenarioID",
-                ZENREMEXProjectTables.tblRunGrowthMultiplierScenario,
+                ZENREMEXProjectTables.tblRunGrowthMultScenario,
                 string.Format(RunGrowthMultiplierScenario, this.ProjectName),
                 DateTime.Now.ToString());
 
@@ -166,7 +165,7 @@ namespace CBMSIT.ProjectCreation.Writers
             //historic growth curves
             this.projectCreationLookups.StandInitGCAssumptionID = this.WriteScenarioRow(
                 "StandInitGCAssumptionID",
-                ZENREMEXProjectTables.tblStandInitGCScenario,
+                ZENREMEXProjectTables.tblStandInitHistoricGCScenario,
                 string.Format(HistoricGrowthCurvesScenario, this.ProjectName),
                 DateTime.Now.ToString());
 

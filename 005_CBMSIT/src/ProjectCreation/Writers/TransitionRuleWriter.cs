@@ -4,7 +4,6 @@ using System.Data;
 using System.Windows.Forms;
 using CBMSIT.UserData;
 using CBMSIT.Mapping;
-using ArchiveTables;
 using CBMSIT.Controllers;
 
 namespace CBMSIT.ProjectCreation.Writers

@@ -1,0 +1,10 @@
+''' <summary>
+''' Help, About: the program's name and version date. Missing from the first commit, written for this port.
+''' </summary>
+Public Class frmAbout
+
+    Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        lblAbout.Text = AppNameFile & " " & VersionType & vbCrLf & VersionDate.ToString("MMMM d, yyyy")
+    End Sub
+
+End Class

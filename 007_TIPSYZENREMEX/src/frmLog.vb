@@ -1,0 +1,13 @@
+''' <summary>
+''' The status log: every line AddLog has put on the status label, shown when the label is clicked.
+''' Missing from the first commit, written for this port.
+''' </summary>
+Public Class frmLog
+
+    Private Sub frmLog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        txtLog.Lines = StatusLog
+        txtLog.SelectionStart = txtLog.TextLength
+        txtLog.ScrollToCaret()
+    End Sub
+
+End Class

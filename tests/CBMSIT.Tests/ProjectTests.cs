@@ -1,0 +1,208 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using CBMSIT.Controllers;
+using CBMSIT.Mapping;
+using CBMSIT.ProjectCreation;
+using CBMSIT.TextImport;
+using CBMSIT.UserData;
+using CBMSIT.Views;
+using Interfaces;
+using Mono.Data.Sqlite;
+using Xunit;
+
+namespace CBMSIT.Tests
+{
+    /// <summary>Writing user data into project databases made from 007's template SQL.</summary>
+    public class ProjectTests : IDisposable
+    {
+        private readonly string dir = Path.Combine(Path.GetTempPath(), "cbmsit_project_" + Guid.NewGuid().ToString("N"));
+        private readonly string projectPath;
+        private readonly string archivePath;
+        private readonly Dictionary<string, string> inputs = new Dictionary<string, string>();
+
+        public ProjectTests()
+        {
+            Directory.CreateDirectory(dir);
+            projectPath = MakeDatabase("Project.mdb", "InputDB_Template.sql");
+            archivePath = MakeDatabase("ArchiveIndex.mdb", "ArchiveIndex_Beta_Install.sql");
+            string eligibility = string.Join(" ", Enumerable.Repeat("-1", 21));
+            WriteInput("Classifiers", "/* 'Species'\nPL 'Lodgepole pine'\nHW 'Western hemlock'\n*/\n/* 'SPU'\nPM 'British Columbia - Pacific Maritime'\n*/\n");
+            WriteInput("AgeClasses", "AGEID0 0\nAGEID1 10\nAGEID2 10\nAGEID3 10\n");
+            WriteInput("DisturbanceTypes", "FIRE 'Wildfire'\nCC 'Clearcut harvesting'\n");
+            WriteInput("DisturbanceEvents", "PL PM FALSE 0 200 0 200 " + eligibility + " 1 3 A 40 CC 5\n");
+            WriteInput("TransitionRules", "PL PM FALSE -1 -1 -1 -1 CC HW PM 0 0 100\n");
+            WriteInput("Inventory", "PL PM FALSE 25 40 0 0 FIRE CC\nHW PM FALSE 5 10 0 0 FIRE CC\n");
+            WriteInput("Yields", "PL PM PL 0 20 80 150\nHW PM HW 0 10 60 120\n");
+        }
+
+        public void Dispose()
+        {
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+            try { Directory.Delete(dir, true); } catch (IOException) { }
+        }
+
+        private static string RepoFile(string name)
+        {
+            DirectoryInfo d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            while (!Directory.Exists(Path.Combine(d.FullName, "007_TIPSYZENREMEX")))
+            {
+                d = d.Parent;
+            }
+            return Path.Combine(d.FullName, "007_TIPSYZENREMEX", "src", name);
+        }
+
+        private string MakeDatabase(string name, string sqlFile)
+        {
+            string path = Path.Combine(dir, name);
+            using (SqliteConnection connection = new SqliteConnection("Data Source=" + path))
+            {
+                connection.Open();
+                using (SqliteCommand command = new SqliteCommand(File.ReadAllText(RepoFile(sqlFile)), connection))
+                {
+                    command.ExecuteNonQuery();
+                }
+            }
+            return path;
+        }
+
+        private void WriteInput(string name, string text)
+        {
+            inputs[name] = Path.Combine(dir, name + ".txt");
+            File.WriteAllText(inputs[name], text);
+        }
+
+        private long Count(string table, string where = "1=1")
+        {
+            return Convert.ToInt64(new CBMDBObject(projectPath).ReturnSQLScalar("SELECT COUNT(*) FROM " + table + " WHERE " + where));
+        }
+
+        private UserDataSet ReadInputs()
+        {
+            TextImporter importer = new TextImporter();
+            UserDataSet data = new UserDataSet();
+            data.Classifiers = importer.ParseClassifiers(inputs["Classifiers"]);
+            data.AgeClasses = importer.ParseAgeClasses(inputs["AgeClasses"]);
+            data.DisturbanceTypes = importer.ParseDisturbanceTypes(inputs["DisturbanceTypes"]);
+            data.DisturbanceEvents = importer.ParseDisturbanceEvents(inputs["DisturbanceEvents"]);
+            data.TransitionRules = importer.ParseTransitionRules(inputs["TransitionRules"]);
+            data.Inventories = importer.ParseInventory(inputs["Inventory"]);
+            data.Yields = importer.ParseYields(inputs["Yields"]);
+            return data;
+        }
+
+        private static MappingOptions Mapping(UserDataSet data)
+        {
+            MappingOptions mapping = new MappingOptions();
+            mapping.NonForestOptions = new NonForestOptions();
+            mapping.DisturbanceTypeOptions = new DisturbanceTypeMapping();
+            foreach (DisturbanceType type in data.DisturbanceTypes)
+            {
+                mapping.DisturbanceTypeOptions.Mapping.Add(type.Name, type.Name);
+            }
+            mapping.SpeciesOptions = new SpeciesOptions { SpeciesClassifier = data.Classifiers[0] };
+            foreach (ClassifierValue value in data.Classifiers[0].ClassifierValues)
+            {
+                mapping.SpeciesOptions.SpeciesTypeMappings.Add(value.Description, value.Description);
+            }
+            mapping.SpatialUnitOptions = new SpatialUnitOptions { ClassifierMode = SpatialUnitClassifierMode.JoinedAdminEcoClassifier, SPUClassifier = data.Classifiers[1] };
+            mapping.SpatialUnitOptions.SPUClassifierMapping.Add("British Columbia - Pacific Maritime", "British Columbia - Pacific Maritime");
+            return mapping;
+        }
+
+        private void WriteNewProject()
+        {
+            CBMDBObject archive = new CBMDBObject(archivePath);
+            UserDataSet data = ReadInputs();
+            MappingOptions mapping = Mapping(data);
+            // as 007 maps its spatial unit classifier
+            mapping.SpatialUnitOptions.ClassifierMode = SpatialUnitClassifierMode.UpdateUserValues;
+            Log log = new Log();
+            ZENREMEXProjectWriter writer = new ZENREMEXProjectWriter(data, mapping, projectPath, archive,
+                frmCBMSIT.LoadDefaultRows(archive), log, new ProjectCreationStatus(log));
+            writer.Write();
+            writer.AbortWrite();
+        }
+
+        [Fact]
+        public void AppenderAddsUserDataToAnExistingProject()
+        {
+            WriteNewProject();
+            long inventory = Count("tblInventory");
+            long growthCurves = Count("tblGC", "GCID > 0");
+            long events = Count("tblDisturbanceEvents");
+            Assert.Equal(2, inventory);
+            Assert.True(growthCurves > 0 && events > 0);
+
+            CBMDBObject archive = new CBMDBObject(archivePath);
+            UserDataSet data = ReadInputs();
+            Log log = new Log();
+            ProjectCreationStatus status = new ProjectCreationStatus(log);
+            ZENREMEXProjectAppender appender = new ZENREMEXProjectAppender(data, Mapping(data), projectPath, archive,
+                frmCBMSIT.LoadDefaultRows(archive), log, status);
+            appender.Write();
+            appender.AbortWrite();
+
+            // add-data mode keeps the project's inventory and adds the rest
+            Assert.Equal(inventory, Count("tblInventory"));
+            Assert.Equal(2 * growthCurves, Count("tblGC", "GCID > 0"));
+            Assert.Equal(2 * events, Count("tblDisturbanceEvents"));
+            // the appended data reuse the project's classifiers, spatial units and disturbance types
+            Assert.Equal(2, Count("tblClassifiers"));
+            Assert.Equal(1, Count("tblSPU"));
+            Assert.Equal(2, Count("tblDisturbanceType"));
+            Assert.Contains("Generating growth curves", status.Status);
+        }
+
+        [Fact]
+        public void MDIInterfaceRunOpensTheFormAndImports()
+        {
+            bool clicked = false;
+            string status = null;
+            EventHandler idle = null;
+            idle = delegate
+            {
+                frmCBMSIT form = Application.OpenForms.OfType<frmCBMSIT>().FirstOrDefault();
+                if (form == null)
+                {
+                    return;
+                }
+                if (!clicked)
+                {
+                    clicked = true;
+                    foreach (KeyValuePair<string, string> input in inputs)
+                    {
+                        ((TextBox)form.Controls.Find("txt" + input.Key, true)[0]).Text = input.Value;
+                    }
+                    ((Button)form.Controls.Find("btnImport", true)[0]).PerformClick();
+                    return;
+                }
+                // the import failed: close its message box, then the form
+                foreach (Form other in Application.OpenForms.Cast<Form>().Where(f => f != form).ToList())
+                {
+                    other.Close();
+                }
+                status = form.Controls.Find("lblStatus", true)[0].Text;
+                form.Close();
+            };
+            Application.Idle += idle;
+            try
+            {
+                ILog log = null;
+                bool imported = new MDIInterface().Run(projectPath, archivePath, ref log);
+                Assert.True(imported, status);
+            }
+            finally
+            {
+                Application.Idle -= idle;
+            }
+            Assert.Equal(2, Count("tblInventory"));
+            Assert.Equal(2, Count("tblGC", "GCID > 0"));
+            Assert.Equal(1, Count("tblDisturbanceEvents"));
+        }
+    }
+}
