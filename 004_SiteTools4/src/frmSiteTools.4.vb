@@ -151,7 +151,7 @@ Partial Public Class frmSiteTools
 
 
     '19 - 4/27/04 - CalcuTable only showing one line in "Interactive" mode
-    If eView = eViewMode.Interactive Then
+    If eView = eViewMode.calculator Then
       ReDim cInteractive.Data(-1, -1)
       ReDim cInteractive.Cols(-1)
       dAge = 0

@@ -15,7 +15,7 @@ Partial Public Class frmSiteTools
         pathProg = Application.StartupPath
         ' Taken before the trailing backslash is added, so this drops the program's own folder
         ' name, e.g. "C:\Apps\SiteTools" gives "C:\Apps".
-        Dim pathParent = pathProg.Substring(0, pathProg.LastIndexOf("\"c))
+        Dim pathParent = pathProg.Substring(0, pathProg.LastIndexOf(IO.Path.DirectorySeparatorChar))
 
         pathPlotsyTemp = My.Computer.FileSystem.SpecialDirectories.Temp
 
@@ -24,8 +24,9 @@ Partial Public Class frmSiteTools
         If Not pathParent.EndsWith("\") Then pathParent &= "\"
         If Not pathPlotsyTemp.EndsWith("\") Then pathPlotsyTemp &= "\"
 
-        ' Appended after the backslash checks, so "PLOTSY\" always joins onto a separator.
-        pathPlotsyTemp &= "PLOTSY\"
+        ' Appended after the backslash checks, so "Plotsy\" always joins onto a separator. Plotsy
+        ' watches this folder under the same spelling.
+        pathPlotsyTemp &= "Plotsy\"
 
         pathTemp &= "SiteTools\"
 

@@ -40,11 +40,11 @@ Partial Public Class frmSiteTools
         RefreshReport()
     End Sub
 
-    Private Sub cmbRegenB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbRegenB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRegen.SelectedIndexChanged
         SetPreferences(cPref, True)
     End Sub
 
-    Private Sub cmbLocationB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbLocationB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLocation.SelectedIndexChanged
         SetPreferences(cPref, True)
     End Sub
 

@@ -56,6 +56,21 @@ Module modColumns
         SeedlingAge
         SeedlingHeight
         amt = 13
+        ' Names the code reads under other words: an untyped column (none) and a user-named column
+        ' (UserDefined) are both Other, whose Name is shown.
+        none = Other
+        UserDefined = Other
+        ' Text column kinds the output alignment lists; no input column is read as one of these.
+        Curve = 14
+        SpeciesName
+        SiteIdx
+    End Enum
+
+    ''' <summary>
+    ''' clsColumnIn.IsNumeric counts the sampled cells that are numeric, so no means none were.
+    ''' </summary>
+    Public Enum eChkType
+        no = 0
     End Enum
 
     ''' <summary>

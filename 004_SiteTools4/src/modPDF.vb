@@ -34,6 +34,8 @@ Module modPDF
     Dim scl As Double = 1
     Dim maxLeft As Integer
     For T = 0 To repTabs.GetUpperBound(0)
+      ' A tab set with no columns (the calculator report has no table) has no right edge.
+      If repTabs(T).Left.GetUpperBound(0) < 0 Then Continue For
       ' Takes the right edge of the last tab in each set, using the Left upper bound for Width as
       ' well, so Width needs at least as many entries as Left.
       If repTabs(T).Left(repTabs(T).Left.GetUpperBound(0)) + repTabs(T).Width(repTabs(T).Left.GetUpperBound(0)) > maxLeft Then

@@ -91,7 +91,7 @@ Module modSiteTools
         SI_Info_Years_to_Breast_Height
         Species_Assignment_Select_Curves
         Species_Assignment_Species_Substitution
-        ErrorMessages_REMOVED
+        ErrorMessages
     End Enum
     ''' <summary>
     ''' Indexed by eHelpTopic, so entries must stay in exactly the same order as that enum. Topics
@@ -555,7 +555,7 @@ Module modSiteTools
         none = -1
         prompt
         overwrite
-        filename
+        customFilename
         [extension]
         folder
         custom
