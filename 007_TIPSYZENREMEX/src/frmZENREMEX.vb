@@ -50,7 +50,8 @@ Public Class frmZENREMEX
         Application.DoEvents()          ' send Windows any pending events
         ' The path is set only after existing temp files are loaded, so only files created from
         ' here on raise events.
-        watchTemp.Path = pathTemp       ' start to watch for any new TIPSY-ZENREMEX files
+        ' The watcher takes the path as the system writes it (under Mono MONO_IOMAP does not reach it).
+        watchTemp.Path = pathTemp.Replace("\"c, IO.Path.DirectorySeparatorChar)       ' start to watch for any new TIPSY-ZENREMEX files
         watchTemp.EnableRaisingEvents = True
     End Sub
 
