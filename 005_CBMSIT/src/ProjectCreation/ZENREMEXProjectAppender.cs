@@ -11,6 +11,7 @@ using CBMSIT.Controllers;
 namespace CBMSIT.ProjectCreation
 {
     //Writes the user data to the ZENREMEX and adds it to the supplied project
+    //(or, through ZENREMEXProjectWriter, with AddDataMode false, into a new project)
     public class ZENREMEXProjectAppender : AbstractWriter
     {
         SpatialUnitWriter SPUWriter;
@@ -86,10 +87,16 @@ namespace CBMSIT.ProjectCreation
             ProjectDataset = new ZENREMEXProjectDataSet(projectpath, Status);
             ProjectName = System.IO.Path.GetFileNameWithoutExtension(projectpath);
             AgeClassWriter ageclasswriter = new AgeClassWriter(this);
-            ageclasswriter.ReadAgeClasses();
+            if (AddDataMode)
+                ageclasswriter.ReadAgeClasses();
+            else
+                ageclasswriter.WriteAgeClasses();
 
             ClassifierWriter classifierwriter = new ClassifierWriter(this);
-            classifierwriter.AppendClassifierValues();
+            if (AddDataMode)
+                classifierwriter.AppendClassifierValues();
+            else
+                classifierwriter.WriteClassifiers();
 
             //Write the spatial unit table
             SPUWriter = new SpatialUnitWriter(this);
@@ -97,24 +104,36 @@ namespace CBMSIT.ProjectCreation
 
             //Write the disturbance type table
             DisturbanceTypeWriter distypewriter = new DisturbanceTypeWriter(this);
-            distypewriter.AppendDisturbanceTypes();
+            if (AddDataMode)
+                distypewriter.AppendDisturbanceTypes();
+            else
+                distypewriter.WriteDisturbanceTypes();
 
             //Write the species types needed
             SpeciesTypeWriter speciestypewriter = new SpeciesTypeWriter(this);
-            speciestypewriter.AppendSpeciesTypes();
+            if (AddDataMode)
+                speciestypewriter.AppendSpeciesTypes();
+            else
+                speciestypewriter.WriteSpeciesTypes();
 
             ScenarioTableWriter scenariowriter = new ScenarioTableWriter(this);
-            scenariowriter.AppendScenarios();
+            if (AddDataMode)
+                scenariowriter.AppendScenarios();
+            else
+                scenariowriter.WriteScenarios();
             ProjectDataset.UpdateAllChanges();
 
             DisturbanceMatrixWriter distmatrixwriter = new DisturbanceMatrixWriter(this);
-            distmatrixwriter.AppendDisturbanceMatrices();
+            if (AddDataMode)
+                distmatrixwriter.AppendDisturbanceMatrices();
+            else
+                distmatrixwriter.WriteDisturbanceMatrices();
 
             GrowthCurveWriter gcwriter = new GrowthCurveWriter(this, SPUWriter);
             gcwriter.WriteYield();
 
             InventoryWriter invwriter = new InventoryWriter(this);
-            invwriter.WriteInventory(true);
+            invwriter.WriteInventory(AddDataMode);
 
             TransitionRuleWriter transwriter = new TransitionRuleWriter(this);
             transwriter.WriteTransitionRules();
@@ -152,10 +171,22 @@ namespace CBMSIT.ProjectCreation
             disteventwriter.WriteDisturbanceEvents();
 
             ScenarioLookupsWriter lookupswriter = new ScenarioLookupsWriter(this);
-            lookupswriter.AppendScenarioLookups();
+            if (AddDataMode)
+                lookupswriter.AppendScenarioLookups();
+            else
+                lookupswriter.WriteScenarioLookups();
 
             BiomassConversionWriter biomasswriter = new BiomassConversionWriter(this);
             biomasswriter.WriteBiomassParameters();
+
+            if (!AddDataMode)
+            {
+                BiomassToCarbonWriter biomasscarbonwriter = new BiomassToCarbonWriter(this);
+                biomasscarbonwriter.WriteBiomassToCarbon();
+
+                DomAndPeatWriter domwriter = new DomAndPeatWriter(this);
+                domwriter.WriteDOMAndPeatParameters();
+            }
 
             BiomassToHeightWriter heightwriter = new BiomassToHeightWriter(this);
             heightwriter.Write();
