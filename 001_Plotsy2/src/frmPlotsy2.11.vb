@@ -64,7 +64,7 @@ Partial Public Class frmPlotsy2
                             barRect.Y = barRect.Y - barRect.Height
                             barRect.X = e.Bounds.X + 15
                             barRect.Width = 10
-                            Dim barBrush As New Drawing2D.SolidBrush(p.cThemeStyle.Colour.SolidColour)
+                            Dim barBrush As New SolidBrush(p.cThemeStyle.Colour.SolidColour)
                             e.Graphics.FillRectangle(barBrush, barRect)
                             barBrush.Dispose()
                             e.Graphics.DrawRectangle(Pens.Black, barRect)
@@ -87,14 +87,14 @@ Partial Public Class frmPlotsy2
                                     barRect.Height = barHeights(i)
                                 End If
 
-                                Dim barBrush As Drawing2D.SolidBrush
+                                Dim barBrush As SolidBrush
                                 ' Colours cycle through the graph's columns with Mod, so fewer
                                 ' than four columns still fill all four bars. With no columns the
                                 ' first palette is used, which must hold at least one colour.
                                 If .cColumns.GetLength(0) > 0 Then
-                                    barBrush = New Drawing2D.SolidBrush(.cColumns(i Mod .cColumns.GetLength(0)).cThemeStyle.Colour.SolidColour)
+                                    barBrush = New SolidBrush(.cColumns(i Mod .cColumns.GetLength(0)).cThemeStyle.Colour.SolidColour)
                                 Else
-                                    barBrush = New Drawing2D.SolidBrush(cPalettes(0).ColorArray(i Mod cPalettes(0).ColorArray.GetLength(0)).SolidColour)
+                                    barBrush = New SolidBrush(cPalettes(0).ColorArray(i Mod cPalettes(0).ColorArray.GetLength(0)).SolidColour)
                                 End If
 
                                 e.Graphics.FillRectangle(barBrush, barRect)
@@ -109,7 +109,7 @@ Partial Public Class frmPlotsy2
                         ' radius of 3.0 px.
                         Dim intRadPoint As Single = CSng(p.cThemeStyle.iSymSize) / 10
                         Dim shape As eShape = AutoShapes(p.cThemeStyle.iSymShape)
-                        Dim pntBrush As New Drawing2D.SolidBrush(p.cThemeStyle.Colour.SolidColour)
+                        Dim pntBrush As New SolidBrush(p.cThemeStyle.Colour.SolidColour)
                         Dim pntPen As New Pen(p.cThemeStyle.Colour.SolidColour, 1)
 
                         ' Clamp the radius to half the item height so the symbol cannot spill into

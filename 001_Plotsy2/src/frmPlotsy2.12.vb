@@ -45,7 +45,7 @@ Partial Public Class frmPlotsy2
 				' Splits into folder with its trailing backslash and file name: "C:\data\run1.tdt"
 				' gives "C:\data\" and "run1.tdt". With no backslash, Y is -1 and the folder is
 				' empty.
-				Y = filename.LastIndexOf("\"c)
+				Y = filename.LastIndexOf(IO.Path.DirectorySeparatorChar)
 				newDS = LoadDataSource(filename.Substring(0, Y + 1), filename.Substring(Y + 1), lstDataSource, cMon)
 				iNewDSAmt += 1
 
@@ -183,7 +183,7 @@ Partial Public Class frmPlotsy2
 
 				Dim cNewDS As modData.clsDataSource = Nothing
 				If modMonitor.cMonitor(idx).cInputTemplate Is Nothing Then
-					Dim Y As Int32 = filename.LastIndexOf("\"c)
+					Dim Y As Int32 = filename.LastIndexOf(IO.Path.DirectorySeparatorChar)
 					cNewDS = LoadDataSource(filename.Substring(0, Y + 1), filename.Substring(Y + 1), lstDataSource, modMonitor.cMonitor(idx))
 				Else
 					cNewDS = ImportWatch(filename, modMonitor.cMonitor(idx))
@@ -782,7 +782,7 @@ Partial Public Class frmPlotsy2
 
 			For Each path In x.FileNames
 
-				idx = path.LastIndexOf("\"c)
+				idx = path.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
 				' Option Compare Text makes this comparison case-insensitive, so a change of case
 				' alone is not saved.

@@ -494,7 +494,7 @@ SkipAdd:
             Dim zoom As Single = cPG.cGT.cLayCalcScreen.txtscl
 
             Dim iLast As Integer
-            iLast = frm.FileName.LastIndexOf("\"c)
+            iLast = frm.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar)
             ' Keeps the folder with its trailing backslash. "C:\a\g.png" gives "C:\a\"; the
             ' registry is written only when the folder changes.
             If pathLastUser <> frm.FileName.Substring(0, iLast + 1) Then
@@ -621,7 +621,7 @@ SkipAdd:
             If dlg.ShowDialog = DialogResult.OK Then
                 ' If the name has no backslash, iLast is -1 and the folder becomes an empty
                 ' string.
-                iLast = dlg.FileName.LastIndexOf("\"c)
+                iLast = dlg.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 If pathLastUser <> dlg.FileName.Substring(0, iLast + 1) Then
                     pathLastUser = dlg.FileName.Substring(0, iLast + 1)
                     rgkPlotsy.SetValue("UserPath", pathLastUser)

@@ -9,15 +9,5 @@ Partial Public Class frmPlotsy2
         Friend lasty() As Double
     End Class
 
-    Public Enum enumOverlay
-        ''' <summary>
-        ''' none is 0, so an unset enumOverlay field defaults to it.
-        ''' </summary>
-        none
-        Opacity
-        Palette
-        Colour
-        Style
-    End Enum
 
 End Class ' frmPlotsy2

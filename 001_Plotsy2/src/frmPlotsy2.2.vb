@@ -834,6 +834,7 @@ Partial Public Class frmPlotsy2
         Palette
         Colour
         Style
+        Transparent
     End Enum
     Friend eOverlayMode As enumOverlay = enumOverlay.Opacity
     ''' <summary>

@@ -216,11 +216,11 @@ Partial Public Class frmPlotsy2
                                 Else
                                     b3 = New SolidBrush(cP.Colour.TransparentColour)
                                 End If
-                                Dim dy2 As Double = rLgd.Y + 30 / cPG.PixelInch
+                                Dim dy2 As Single = rLgd.Y + 30 / cPG.PixelInch
                                 cPG.g.FillRectangle(b3, rLgd.X, dy2, rLgd.Width, rLgd.Height - 45 / cPG.PixelInch)
                                 cPG.g.DrawLine(pen3, rLgd.X, dy2, rLgd.X + rLgd.Width, dy2)
                             Else
-                                Dim dy2 As Double = rLgd.Y + rLgd.Height / 2
+                                Dim dy2 As Single = rLgd.Y + rLgd.Height / 2
                                 cPG.g.DrawLine(pen3, rLgd.X, dy2, rLgd.X + rLgd.Width, dy2)
                             End If
                         End If

@@ -1668,12 +1668,12 @@ Module modData
         dirs(2) = pathTemp & "AutoLoad\" & cAI.AppType & "\"
         For cn As Integer = 0 To 2
             If IO.Directory.Exists(dirs(cn)) Then
-                ' GetFiles returns full paths under dirs(cn), so cutting that prefix leaves the
-                ' bare file name. With a three-letter extension pattern, GetFiles also returns
+                ' GetFiles returns full paths under dirs(cn), and GetFileName leaves the bare
+                ' file name. With a three-letter extension pattern, GetFiles also returns
                 ' longer extensions that start with grt.
                 Dim Fls() As String = System.IO.Directory.GetFiles(dirs(cn), "*.grt")
                 For Each f As String In Fls
-                    LoadGraphTemplate(dirs(cn), f.Substring(dirs(cn).Length), cAI)
+                    LoadGraphTemplate(dirs(cn), IO.Path.GetFileName(f), cAI)
                     i += 1
                 Next
             End If

@@ -369,6 +369,10 @@ Module modImport
     End Sub
 
     Friend Sub AddMsg(ByVal MsgText As String, ByVal MsgTyp As eMsgTyp)
+        ' No status bar or message list exists, so each message is shown in a box whose icon
+        ' follows its type.
+        Dim icn() As MessageBoxIcon = {MessageBoxIcon.Information, MessageBoxIcon.Warning, MessageBoxIcon.Error}
+        MessageBox.Show(MsgText, Appname, MessageBoxButtons.OK, icn(MsgTyp))
     End Sub
 
 #End Region
@@ -397,7 +401,7 @@ Module modImport
         Dim sFile As String
         ' With no backslash, k is -1, so sFile is the whole name and sPath is "". sPath keeps its
         ' trailing backslash so that Path + File rebuilds the full name.
-        Dim k As Integer = filename.LastIndexOf("\"c)
+        Dim k As Integer = filename.LastIndexOf(IO.Path.DirectorySeparatorChar)
         sFile = filename.Substring(k + 1)
         sPath = filename.Substring(0, k + 1)
         Dim dtFail As Date = Now.AddSeconds(1)

@@ -14,6 +14,7 @@ Module modPlotsy2
    Friend StylesDirty As Boolean = False
    Friend tab As String = vbTab
    Friend nl As String = vbNewLine
+   Friend cr As Char = ChrW(13)
 
    ''' <summary>
    ''' Page sizes are in thousandths of an inch: 11000 by 8500 is an 11 by 8.5 inch page.
@@ -120,7 +121,7 @@ Module modPlotsy2
 
       pathTemp = My.Computer.FileSystem.SpecialDirectories.Temp
       If pathTemp.EndsWith("\") = False Then pathTemp &= "\"
-      pathTemp &= Appname & "\"
+      pathTemp &= Appname.ToUpper & "\" ' PLOTSY, the folder TIPSY and SiteTools write to
       If IO.Directory.Exists(pathTemp) = False Then
          My.Computer.FileSystem.CreateDirectory(pathTemp)
       End If
@@ -141,7 +142,7 @@ Module modPlotsy2
          Dim mypathTemplates As String = pathProg & "templates\"
          If IO.Directory.Exists(mypathTemplates) Then
             For Each fn As String In IO.Directory.GetFiles(mypathTemplates)
-               IO.File.Copy(fn, pathTemplates & fn.Substring(mypathTemplates.Length))
+               IO.File.Copy(fn, pathTemplates & IO.Path.GetFileName(fn))
             Next
          End If
       End If
@@ -152,7 +153,7 @@ Module modPlotsy2
          Dim mypathSamples As String = pathProg & "samples\"
          If IO.Directory.Exists(mypathSamples) Then
             For Each fn As String In IO.Directory.GetFiles(mypathSamples)
-               IO.File.Copy(fn, pathSamples & fn.Substring(mypathSamples.Length))
+               IO.File.Copy(fn, pathSamples & IO.Path.GetFileName(fn))
             Next
          End If
       End If
@@ -182,13 +183,13 @@ Module modPlotsy2
       If IO.Directory.Exists(pathProg) Then
          ' Layouts in the program folder load before those in the user folder.
          For Each fn As String In IO.Directory.GetFiles(pathProg, "*.lay")
-            LoadLayout(pathProg, fn.Substring(pathProg.Length))
+            LoadLayout(pathProg, IO.Path.GetFileName(fn))
          Next
       End If
 
       If IO.Directory.Exists(pathDefaultUser) Then
          For Each fn As String In IO.Directory.GetFiles(pathDefaultUser, "*.lay")
-            LoadLayout(pathDefaultUser, fn.Substring(pathDefaultUser.Length))
+            LoadLayout(pathDefaultUser, IO.Path.GetFileName(fn))
          Next
       End If
 
@@ -1201,6 +1202,14 @@ Module modPlotsy2
       theme
    End Enum
 
+   ''' <summary>
+   ''' The values held in clsDataSource.Selected: 0 for a row not selected, 1 for a selected row.
+   ''' </summary>
+   Friend Enum enumSelected
+      none = 0
+      selected = 1
+   End Enum
+
    Public Enum eFileTopic
       None 'for code only, can't be in file
       datAppType = 1
@@ -1283,5 +1292,6 @@ Module modPlotsy2
       plus = 1024
       x = 2048
       font = 4096
+      line = 8192
    End Enum
 End Module

@@ -1,0 +1,70 @@
+Imports System.Text
+Imports Plotsy2
+Imports Plotsy2.modData
+Imports Plotsy2.modFilter
+Imports Plotsy2.modStandard
+
+' Tests of Plotsy's readers and writers, through the program's own modules and its main form.
+' Start-up runs the steps of frmPlotsy2_Load that these need, with the program folder set to the
+' test folder (Application.StartupPath is the test host's folder here).
+<Collection("Plotsy")>
+Public Class PlotsyTests
+
+    Private Shared ReadOnly ExeDir As String = AppDomain.CurrentDomain.BaseDirectory
+    Private Shared ReadOnly SampleDir As String = Path.Combine(ExeDir, "samples") & Path.DirectorySeparatorChar
+
+    Private Shared bStarted As Boolean = False
+
+    Private Shared Function MainForm() As frmPlotsy2
+        If Not bStarted Then
+            bStarted = True
+            modPlotsy2.rgkPlotsy = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(modPlotsy2.PlotsyCurUserKey)
+            modPlotsy2.SetupPaths()
+            modPlotsy2.pathProg = ExeDir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+            modPlotsy2.SetupDefaults()
+            LoadStandard(modPlotsy2.pathProg & "Standard.txt")
+        End If
+        Return Plotsy2.My.MyProject.Forms.frmPlotsy2
+    End Function
+
+    Private Shared Function ColumnOf(cDS As clsDataSource, name As String) As Integer
+        For i As Integer = 0 To cDS.cAppInfo.cCol.GetUpperBound(0)
+            If cDS.cAppInfo.cCol(i).name = name Then Return i
+        Next
+        Return -1
+    End Function
+
+    <Fact>
+    Public Sub TdtReader_LoadsStandardColumnsRowsAndXAxis()
+        MainForm()
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Assert.Equal("Sample stand Fd 30", cDS.ViewTitle)
+        Assert.Equal(10, cDS.RowAmt)                     ' 11 data rows
+        Assert.Equal("STANDARD", cDS.cAppInfo.AppType)
+        Dim iYear As Integer = ColumnOf(cDS, "Year")
+        Assert.Equal(iYear, cDS.GraphXAxisColID)        ' XAxisColID Year, by standard code
+        Dim iVolCon As Integer = ColumnOf(cDS, "Volume - Conifer")
+        Assert.NotEqual(-1, iVolCon)                     ' VolumeCON resolved through the {vol} option
+        Assert.Equal(100.0, cDS.GetValueDbl(iYear, False, 10))
+    End Sub
+
+    <Fact>
+    Public Sub RowFilter_LoadedFromLine_AppliesItsOperator()
+        MainForm()
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim between As New clsFilter(cDS.cAppInfo, {"RowFilter", "True", "Age", "Between", "20", "40"})
+        Assert.Equal("Age", between.cCol.name)
+        Assert.True(between.bFilter("20"))
+        Assert.False(between.bFilter("40"))             ' upper bound excluded
+        Assert.False(between.bFilter("n/a"))
+        Dim lst As New clsFilter(cDS.cAppInfo, {"RowFilter", "True", "Age", "Not List", "10", "30"})
+        Assert.False(lst.bFilter(" 30 "))
+        Assert.True(lst.bFilter("20"))
+        Dim off As New clsFilter(cDS.cAppInfo, {"RowFilter", "False", "Age", ">", "1000"})
+        Assert.True(off.bFilter("5"))                    ' a filter not in use shows everything
+        Dim sb As New StringBuilder
+        between.Save(sb)
+        Assert.Equal("True" & vbTab & "Age" & vbTab & "Between" & vbTab & "20" & vbTab & "40", sb.ToString)
+    End Sub
+
+End Class
