@@ -24,8 +24,10 @@ Partial Public Class frmTIPSY
 
     Friend AppFolderName As String = "BatchTIPSY Composer"
     Friend EditColID As Integer = -1
-    Private clr() As Integer
-    Private brLightGrounds() As Brush
+    ' One colour per enumStandPart from stand to msgTSR: stand, fertilization, planted TU, natural TU,
+    ' conifer, deciduous, warning, error, TSR message.
+    Private clr() As Integer = {&HFF4060A0, &HFF8040A0, &HFF40A040, &HFF80A040, &HFF208080, &HFFA08020, &HFFE0A000, &HFFD02020, &HFFC04080}
+    Private brLightGrounds() As Brush = {}
     Private brDarkColour() As Brush
 
 #Region "Printing Variables"

@@ -452,6 +452,8 @@ Partial Public Class frmTIPSY
 
 
         Dim dbFn() As String = IO.Directory.GetFiles(pathDB, sFltr)
+        ' Name order (as on Windows), so each species' base .tab file is registered before its deferred ones.
+        Array.Sort(dbFn)
         Dim dbMax(dbFn.GetUpperBound(0)) As Integer
         Dim iNdx As Integer = 0
         For n = 0 To dbFn.GetUpperBound(0)
@@ -501,8 +503,8 @@ Partial Public Class frmTIPSY
 
             Dim v = My.Application.CommandLineArgs(n)
             ' Option Compare Text makes these Select Case matches case-insensitive, so "/tsr"
-            ' works too.
-            If v.StartsWith("/") Then
+            ' works too. A path such as "/tmp/in.csv" also starts with "/" and is not an option.
+            If v.StartsWith("/") AndAlso v.IndexOf("/"c, 1) = -1 Then
                 ' if this is a commandline option
                 Select Case v
                     ' /FLP also switches on TSR mode.

@@ -400,10 +400,10 @@ Module modDatabase
         Ht_Dom = HeightSindex
         Ht_Dom_Act = Height
         Corr_Fact_Ht5Sph = Height
-        Vol_Gen = GWgain
-        Vol_Mer = FertGain
-        EarlyOAF = OAFimpact
-        BA_Act = OAFremoval
+        Vol_Gen = OAFimpact
+        Vol_Mer = OAFmortality
+        EarlyOAF = OAFremoval
+        BA_Act = FertGain
     End Enum
     Public Enum enumColUtil
         AutoUtil = 0

@@ -548,15 +548,17 @@ Partial Public Class frmSiteTools
         ' instead.
         If cBatch.cFiles.GetUpperBound(0) >= cBatch.curFileID AndAlso cBatch.curFileID <> -1 Then
             If cBatch.cTemplate Is Nothing Then EditTemplate() : Exit Sub
-            'Redo imported cells to agree with template
+            'Redo imported cells to agree with template, in every file, so Process All cuts each alike
             Dim cT As clsBatchTemplate = cBatch.cTemplate
+            For fID As Integer = 0 To cBatch.cFiles.GetUpperBound(0)
             If cT.eInDel = eDelim.Fixed Then
-                FixedToCells(cBatch.curFileID)
+                FixedToCells(fID)
             ElseIf cT.eInDel = eDelim.Other Then
-                DelimToCells(cT.OtherInDelim, cBatch.curFileID)
+                DelimToCells(cT.OtherInDelim, fID)
             Else
-                DelimToCells(cOutDelim(cT.eInDel), cBatch.curFileID)
+                DelimToCells(cOutDelim(cT.eInDel), fID)
             End If
+            Next
             cT = Nothing
 
             lblTemplate.Text = "Template: " & cBatch.cTemplate.TemplateName

@@ -219,8 +219,8 @@ Partial Public Class frmSiteTools
     End Sub
 
     ''' <summary>
-    ''' Lists every batch file with its output name and state, and enables the buttons that need
-    ''' data.
+    ''' Lists every batch file with its output name and state, enables the buttons that need data,
+    ''' and shows the current file's status.
     ''' </summary>
     Friend Sub ShowFiles()
         lsvBatch.Items.Clear()
@@ -240,10 +240,12 @@ Partial Public Class frmSiteTools
         cmdProcessAll.Enabled = bFiles
         cmdOutputAll.Enabled = bFiles
         cmdFilesDelete.Enabled = lsvBatch.SelectedItems.Count > 0
+        ShowStatus()
     End Sub
 
     ''' <summary>
-    ''' Shows the current batch file's rows, output name and state, and the template name.
+    ''' Shows the current batch file's rows, output name and state, and the template name; the
+    ''' template group shows once rows are loaded.
     ''' </summary>
     Friend Sub ShowStatus()
         If cBatch Is Nothing Then Exit Sub
@@ -260,6 +262,8 @@ Partial Public Class frmSiteTools
             End With
         End If
         If cBatch.cTemplate IsNot Nothing Then lblTemplate.Text = "Template: " & cBatch.cTemplate.TemplateName
+        ' The template group (and EditTemplate with it) is offered once there are rows to cut.
+        grpTemplate.Visible = fID > -1 AndAlso fID <= cBatch.cFiles.GetUpperBound(0) AndAlso cBatch.cFiles(fID).DataRows.GetUpperBound(0) > -1
     End Sub
 
     ''' <summary>
@@ -297,10 +301,19 @@ Partial Public Class frmSiteTools
         End If
 
         If eD = eDelim.Fixed Then
-            ' Each column is as wide as its widest cell or header, with one space between columns.
+            ' A column keeps the characters it was given (CharFrom, 1-based, and CharWidth: from a .bth
+            ' OUTPUT_ line, the column editor, or the input position of a fixed-width input column).
+            ' Any other column is as wide as its widest cell or header and follows the last one, with
+            ' one space between columns.
             Dim pos(cols.Count - 1) As Integer, wid(cols.Count - 1) As Integer
             Dim lineLen As Integer = 0
             For c As Integer = 0 To cols.Count - 1
+                If cols(c).CharFrom > 0 AndAlso cols(c).CharWidth > 0 AndAlso (cols(c).ColInID = -1 OrElse cT.eInDel = eDelim.Fixed) Then
+                    pos(c) = cols(c).CharFrom - 1
+                    wid(c) = cols(c).CharWidth
+                    lineLen = Math.Max(lineLen, pos(c) + wid(c) + 1)
+                    Continue For
+                End If
                 wid(c) = If(cT.OutputColumHeaders, heads(c).Length, 1)
                 For r As Integer = 0 To nRows
                     If cF.OutputCells(c, r) IsNot Nothing AndAlso cF.OutputCells(c, r).Trim.Length > wid(c) Then wid(c) = cF.OutputCells(c, r).Trim.Length
