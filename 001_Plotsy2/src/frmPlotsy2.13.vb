@@ -20,7 +20,6 @@ Partial Public Class frmPlotsy2
         cGT = Nothing
         ' Only the first page that has a template is saved.
         For Each pg In modGraph.cPages
-            pg.cPanel = Nothing
             If pg.cGT IsNot Nothing Then
                 cGT = pg.cGT
                 Exit For

@@ -60,8 +60,6 @@ Partial Public Class frmPlotsy2
         Dim cGT As clsGraphTemplate = Nothing
         Dim cDS As clsDataSource = Nothing
         For iPage As Integer = 0 To cPages.GetUpperBound(0)
-            ' This runs only for pages up to the one chosen, since the loop exits there.
-            cPages(iPage).cPanel = Nothing
             If Not cPages(iPage).cGT Is Nothing Then
                 cGT = cPages(iPage).cGT
                 ' An empty source array has upper bound -1, so that page is passed over and the

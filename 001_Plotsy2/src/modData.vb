@@ -171,7 +171,7 @@ Module modData
                                 Case "*Graph", "*Series", "*HeadFoot", "*Notes", "*Axis", "*Columns"
                                     'these are the sections from the graph template
                                     curFileTopic = eFileTopic.None
-                                Case "*Series2", "*Palettes"
+                                Case "*Series2", "*Themes2", "*Filter2", "*Palettes"
                                     curFileTopic = eFileTopic.None
 
                                 Case "*colours", "*fonts", "*linetypes"

@@ -652,7 +652,7 @@ Module modImport
 
                             'Dont import line if user selects runs in Data Source Dialog and
                             'none of the runs match this dataline
-                            If cAI.cSplit IsNot Nothing AndAlso cAI.cSplit.aiColID < sa.GetUpperBound(0) Then
+                            If cAI.cSplit IsNot Nothing AndAlso cAI.cSplit.aiColID <= sa.GetUpperBound(0) Then
                                 'This is a sort of noninstant import. 
                                 'Algorithm is faster than instance data import
                                 'This time we copy row to corresponding Run DS as it comes in
@@ -663,7 +663,7 @@ Module modImport
                                     'import Run info only when this DS is new
                                     Dim szRun(cAI.cRun.GetUpperBound(0)) As String
                                     For xx As Integer = 0 To cAI.cRun.GetUpperBound(0)
-                                        If cAI.cRun(xx).SourceColID < sa.GetUpperBound(0) Then
+                                        If cAI.cRun(xx).SourceColID <= sa.GetUpperBound(0) Then
                                             szRun(xx) = sa(cAI.cRun(xx).SourceColID)
                                         End If
                                     Next
@@ -672,7 +672,7 @@ Module modImport
                                     Application.DoEvents()
                                 End If
                                 For xx As Integer = 0 To cAI.cCol.GetUpperBound(0)
-                                    If cAI.cCol(xx).SourceColID < sa.GetUpperBound(0) Then
+                                    If cAI.cCol(xx).SourceColID <= sa.GetUpperBound(0) Then
                                         AddValue(szsplit.tmpDS, xx, sa(cAI.cCol(xx).SourceColID))
                                     End If
                                 Next
@@ -682,7 +682,7 @@ Module modImport
                                 'All data will go directly into cstartDS.
                                 .RowAmt = yy - RowFirst
                                 For xx As Integer = 0 To cAI.cCol.GetUpperBound(0)
-                                    If cAI.cCol(xx).SourceColID < sa.GetUpperBound(0) Then
+                                    If cAI.cCol(xx).SourceColID <= sa.GetUpperBound(0) Then
                                         AddValue(cFinalDS, xx, sa(cAI.cCol(xx).SourceColID))
                                     End If
                                 Next

@@ -23,7 +23,7 @@ Module modMonitor
             .BringToFront = True
             .LoadExisting = True
             .AutoSelected = True
-            .Folder = modPlotsy2.pathTemp
+            .Folder = modPlotsy2.pathTemp.Replace("\"c, IO.Path.DirectorySeparatorChar) ' the folder watcher takes no "\" paths off Windows
             .Filter = "*.tdt"
             .OnCreate = False
             .OnModify = True

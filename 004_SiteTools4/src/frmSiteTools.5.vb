@@ -24,9 +24,8 @@ Partial Public Class frmSiteTools
         If Not pathParent.EndsWith("\") Then pathParent &= "\"
         If Not pathPlotsyTemp.EndsWith("\") Then pathPlotsyTemp &= "\"
 
-        ' Appended after the backslash checks, so "Plotsy\" always joins onto a separator. Plotsy
-        ' watches this folder under the same spelling.
-        pathPlotsyTemp &= "Plotsy\"
+        ' Appended after the backslash checks, so "PLOTSY\" always joins onto a separator.
+        pathPlotsyTemp &= "PLOTSY\"
 
         pathTemp &= "SiteTools\"
 

@@ -2,6 +2,7 @@ Imports System.Text
 Imports Plotsy2
 Imports Plotsy2.modData
 Imports Plotsy2.modFilter
+Imports System.Windows.Forms
 Imports Plotsy2.modStandard
 
 ' Tests of Plotsy's readers and writers, through the program's own modules and its main form.
@@ -65,6 +66,54 @@ Public Class PlotsyTests
         Dim sb As New StringBuilder
         between.Save(sb)
         Assert.Equal("True" & vbTab & "Age" & vbTab & "Between" & vbTab & "20" & vbTab & "40", sb.ToString)
+    End Sub
+
+    <Fact>
+    Public Sub DelimitedImport_WizardColumns_ReadEveryFieldOfEachRow()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_import_test.csv")
+        File.WriteAllText(f, "Plot,Age,Volume (m3/ha)" & vbLf & "P1,10,6.5" & vbLf & "P2,20,36.5" & vbLf)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
+        Assert.True(modImport.LoadTxtFile(f, False))
+        Using frm As New frmImport                        ' the wizard's "Find Columns" on the header row
+            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
+        End Using
+        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
+            c.Process = True
+        Next
+        modImport.cTextFile.cTemplate.TemplateName = "ImportTest"
+        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim iVol As Integer = ColumnOf(cDS, "Volume")
+        Assert.Equal("m3/ha", cDS.cAppInfo.cCol(iVol).units)
+        Assert.Equal(1, cDS.RowAmt)
+        Assert.Equal("P2", cDS.GetValueStr(ColumnOf(cDS, "Plot"), 1))
+        Assert.Equal(36.5, cDS.GetValueDbl(iVol, False, 1))   ' the last field of a row is read too
+    End Sub
+
+    <Fact>
+    Public Sub GraphFile_SavedWithTemplateAndData_OpensAgain()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_gph_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        File.WriteAllText(dir & "vol.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf &
+                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Series2" & vbLf &
+                          "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "Volume - Conifer" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf)
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "vol.grt", cDS.cAppInfo)
+        Dim sb As New StringBuilder                       ' what Save Graph writes
+        frm.makeGraphTemplateText(cGT, sb)
+        frm.SaveData(cDS, sb, cGT)
+        File.WriteAllText(dir & "vol.gph", sb.ToString)
+
+        Dim cDS2 As clsDataSource = LoadDataSource(dir, "vol.gph", Nothing, Nothing)   ' what Open Graph reads
+        Dim cGT2 As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "vol.gph", cDS2.cAppInfo)
+        Assert.Equal(cGT.eSeriesType, cGT2.eSeriesType)
+        Assert.Equal("Volume - Conifer", cGT2.cColumns(0).cAppInfoCol.name)
+        Assert.Equal(10, cDS2.RowAmt)
+        Dim iCol As Integer = Array.IndexOf(cDS2.cAppInfo.cCol, cGT2.cColumns(0).cAppInfoCol)
+        Assert.Equal(452.4, cDS2.GetValueDbl(iCol, False, 10))
+        Assert.Equal(100.0, cDS2.GetValueDbl(Array.IndexOf(cDS2.cAppInfo.cCol, cGT2.cShareXaxisColumn), False, 10))
     End Sub
 
 End Class
