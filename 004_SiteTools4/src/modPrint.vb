@@ -23,25 +23,29 @@ Module modPrint
         Const mgnL As Integer = 750, mgnT As Integer = 500, hdrHt As Integer = 250
         CleanReport()
         If repRows.GetUpperBound(0) < 0 Then Return 0
+        ' Drawn in hundredths of an inch at scale 1 (k converts the thousandths): libgdiplus (Mono)
+        ' ignores the caller's 0.1 page scale, and this unit means the same on both.
+        g.PageUnit = GraphicsUnit.Display
+        g.PageScale = 1
+        Const k As Single = 0.1F
         Dim fHead As Font = cFont(0).PrintF
         Dim bHead As Brush = If(BrushHeadFoot, Brushes.Black)
         ' Header and footer
-        g.DrawString(docName, fHead, bHead, offL + mgnL, offTop + mgnT - hdrHt)
-        g.DrawString("Page " & PrinterPage.ToString & " of " & PrinterPageCount.ToString, fHead, bHead, offL + mgnL, offTop + pageHi)
-        Const scl As Double = 1
+        g.DrawString(docName, fHead, bHead, (offL + mgnL) * k, (offTop + mgnT - hdrHt) * k)
+        g.DrawString("Page " & PrinterPage.ToString & " of " & PrinterPageCount.ToString, fHead, bHead, (offL + mgnL) * k, (offTop + pageHi) * k)
         Dim top0 As Integer = repRows(firstRow).Top
         For i As Integer = firstRow To repRows.GetUpperBound(0)
-            Dim y As Integer = offTop + mgnT + CInt((repRows(i).Top - top0) * scl)
-            Dim h As Integer = CInt(repRows(i).Height * scl)
+            Dim y As Integer = offTop + mgnT + (repRows(i).Top - top0)
+            Dim h As Integer = repRows(i).Height
             If i > firstRow AndAlso y + h > offTop + pageHi Then Return i
             Dim x As Integer = offL + mgnL
             For c As Integer = 0 To Math.Min(repRows(i).Text.GetUpperBound(0), repTabs(repRows(i).TabsID).Width.GetUpperBound(0))
-                Dim w As Integer = CInt(repTabs(repRows(i).TabsID).Width(c) * scl)
-                Dim rect As New Rectangle(x, y, w, h)
+                Dim w As Integer = repTabs(repRows(i).TabsID).Width(c)
+                Dim rect As New RectangleF(x * k, y * k, w * k, h * k)
                 With repCell(repRows(i).RepCellID(c))
                     If .FillBrushID <> -1 AndAlso cBrush(.FillBrushID).printB IsNot Nothing Then g.FillRectangle(cBrush(.FillBrushID).printB, rect)
                     If repRows(i).Text(c) <> "" Then g.DrawString(repRows(i).Text(c), cFont(.FontID).PrintF, If(cBrush(.FontBrushID).printB, Brushes.Black), rect, .HAlign)
-                    If .BorderPenID > 0 Then g.DrawRectangle(Pens.Gray, rect)
+                    If .BorderPenID > 0 Then g.DrawRectangle(Pens.Gray, rect.X, rect.Y, rect.Width, rect.Height)
                 End With
                 x += w
             Next

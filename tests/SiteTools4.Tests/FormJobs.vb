@@ -175,4 +175,53 @@ Public Class FormJobs
         Assert.DoesNotContain(eBCalc.YearsToBH, Usable({eInput.Species, eInput.Y2BH, eInput.Height}))
         Assert.Contains(eBCalc.SiteConversion, Usable({eInput.Species, eInput.ReferenceSpecies, eInput.ReferenceSI}))
     End Sub
+
+    ''' <summary>
+    ''' Print preview: a page as prnTable_PrintPage sets it up (thousandths of an inch at page scale
+    ''' 0.1) gets the whole report from its left margin. Drawn on a bitmap, as Mono previews, since
+    ''' the PrintDocument itself needs an installed printer.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintPreview_DrawsTheReportOnThePage()
+        f.tabsMain.SelectedIndex = 0
+        Calc("Fd", "50", "30")
+        Run("ShowCalcuTable")
+        Dim img As New Drawing.Bitmap(850, 1100)
+        Using g As Drawing.Graphics = Drawing.Graphics.FromImage(img)
+            g.Clear(Drawing.Color.White)
+            g.PageScale = 0.1
+            Assert.Equal(0, modPrint.PrintReport(g, 9500, 0, 0, 0, "Report"))
+        End Using
+        ' Ink in the left third of the page's top half, where the report rows are.
+        Dim ink As Integer = 0
+        For x As Integer = 0 To img.Width \ 3 Step 2
+            For y As Integer = 0 To img.Height \ 2 Step 2
+                If img.GetPixel(x, y).GetBrightness < 0.5 Then ink += 1
+            Next
+        Next
+        Assert.True(ink > 200, "ink " & ink)
+    End Sub
+
+    ''' <summary>A .bth batch file: fixed-width input, output columns at the characters it gives.</summary>
+    <Fact>
+    Public Sub ImportBth_FixedOutputAtItsColumns()
+        f.tabsMain.SelectedIndex = 2
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "st4-bth")
+        Directory.CreateDirectory(dir)
+        Dim dat As String = Path.Combine(dir, "plots.dat"), bth As String = Path.Combine(dir, "run.bth")
+        File.WriteAllText(dat, "Fd    25  18.5" & vbCrLf & "Pl    40  20.0" & vbCrLf)
+        File.WriteAllText(bth, "INPUT_FILE_NAME " & dat & vbCrLf & "INPUT_SPEC_HEADER Y  0  3  1" & vbCrLf &
+                          "INPUT_BHAGE_HEADER Y  4  7  1" & vbCrLf & "INPUT_THEIGHT_HEADER Y  8  13  1" & vbCrLf &
+                          "OUTPUT_SINDEX_HEADER Y  20  25  1" & vbCrLf)
+        cBatch.cTemplate = New clsBatchTemplate
+        f.ImportBTH(bth)
+        Run("ApplyTemplate")
+        cBatch.cTemplate.eOutDel = eDelim.Fixed
+        cBatch.cTemplate.OutputFileHeader = False
+        Run("CalcBatch", cPref, False, 0)
+        Dim lines() As String = CStr(Run("TextBatch", 0)).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.StartsWith("Fd    25  18.5", lines(1))
+        Assert.True(CDbl(lines(1).Substring(19)) > 0)
+        Assert.Equal("SINDEX", lines(0).Substring(19).Trim)
+    End Sub
 End Class
