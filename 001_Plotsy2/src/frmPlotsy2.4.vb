@@ -126,7 +126,7 @@ Partial Public Class frmPlotsy2
                                     cPT.cGT.cAxes(i + 1) = New modType.clsAxis
                                     ' The outer filter requires cPT.cGT Is cGT, so this is the
                                     ' same axis just added.
-                                    SetAxisDefaults(cGT.cAxes(i + 1), i)
+                                    SetAxisDefaults(cGT.cAxes(i + 1), i + 1)
                                 End If
                                 ' "[]" marks an axis still without a name, so the part's name and
                                 ' units fill it.

@@ -116,4 +116,25 @@ Public Class PlotsyTests
         Assert.Equal(100.0, cDS2.GetValueDbl(Array.IndexOf(cDS2.cAppInfo.cCol, cGT2.cShareXaxisColumn), False, 10))
     End Sub
 
+    <Fact>
+    Public Sub LineGraph_SeriesInASecondUnit_GetTheSecondYAxisTitle()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_axis_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim series As String = "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "{0}" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf
+        File.WriteAllText(dir & "vm.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf &
+                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Series2" & vbLf & String.Format(series, "Volume") & String.Format(series, "MAI"))
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "vm.grt", cDS.cAppInfo)
+        modPlotsy2.curLayout = modPlotsy2.cLayouts(0)
+        Dim cPG As New modGraph.clsPage With {.cGT = cGT, .cDS = {cDS}}
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(frmPlotsy2).GetMethod("CreateParts", flags).Invoke(frm, {cDS, cPG, -1, 0, False})   ' as makePages does
+        Using b As New Drawing.Bitmap(1100, 850), g As Drawing.Graphics = Drawing.Graphics.FromImage(b)   ' a page drawn as for printing
+            GetType(frmPlotsy2).GetMethod("RefreshCurrentPage", flags).Invoke(frm, {g, cPG})
+        End Using
+        Assert.Equal(2, cGT.cAxes.GetUpperBound(0))       ' MAI (m3/ha/yr) added a right axis
+        Assert.Equal("[Y2Series] [Y2Unit]", cGT.cAxes(2).sTitleText)
+    End Sub
+
 End Class
