@@ -90,7 +90,7 @@ Module modOldFields
     End Enum
 
     Public Enum enumTUfield
-        iyrEst = enumStandTreatmentUnit.none
+        iyrEst = enumStandTreatmentUnit.StemsHaTotal ' the TIP's Est: establishment density, beside Trt and Dly
         delay = enumStandTreatmentUnit.iDelay
         regenThin = enumStandTreatmentUnit.PCT
         regenPlants = enumStandTreatmentUnit.PCTstemsHa

@@ -1611,7 +1611,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     pathFull = My.Application.Info.DirectoryPath
     ' Drops the last folder of the application path, so the first place tried is a Plotsy2 folder
     ' beside it.
-    pathFull = pathFull.Substring(0, pathFull.LastIndexOf("\"c)) & "\Plotsy2\" & filename
+    pathFull = IO.Path.GetDirectoryName(pathFull) & "\Plotsy2\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull
     End If
@@ -1661,7 +1661,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     pathFull = My.Application.Info.DirectoryPath
     ' Uses the same search order as FindPlotsy, with Fansier folders and a 'TIPSY 4.5' folder
     ' last.
-    pathFull = pathFull.Substring(0, pathFull.LastIndexOf("\"c)) & "\Fansier\" & filename
+    pathFull = IO.Path.GetDirectoryName(pathFull) & "\Fansier\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull
     End If
@@ -1707,7 +1707,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     'look for a parallel version of TIPSY-ZENREMEX
     pathFull = My.Application.Info.DirectoryPath
     ' Uses the same search order as FindPlotsy, with ZENREMEX folders and a 'TIPSY 4.5' folder last.
-    pathFull = pathFull.Substring(0, pathFull.LastIndexOf("\"c)) & "\ZENREMEX\" & filename
+    pathFull = IO.Path.GetDirectoryName(pathFull) & "\ZENREMEX\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull
     End If
