@@ -77,10 +77,10 @@ Partial Public Class frmTIPSY
         lstProcessing.Items.Add("")
 
         Dim sFolder As String = ""
-        ' The log goes in the folder of the previewed file. A name without a backslash leaves the
-        ' log in the current directory.
-        If curImport.cFilePreview.sFilename.Contains("\") = True Then
-            sFolder = curImport.cFilePreview.sFilename.Substring(0, curImport.cFilePreview.sFilename.LastIndexOf("\"c)) & "\"
+        ' The log goes in the folder of the previewed file. A name without a directory separator
+        ' leaves the log in the current directory.
+        If curImport.cFilePreview.sFilename.Contains(IO.Path.DirectorySeparatorChar) = True Then
+            sFolder = curImport.cFilePreview.sFilename.Substring(0, curImport.cFilePreview.sFilename.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar
         Else
             sFolder = ""
         End If

@@ -684,9 +684,8 @@ Partial Public Class frmTIPSY
         ReDim curImport.cFiles(0)
         curImport.cFiles(0) = New clsImportFile
         curImport.cFiles(0).sFilename = sFilename
-        ' The preview is split on CR LF only, so rows appended by AddRuns must be separated with
-        ' vbNewLine to come out as separate lines.
-        curImport.cFiles(0).sPreviewLines = txt.ToString.Split(New String() {vbNewLine}, StringSplitOptions.None)
+        ' The preview is split on CR LF or LF: AddRuns' AppendLine gives LF alone under Mono.
+        curImport.cFiles(0).sPreviewLines = txt.ToString.Split(New String() {vbNewLine, vbLf}, StringSplitOptions.None)
         curImport.cFilePreview = curImport.cFiles(0)
         curImport.cTemplate = New clsImportTemplate
         'col delim for this is a TAB

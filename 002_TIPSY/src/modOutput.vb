@@ -72,8 +72,8 @@ Module modOutput
         'combine all .rpt files from all paths into one list (ignore duplicate names)
         Dim files() As String = IO.Directory.GetFiles(path, "*.rpt")
         For Each F As String In files
-            ' Strips the folder up to the last backslash.
-            Dim sF As String = F.Substring(F.LastIndexOf("\"c) + 1)
+            ' Strips the folder (either separator, so Linux paths too).
+            Dim sF As String = IO.Path.GetFileName(F)
             Dim iFound As Integer = -1
             For i = 0 To sReports.GetUpperBound(0)
                 If String.Compare(sReports(i), sF, True) = 0 Then

@@ -254,14 +254,14 @@ Partial Module modStand
             ReDim cTreatmentUnit(1)   'creates a stand with 2 Treatment Units.
             cTreatmentUnit(0) = New clsTreatmentUnit
             cTreatmentUnit(0).cStand = Me
-            ' Field 0 holds the PNC description and field 5 the code. Index 0 is Natural and index
-            ' 1 is Planted.
-            cTreatmentUnit(0).SetValue(0, sPNCdesc(enumPNC.Natural))
-            cTreatmentUnit(0).SetValue(5, sPNC(enumPNC.Natural))
+            ' Field 0 holds the PNC description and field 5 the code. Index 0 is Planted and index
+            ' 1 is Natural, as the import template's treatment units 1 and 2 (Buildcolumns).
+            cTreatmentUnit(0).SetValue(0, sPNCdesc(enumPNC.Planted))
+            cTreatmentUnit(0).SetValue(5, sPNC(enumPNC.Planted))
             cTreatmentUnit(1) = New clsTreatmentUnit
             cTreatmentUnit(1).cStand = Me
-            cTreatmentUnit(1).SetValue(0, sPNCdesc(enumPNC.Planted))
-            cTreatmentUnit(1).SetValue(5, sPNC(enumPNC.Planted))
+            cTreatmentUnit(1).SetValue(0, sPNCdesc(enumPNC.Natural))
+            cTreatmentUnit(1).SetValue(5, sPNC(enumPNC.Natural))
         End Sub
 
         ''' <summary>
