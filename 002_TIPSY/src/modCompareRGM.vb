@@ -656,6 +656,9 @@ Friend cStandardAppInfo As clsAppInfo = Nothing
     Private Sub LoadRegVars(ByRef Rgm As clsRegime, ln As String)
 
         Dim data = ln.Split(vbTab)
+        ' The line comes trimmed, so a key with an empty value ("RegionCode<TAB>" of a stand with
+        ' no region) has lost its tab: it gets an empty second column.
+        If data.Length = 1 Then data = {data(0), ""}
         Dim Path As String = ""
 
         With Rgm

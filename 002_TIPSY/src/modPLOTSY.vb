@@ -276,7 +276,9 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
 
         If IO.File.Exists(FullPath) Then
           ' Process.Start returns once the program is launched; it does not wait for it to finish.
-          Diagnostics.Process.Start(FullPath)
+          ' The path is given with the system's separator: a program started under Mono by a path
+          ' with backslashes gets the wrong base folder and does not find its own assemblies.
+          Diagnostics.Process.Start(FullPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
         Else
           AddMsg("Application not running: " & Join(NameNoExeS, ","), eMsgTyp.warn)
           AddMsg("Can't find application: " & FullPath, eMsgTyp.warn)
@@ -1632,9 +1634,10 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     End If
 
     'look for a copy of TIPSY 4.6
-    Dim aPath() As String = My.Computer.FileSystem.SpecialDirectories.Temp.Split("\"c)
+    Dim aPath() As String = (My.Computer.FileSystem.SpecialDirectories.Temp & "\\\").Split("\"c)
     ' Takes the drive and the next two folders of the temp path and looks in a 'TIPSY 4.6' folder
-    ' there. A temp path with fewer than three parts raises IndexOutOfRangeException.
+    ' there. The appended separators give a temp path with fewer than three parts (Linux "/tmp")
+    ' empty ones, so the search goes on to "not found".
     pathFull = aPath(0) & "\" & aPath(1) & "\" & aPath(2) & "\TIPSY 4.6\Plotsy2\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull
@@ -1681,7 +1684,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     End If
 
     'look for a copy of TIPSY 4.5
-    Dim aPath() As String = My.Computer.FileSystem.SpecialDirectories.Temp.Split("\"c)
+    Dim aPath() As String = (My.Computer.FileSystem.SpecialDirectories.Temp & "\\\").Split("\"c)
     pathFull = aPath(0) & "\" & aPath(1) & "\" & aPath(2) & "\TIPSY 4.5\Fansier\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull
@@ -1727,7 +1730,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     End If
 
     'look for a copy of TIPSY 4.5
-    Dim aPath() As String = My.Computer.FileSystem.SpecialDirectories.Temp.Split("\"c)
+    Dim aPath() As String = (My.Computer.FileSystem.SpecialDirectories.Temp & "\\\").Split("\"c)
     pathFull = aPath(0) & "\" & aPath(1) & "\" & aPath(2) & "\TIPSY 4.5\ZENREMEX\" & filename
     If IO.File.Exists(pathFull) Then
       Return pathFull

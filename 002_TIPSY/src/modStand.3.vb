@@ -120,7 +120,9 @@ Partial Module modStand
 
     ''' <summary>
     ''' The same for plain columns: each one is read with automatic utilization, all species and no
-    ''' OAF.
+    ''' OAF. An id of 1000 or more is one species' copy of column id Mod 1000, as modPLOTSY builds
+    ''' it: column + 1000 * (species + 1) + 10000 * (treatment unit + 1). That column is summed over
+    ''' that species alone, so such files are computed column by column and joined.
     ''' </summary>
     Friend Sub calcStandFile(ByRef cStnd As clsStand,
                                ByVal curRange As modRangeNew.clsRange,
@@ -129,6 +131,24 @@ Partial Module modStand
                                ByVal eAC() As modDatabase.enumAllColumns,
                                ByRef sb As System.Text.StringBuilder,
                                ByVal sNullValue As String)
+        If Array.Exists(eAC, Function(e) e >= 1000) Then
+            Dim aCols(eAC.GetUpperBound(0))() As String
+            For c As Integer = 0 To eAC.GetUpperBound(0)
+                Dim id As Integer = eAC(c)
+                Dim cSp() As clsSpeciesAgeHtData = cSpAgHt
+                If id >= 1000 Then
+                    cSp = Array.FindAll(cSpAgHt, Function(x) x IsNot Nothing AndAlso x.tmpTUID = id \ 10000 - 1 AndAlso x.tmpSpID = (id Mod 10000) \ 1000 - 1)
+                    id = id Mod 1000
+                End If
+                Dim sbCol As New System.Text.StringBuilder
+                calcStandFile(cStnd, curRange, iLastValidRow, cSp, {CType(id, modDatabase.enumAllColumns)}, sbCol, sNullValue)
+                aCols(c) = sbCol.ToString.Split({Environment.NewLine}, StringSplitOptions.None)
+            Next
+            For r As Integer = 0 To curRange.dValues.GetUpperBound(0)
+                sb.AppendLine(String.Join(Chr(9), Array.ConvertAll(aCols, Function(col) col(r))))
+            Next
+            Exit Sub
+        End If
         Dim cPC(eAC.GetUpperBound(0)) As modOutput.clsPlotsyColumn
         For i As Integer = 0 To eAC.GetUpperBound(0)
             cPC(i) = New modOutput.clsPlotsyColumn(eAC(i))

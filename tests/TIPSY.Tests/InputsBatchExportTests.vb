@@ -1,0 +1,189 @@
+Imports System.Reflection
+Imports TIPSY
+
+' Imports of each input type the Input tab offers, the batch's outputs and error file, through the
+' program's own handlers on its main form. Only the file dialogs are left out: the files they would
+' return are put into curImport as the handlers do.
+<Collection("TIPSY")>
+Public Class InputsBatchExportTests
+    Private Shared ReadOnly dataDir As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../data")) & "/"
+    ' The main form, started once for all test classes by TIPSYTests.StartForm (Load event and start timer).
+    Private Shared ReadOnly f As frmTIPSY = CType(GetType(TIPSYTests).GetMethod("StartForm", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing), frmTIPSY)
+
+    Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
+        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(o, args)
+    End Function
+
+    ' Picks the files as SelectFileToImport does after its dialog, shows them (preview, column
+    ' mapping) and presses Import.
+    Private Shared Function Import(eType As enumFileType, ParamArray files() As String) As List(Of modStand.clsStand)
+        curImport = New clsImport With {.eFileType = eType}
+        Select Case eType
+            Case enumFileType.TIP, enumFileType.DBF, enumFileType.RGM : Run(f, "CreateTemplateStandOnly", False)
+            Case enumFileType.SHP_DBF : Run(f, "CreateTemplateStandOnly", True)
+        End Select
+        curImport.cFiles = Array.ConvertAll(files, Function(n) New clsImportFile With {.sFilename = IO.Path.Combine(dataDir, n)})
+        Run(f, "ShowImport", curImport)
+        f.chkInputOverwrite.Checked = True
+        Run(f, "cmdImportStands_Click", Nothing, EventArgs.Empty)
+        Return f.lstStands.cStands
+    End Function
+
+    Private Shared Function Species(s As modStand.clsStand) As String
+        Return String.Join(" ", Array.ConvertAll(s.cTreatmentUnit(0).cSpecies, Function(p) If(p Is Nothing OrElse p.cSpecVRI Is Nothing, "?", p.cSpecVRI.sCode)))
+    End Function
+
+    <Fact>
+    Public Sub TextImportAndSavedTemplate()
+        Dim st = Import(enumFileType.TextDelimited, "text.csv")
+        Assert.Equal(3, st.Count)
+        Assert.Equal("FDC HWC", Species(st(1)).ToUpper)
+
+        ' Save the mapping as an .imp template and import again through the loaded template.
+        Dim sb As New Text.StringBuilder
+        SaveImportTemplate(curImport, sb)
+        Dim cImp As New clsImport With {.cTemplate = New clsImportTemplate}
+        LoadImportTemplate(sb.ToString.Split({vbCrLf, vbLf}, StringSplitOptions.None), cImp)
+        Assert.Equal(curImport.cTemplate.cColumns.Length, cImp.cTemplate.cColumns.Length)
+        Assert.Same(curImport.cTemplate.cColumns(2).cVarItem, cImp.cTemplate.cColumns(2).cVarItem)
+        cImp.cFiles = curImport.cFiles
+        curImport = cImp
+        f.chkInputOverwrite.Checked = True
+        Run(f, "cmdImportStands_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(3, f.lstStands.cStands.Count)
+        Assert.Equal("FDC HWC", Species(f.lstStands.cStands(1)).ToUpper)
+    End Sub
+
+    <Fact>
+    Public Sub BtpImport()
+        ' AddFileBTP after its dialog: the BTP sets the template, and the .dat it names is the input.
+        curImport = New clsImport With {.eFileType = enumFileType.BTP}
+        Run(f, "CreateTemplateBTP")
+        LoadBTP(curImport.cBTP, dataDir & "stands.btp")
+        Run(f, "BTPtoTemplate", curImport)
+        Assert.Equal("stands.dat", curImport.cBTP.inputFileName.Substring(0, 10))
+        curImport.cFiles = {New clsImportFile With {.sFilename = dataDir & "stands.dat"}}
+        Run(f, "ShowImport", curImport)
+        f.chkInputOverwrite.Checked = True
+        f.numFirstLine.Value = curImport.cBTP.SkipLines + 1
+        Run(f, "cmdImportStands_Click", Nothing, EventArgs.Empty)
+        Dim st = f.lstStands.cStands
+        Assert.Equal(3, st.Count)
+        Assert.Equal("PLI", Species(st(2)).ToUpper)
+    End Sub
+
+    <Fact>
+    Public Sub DbfImportAndUnknownSpecies()
+        Dim st = Import(enumFileType.DBF, "stands.dbf")
+        Assert.Equal(3, st.Count)
+        Assert.Equal("FDC HWC", Species(st(1)).ToUpper)
+        ' An unknown species code is not taken: that stand is left without a treatment unit.
+        st = Import(enumFileType.DBF, "badsp.dbf")
+        Assert.Equal(3, st.Count)
+        Assert.Empty(st(1).cTreatmentUnit)
+        Assert.Equal("FDC", Species(st(2)).ToUpper)
+    End Sub
+
+    ' The TSR batch as timStart_Tick runs it for "/TSR in.csv out.csv err.csv", in each output format:
+    ' one output row per stand, and the error file names the row with the unknown species and the one
+    ' with no site index.
+    <Theory>
+    <InlineData(0, "out.txt")>
+    <InlineData(1, "out.csv")>
+    <InlineData(2, "out.sql")>
+    Public Sub TsrBatchOutputAndErrorFile(delim As Integer, outName As String)
+        ' The log is written beside the input, so the input is copied to a folder of its own.
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy11_batch" & delim)
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(dataDir & "tsr.csv", IO.Path.Combine(dir, "tsr.csv"))
+        Dim outFile As String = IO.Path.Combine(dir, outName)
+        Dim errFile As String = outFile & ".err"
+        curImport = New clsImport With {.eFileType = enumFileType.Tass_Input}
+        curImport.cFiles = {New clsImportFile With {.sFilename = IO.Path.Combine(dir, "tsr.csv")}}
+        f.optBatchCustom.Checked = True
+        f.txtBatchFileOutput.Text = outFile
+        f.chkBatchError.Checked = True
+        f.txtBatchError.Text = errFile
+        Run(f, "StartTSR")
+        f.cmbBatchFileType.SelectedIndex = delim
+        Run(f, "ShowImport", curImport)
+        ' The SQL insert script is written for a database report, as the report designer sets one.
+        Dim rpt As clsOutputReport = CType(f.cmbBatchReports.SelectedItem, clsOutputReport)
+        Dim eType As enumReportType = rpt.eReportType
+        If delim = 2 Then rpt.eReportType = enumReportType.databaseByStand
+        Run(f, "BatchProcess")
+        rpt.eReportType = eType
+        Dim outText As String = IO.File.ReadAllText(outFile)
+        Dim errText As String = IO.File.ReadAllText(errFile)
+        Assert.Contains("Unrecognized Species Code", errText)
+        Assert.Contains("Site index invalid", errText)
+        Assert.Single(IO.Directory.GetFiles(dir, "Log*.txt"))
+        If delim = 2 Then
+            Assert.Contains("INSERT INTO", outText)
+            Assert.Matches("\(1,1,'S1',[0-9.]+\)", outText)
+        Else
+            Dim rows() As String = IO.File.ReadAllLines(outFile)
+            Assert.Equal(5, rows.Length)
+            ' S1's volumes by age, in the file's delimiter: they grow from nothing to a stand.
+            Dim v() As String = rows(1).Split(If(delim = 1, ","c, CChar(vbTab)))
+            Assert.Equal("S1", v(0))
+            Assert.True(Double.Parse(v(7)) > 100, rows(1))
+        End If
+        Run(f, "ExitTSR")
+    End Sub
+
+    ' Save Regimes (ToRegime after its folder dialog) writes an .rgm per stand, and the Regime
+    ' input type reads them back as stands.
+    <Fact>
+    Public Sub SavedRegimesImportBack()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy11_rgm") & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        Dim src() As modStand.clsStand = {modStand.cDefaultStands(0), modStand.cDefaultStands(1)}
+        For Each s As modStand.clsStand In src
+            WriteFileFansier(s, glbRange, dir, True)
+        Next
+        Dim files() As String = IO.Directory.GetFiles(dir, "*.rgm")
+        Array.Sort(files)
+        Dim st = Import(enumFileType.RGM, files)
+        Assert.Equal(2, st.Count)
+        Assert.Equal(src(0).ToString, st(0).ToString)
+        Assert.Equal(Species(src(1)), Species(st(1)))
+    End Sub
+
+    ' Export Table's two formats (exportTable after its dialog) of the Stands tab's report table.
+    <Fact>
+    Public Sub ExportTableTextAndCsv()
+        Run(f, "CalcStands", modStand.cDefaultStands(0), modRangeNew.getRange("0-150:10"))
+        Dim txt As New Text.StringBuilder, csv As New Text.StringBuilder
+        tableToText(txt, f.entStand)
+        tableToCSV(csv, f.entStand)
+        Dim t() As String = txt.ToString.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim c() As String = csv.ToString.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(f.entStand.Rows.Count + 1, t.Length)
+        Assert.Equal(t.Length, c.Length)
+        Assert.Equal(f.entStand.Rows(6).sValues, t(7).Split(CChar(vbTab)))
+        Assert.Equal(t(7).Split(CChar(vbTab)), c(7).Split(","c))
+    End Sub
+
+    ' Save (.velvero) and open it again: the stands come back with their species.
+    <Fact>
+    Public Sub VelveroSaveAndOpen()
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy11.velvero")
+        Import(enumFileType.DBF, "stands.dbf")
+        SetBTCfilename(fn)
+        SaveVELVERO()
+        Import(enumFileType.DBF, "badsp.dbf")
+        LoadVELVERO(fn)
+        Assert.Equal(3, f.lstStands.cStands.Count)
+        Assert.Equal("FDC HWC", Species(f.lstStands.cStands(1)).ToUpper)
+    End Sub
+
+    <Fact>
+    Public Sub ShapefileImport()
+        Dim st = Import(enumFileType.SHP_DBF, "map.shp")
+        Assert.Equal(3, st.Count)
+        Assert.All(st, Sub(s) Assert.NotNull(s.cShape))
+    End Sub
+End Class
