@@ -167,6 +167,16 @@ Public Class InputsBatchExportTests
         Assert.Equal(t(7).Split(CChar(vbTab)), c(7).Split(","c))
     End Sub
 
+    ' Copy Table on the Stands tab puts the report table's text on the clipboard.
+    <Fact>
+    Public Sub CopyTableToClipboard()
+        Run(f, "CalcStands", modStand.cDefaultStands(0), modRangeNew.getRange("0-150:10"))
+        f.tabsMain.SelectedTab = f.tabStands
+        Run(f, "CopyTableToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(f.entStand.GetText, Windows.Forms.Clipboard.GetText)
+        Assert.Contains(vbTab & "30" & vbTab, Windows.Forms.Clipboard.GetText)
+    End Sub
+
     ' Save (.velvero) and open it again: the stands come back with their species.
     <Fact>
     Public Sub VelveroSaveAndOpen()
