@@ -304,7 +304,7 @@ Module modMain
                 If pSp1 Is Nothing Then
                     err &= "SP1=" & sSp
                 Else
-                    SI1 = modSINDEX.calcSite(pSp1.cSpecCurve(0, eLoc).cCurv.cidx, Ht1, Age1, modSINDEX.eAgeType.Total,
+                    SI1 = modSINDEX.calcSite(pSp1.cSpecCurve(0, eLoc).cCurv.cidx, Ht1, Age1, modSINDEX.eAgeType.Breast,
                                          modSINDEX.eEstimate.Iterate)
                     y2bh1 = modSINDEX.calcY2BH(pSp1.cSpecCurve(0, eLoc).cCurv.cidx, SI1)
                 End If
@@ -328,7 +328,7 @@ Module modMain
                     If pSp2 Is Nothing Then
                         err &= "SP2=" & sSp
                     Else
-                        SI2 = modSINDEX.calcSite(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, Ht2, Age2, modSINDEX.eAgeType.Total,
+                        SI2 = modSINDEX.calcSite(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, Ht2, Age2, modSINDEX.eAgeType.Breast,
                                              modSINDEX.eEstimate.Iterate)
                         y2bh2 = modSINDEX.calcY2BH(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, SI2)
                     End If

@@ -1362,14 +1362,10 @@ Public NotInheritable Class Options
 #Region " Retrieval of Options from XML "
 
     ' Returns the option node having the specified option name from the project option file.
-    ' A newly created option node with that name is always added to the project options root.
+    ' When there is none, a newly created node with that name is added to the options root.
     Private Function getNode( _
         ByVal name As String _
     ) As XmlNode
-        ' The Finally block runs on every path, including after the Return above. So each call
-        ' creates a new empty element with this name and, whenever project options are loaded,
-        ' appends it to projectOptions. Reading standinits or runs therefore adds another
-        ' element to the project document on every call.
         Try
             ' If the project options are loaded, return the node from the project xml file.
             If Not projectOptions Is Nothing Then
@@ -1378,10 +1374,12 @@ Public NotInheritable Class Options
         Catch ex As Exception
             Throw ex
         Finally
-            ' Create the node and add it to the options root.
-            getNode = projectXmlDoc.CreateNode(System.Xml.XmlNodeType.Element, name, "")
-            If Not projectOptions Is Nothing Then
-                projectOptions.AppendChild(getNode)
+            ' Create the node and add it to the options root when it was not found.
+            If getNode Is Nothing Then
+                getNode = projectXmlDoc.CreateNode(System.Xml.XmlNodeType.Element, name, "")
+                If Not projectOptions Is Nothing Then
+                    projectOptions.AppendChild(getNode)
+                End If
             End If
         End Try
     End Function

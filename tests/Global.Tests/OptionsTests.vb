@@ -64,6 +64,27 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub StandInitsAndRunsAreOneNodeEach_ThroughSaveAndReload()
+        Dim projFile As String = Path.Combine(NewDir(), "Nodes.cbmproj")
+        Dim o As Opts = Opts.getInstance(projFile)
+        CType(o.standinits, XmlElement).SetAttribute("value", "5")
+        CType(o.runs, XmlElement).SetAttribute("value", "2")
+        Assert.Same(o.standinits, o.standinits)
+        Assert.Same(o.runs, o.runs)
+        o.save()
+        o.DumpProjectOptionsAndReloadToolboxOptions()
+        Opts.getInstance(projFile)
+
+        Assert.Equal("5", o.getOption("standinit"))
+        Assert.Equal("2", o.getOption("runs"))
+        Assert.Equal("5", o.standinits.Attributes("value").Value)
+        Dim doc As New XmlDocument
+        doc.Load(projFile)
+        Assert.Equal(1, doc.SelectNodes("/ZENREMEX/Options/standinit").Count)
+        Assert.Equal(1, doc.SelectNodes("/ZENREMEX/Options/runs").Count)
+    End Sub
+
+    <Fact>
     Public Sub FillSectionsFromTheProjectDatabase()
         Dim dir As String = NewDir()
         Using cnn As New SqliteConnection("Data Source=" & Path.Combine(dir, "Input.mdb"))

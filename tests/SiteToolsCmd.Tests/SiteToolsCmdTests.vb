@@ -62,15 +62,17 @@ Public Class SiteToolsCmdTests
     End Sub
 
     <Fact>
-    Public Sub Age_ProjectedTotalAgeIsYearsToBreastHeightPlusAge()
+    Public Sub Age_ReadsBreastHeightAges_AndProjectedTotalAgeIsYearsToBreastHeightPlusAge()
         Dim f(40) As String
         For i As Integer = 0 To 40 : f(i) = "x" : Next
-        f(21) = "Pl" : f(23) = "Sw" : f(33) = "40" : f(34) = "55" : f(39) = "18" : f(40) = "20"
+        f(21) = "Pli" : f(23) = "Sw" : f(33) = "45" : f(34) = "50" : f(39) = "20" : f(40) = "20"
         Dim r = RunMode("AGE", String.Join(",", f).Replace("x", "h"), String.Join(",", f))
         Dim o = r(1)
-        Assert.True(CDbl(o(41)) > 0 AndAlso CDbl(o(42)) > 0)
-        Assert.Equal((CDbl(o(43)) + 40).ToString("0.00"), o(45))
-        Assert.Equal((CDbl(o(44)) + 55).ToString("0.00"), o(46))
+        ' The stand-in's site index is the height at breast-height age 50.
+        Assert.Equal({"21.07", "20.00"}, {o(41), o(42)})
+        Assert.Equal("51.25", o(45))
+        Assert.Equal((CDbl(o(43)) + 45).ToString("0.00"), o(45))
+        Assert.Equal((CDbl(o(44)) + 50).ToString("0.00"), o(46))
     End Sub
 
     <Fact>
