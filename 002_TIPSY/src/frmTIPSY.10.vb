@@ -776,13 +776,13 @@ Partial Public Class frmTIPSY
                                                 For lpCL As Integer = 0 To cReport.dataStand.data.GetUpperBound(1)
 
                                                     sqlOut.Append(sOutputDelim)
-                                                    If Double.IsNaN(cReport.dataStand.data(lpR2, lpCL)) Then
+                                                    If Double.IsNaN(cD.data(lpR2, lpCL)) Then
                                                         sqlOut.Append(cReport.cOutputReport.sNullValue)
                                                     Else
                                                         If sRowLine(lpCL) = "" Then
-                                                            sqlOut.Append(cReport.dataStand.data(lpR2, lpCL))
+                                                            sqlOut.Append(cD.data(lpR2, lpCL))
                                                         Else
-                                                            sqlOut.Append(cReport.dataStand.data(lpR2, lpCL).ToString(sRowLine(lpCL)))
+                                                            sqlOut.Append(cD.data(lpR2, lpCL).ToString(sRowLine(lpCL)))
                                                         End If
                                                     End If
 

@@ -263,7 +263,7 @@ Partial Public Class frmTIPSY
             End If
             lstStand.SelectedIndex = getNextFert()
             lstStand.Items.RemoveAt(iRow)
-
+            UpdateCurrentStand()
 
         End If
     End Sub

@@ -425,9 +425,9 @@ Partial Public Class frmTIPSY
     Friend Sub ProcessFixed()
         Dim aCols() As Integer = {}
 
-        ' Header rows above SkipRows are left out so their text does not merge or split data
-        ' columns.
-        For r As Integer = entPreview.SkipRows To entPreview.Rows.Count - 1
+        ' Header rows above SkipRows (1-based: the first data line) are left out so their text
+        ' does not merge or split data columns.
+        For r As Integer = entPreview.SkipRows - 1 To entPreview.Rows.Count - 1
             Dim c() As Char = entPreview.Rows(r).sValues(0).ToCharArray
 
             ' Rows can differ in length; the count array grows to the longest row, and shorter

@@ -262,6 +262,7 @@ Partial Public Class frmTIPSY
             curImport.bStockHeighGenWorth = frmColSetup.chkGW.Checked
             curImport.bSiteHeightAge = frmColSetup.chkAgeHt.Checked
             curImport.maxSpecies = frmColSetup.numSpecies.Value
+            Buildcolumns(curImport.eTreatmentUnits, curImport.eSiteIndex, curImport.maxSpecies, curImport.iFertilization, curImport.bShapeLabel)
             FindInUseColumns(Me.lstStands.cStands, False)
             SetupInCol()
         End If

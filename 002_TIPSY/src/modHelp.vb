@@ -57,8 +57,8 @@ Module modHelp
     ''' </summary>
     Private Function FindTIPSYchm(filename As String) As String
         Dim folder = My.Application.Info.DirectoryPath
-        ' Drops the last folder, so "C:\Apps\Bin" leads to "C:\Apps\TIPSY\".
-        folder = folder.Substring(0, folder.LastIndexOf("\"c))
+        ' Drops the last folder (either separator), so "C:\Apps\Bin" leads to "C:\Apps\TIPSY\".
+        folder = IO.Path.GetDirectoryName(folder)
         Dim pathfile As String = folder & "\TIPSY\" & filename
         If IO.File.Exists(pathfile) Then
             Return pathfile
@@ -78,10 +78,10 @@ Module modHelp
                 End If
 
                 'look in user's local folder
-                Dim s() As String = My.Computer.FileSystem.SpecialDirectories.Temp.Split("\"c)
+                Dim s() As String = (My.Computer.FileSystem.SpecialDirectories.Temp & "\\\").Split("\"c)
                 ' Keeps the first three segments of the Temp path, so
-                ' "C:\Users\x\AppData\Local\Temp" gives "C:\Users\x\TIPSY 4.5\TIPSY\". Temp must
-                ' have at least three segments.
+                ' "C:\Users\x\AppData\Local\Temp" gives "C:\Users\x\TIPSY 4.5\TIPSY\". The appended
+                ' separators give a Temp path with fewer than three (Linux "/tmp") empty ones.
                 pathfile = s(0) & "\" & s(1) & "\" & s(2) & "\TIPSY 4.5\TIPSY\" & filename
                 If IO.File.Exists(pathfile) Then
                     Return pathfile

@@ -465,11 +465,12 @@ Partial Friend Module modStand
             ' Fallback picks the species with the largest dCalcProportionFactor100 among those
             ' with an input site index or a full age/height pair, and on a tie the earlier species
             ' wins. isCalcReferenceSpecies on other species is cleared only on this path.
+            ' When the unit has a site index of its own (dSiteIndex), every species qualifies.
             If cReferenceSpecies Is Nothing Then
                 For Each s As clsSpecies In cSpecies
                     If s Is Nothing Then Continue For
                     s.isCalcReferenceSpecies = False
-                    If (cReferenceSpecies Is Nothing OrElse cReferenceSpecies.dCalcProportionFactor100 < s.dCalcProportionFactor100) AndAlso (s.dInputSiteIndex > 0 OrElse (s.dInputSiteTotalAge > -1 AndAlso s.dInputSiteHeight > -1)) Then 'changes the ref species to the one with most production. (Largest %Comp)
+                    If (cReferenceSpecies Is Nothing OrElse cReferenceSpecies.dCalcProportionFactor100 < s.dCalcProportionFactor100) AndAlso (s.dInputSiteIndex > 0 OrElse dSiteIndex > 0 OrElse (s.dInputSiteTotalAge > -1 AndAlso s.dInputSiteHeight > -1)) Then 'changes the ref species to the one with most production. (Largest %Comp)
                         If cReferenceSpecies Is Nothing OrElse cReferenceSpecies.dCalcProportionFactor100 < s.dCalcProportionFactor100 Then cReferenceSpecies = s
                     End If
                 Next
@@ -521,6 +522,8 @@ Partial Friend Module modStand
 
                 If cSpec.eSImode = enumSImode._none OrElse cSpec.eSImode = enumSImode.userSpecifiedSiteIndex Then
                     If cSpec.dInputSiteIndex <> -1 AndAlso cSpec.dInputSiteIndex > 0 Then cSpec.dCalcSiteIndex = cSpec.dInputSiteIndex : cSpec.eCalcSImode = enumSImode.userSpecifiedSiteIndex : Exit Sub
+                    ' The unit's own site index (SetValue field 4) is its reference species' site index.
+                    If cSpec Is cReferenceSpecies AndAlso dSiteIndex > 0 Then cSpec.dCalcSiteIndex = dSiteIndex : cSpec.eCalcSImode = enumSImode.userSpecifiedSiteIndex : Exit Sub
                 End If
 
                 If cSpec.eSImode = enumSImode._none OrElse cSpec.eSImode = enumSImode.userStandSiteProductivity Then 'now add from SINDEX and site productivity...

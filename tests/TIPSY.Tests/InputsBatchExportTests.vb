@@ -1,4 +1,6 @@
+Imports System.Linq
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports TIPSY
 
 ' Imports of each input type the Input tab offers, the batch's outputs and error file, through the
@@ -131,6 +133,61 @@ Public Class InputsBatchExportTests
             Assert.True(Double.Parse(v(7)) > 100, rows(1))
         End If
         Run(f, "ExitTSR")
+    End Sub
+
+    ' README's "/FLP in out err" runs the TSR batch with ForestLandscapePlan.rpt.
+    <Fact>
+    Public Sub FlpCommandLineWritesOutput()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy15_flp") & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(dataDir & "tsr.csv", dir & "in.csv")
+        Dim psi As New ProcessStartInfo("mono", "TIPSY.exe /FLP " & dir & "in.csv " & dir & "out.csv " & dir & "err.csv") With {
+            .UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using p As Process = Process.Start(psi)
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+        Assert.Equal(5, IO.File.ReadAllLines(dir & "out.csv").Length)
+        Assert.Contains("Report:" & vbTab & "ForestLandscapePlan", IO.File.ReadAllText(IO.Directory.GetFiles(dir, "Log*.txt")(0)))
+    End Sub
+
+    ' A batch of text.csv (its si column; T2 is Fdc 70 / Hwc 30) with the per-species Stand report to
+    ' a SQL script: the stands get rows, and each species row holds that species' own values.
+    <Fact>
+    Public Sub TextSiteIndexColumnBatchToSqlPerSpecies()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy15_sql") & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(dataDir & "text.csv", dir & "text.csv")
+        curImport = New clsImport With {.eFileType = enumFileType.TextDelimited}
+        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "text.csv"}}
+        Run(f, "ShowImport", curImport)
+        f.optBatchCustom.Checked = True
+        f.txtBatchFileOutput.Text = dir & "out.sql"
+        f.chkBatchError.Checked = True
+        f.txtBatchError.Text = dir & "err.sql"
+        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
+        f.cmbBatchFileType.SelectedIndex = 2
+        Run(f, "BatchProcess")
+        Dim sql As String = IO.File.ReadAllText(dir & "out.sql")
+        Dim fdc As String = Regex.Match(sql, "'T2',[^,]*,'FDC',60,([^)]*)").Groups(1).Value
+        Dim hwc As String = Regex.Match(sql, "'T2',[^,]*,'HWC',60,([^)]*)").Groups(1).Value
+        Assert.NotEqual("", fdc)
+        Assert.NotEqual(fdc, hwc)
+    End Sub
+
+    ' Auto-detect of fixed widths with "Begin Processing at line" 2 counts both data lines below the header.
+    <Fact>
+    Public Sub FixedWidthAutoDetectFromSecondLine()
+        curImport = New clsImport With {.eFileType = enumFileType.TextFixed}
+        Run(f, "CreateTemplateBTP")
+        curImport.cFiles = {New clsImportFile With {.sFilename = dataDir & "fixed.dat"}}
+        Run(f, "ShowImport", curImport)
+        f.numFirstLine.Value = 2
+        Run(f, "cmdTemplateFind_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(5, curImport.cTemplate.cColumns.Length)
     End Sub
 
     ' Save Regimes (ToRegime after its folder dialog) writes an .rgm per stand, and the Regime

@@ -82,7 +82,7 @@ Public Class TIPSYTests
     <Fact>
     Public Sub ModelTabUtilizationGroupChangesVolume_AndReportsListedOnce()
         Dim f As frmTIPSY = StartForm()
-        Assert.Equal(14, f.lstReports.Items.Count)
+        Assert.Equal(15, f.lstReports.Items.Count)
         Dim s As modStand.clsStand = modStand.cDefaultStands(0)
         Dim rng As modRangeNew.clsRange = modRangeNew.getRange("0-150:10")
         Dim names As New List(Of String)
@@ -98,6 +98,21 @@ Public Class TIPSYTests
             Assert.True(StandVolumes(s, rng)(6) < v125, "17.5 cm utilization gives less volume at 60")
         Finally
             f.cmbUtiliz.SelectedIndex = 0
+        End Try
+    End Sub
+
+    ' Choosing TimberSupply on the Stands tab pins its own range (TableRange=0-250:10) in the range combo.
+    <Fact>
+    Public Sub StandsTabTimberSupplyReportTakesItsRange()
+        Dim f As frmTIPSY = StartForm()
+        f.lstStands.cSelectedStand = f.lstStands.cStands(0)
+        Try
+            f.cmbReportStand.SelectedItem = f.cTSRreport
+            Assert.Same(f.cTSRreport.cOverrideRange, f.cmbStandRange.SelectedItem)
+            Assert.Equal(1, f.entStand.Rows.Count)
+        Finally
+            f.cmbStandRange.SelectedIndex = 0
+            f.cmbReportStand.SelectedIndex = 0
         End Try
     End Sub
 
