@@ -106,8 +106,8 @@ Public Class frmZENREMEX
             Dim sRes As String
             For Each file As String In ofd.FileNames
                 ' load the regime file
-                Dim i As Integer = file.LastIndexOf("\"c)
-                ' i is the last backslash, so the folder part keeps its trailing separator. For
+                Dim i As Integer = file.LastIndexOf(IO.Path.DirectorySeparatorChar)
+                ' i is the last separator, so the folder part keeps its trailing separator. For
                 ' example, "C:\a\b.x" gives "C:\a\" and "b.x".
                 iRes = LoadRegime(file.Substring(0, i + 1), file.Substring(i + 1))
                 sRes = iRes.ToString("0")

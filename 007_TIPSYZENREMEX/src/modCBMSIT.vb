@@ -33,7 +33,7 @@ Module modCBMSIT
     ''' </summary>
     Private Const DEFAULT_SPU_NAMES As String = _
         "SELECT tblSPUDefault.SPUID as SPUID, " & _
-            "[tblAdminBoundaryDefault].[AdminBoundaryName] || ' - ' || [tblEcoBoundaryDefault].[EcoBoundaryName] AS SPUName, " & _
+            "[tblAdminBoundaryDefault]![AdminBoundaryName] & ' - ' & [tblEcoBoundaryDefault]![EcoBoundaryName] AS SPUName, " & _
             "tblAdminBoundaryDefault.AdminBoundaryName, " & _
             "tblEcoBoundaryDefault.EcoBoundaryName " & _
         "FROM tblEcoBoundaryDefault " & _
@@ -42,7 +42,7 @@ Module modCBMSIT
                 "ON tblAdminBoundaryDefault.AdminBoundaryID = " & _
                 " tblSPUDefault.AdminBoundaryID) " & _
                 "ON tblEcoBoundaryDefault.EcoBoundaryID = tblSPUDefault.EcoBoundaryID " & _
-        "ORDER BY [tblAdminBoundaryDefault].[AdminBoundaryName] || ' - ' || [tblEcoBoundaryDefault].[EcoBoundaryName]"
+        "ORDER BY [tblAdminBoundaryDefault]![AdminBoundaryName] & ' - ' & [tblEcoBoundaryDefault]![EcoBoundaryName]"
     Private Const DEFAULT_ADMIN_NAMES As String = _
         "SELECT tblAdminBoundaryDefault.AdminBoundaryID, tblAdminBoundaryDefault.AdminBoundaryName " & _
         "FROM tblAdminBoundaryDefault"

@@ -3,14 +3,28 @@
 // They work over SQLite through Mono.Data.Sqlite: the "Data Source" of the OleDb connection
 // string names a SQLite database file (a project ".mdb" is a SQLite file made from SQL text).
 // Compiled as source into 005, where it shadows the framework's System.Data.OleDb (CS0436).
+// The Jet syntax the code's SQL uses is turned into SQLite's: [Table]![Field] into [Table].[Field]
+// and & (joining text) into ||.
 using System;
 using System.Data;
 using System.Data.Common;
 using System.IO;
+using System.Text.RegularExpressions;
 using Mono.Data.Sqlite;
 
 namespace System.Data.OleDb
 {
+    /// <summary>Jet SQL to SQLite; quoted text and [names] stay as they are.</summary>
+    internal static class Jet
+    {
+        private static readonly Regex Token = new Regex(@"'(?:[^']|'')*'|""[^""]*""|\[[^\]]*\]|!(?=\[)|&");
+
+        internal static string ToSqlite(string sql)
+        {
+            return Token.Replace(sql, m => m.Value == "!" ? "." : m.Value == "&" ? "||" : m.Value);
+        }
+    }
+
     /// <summary>A connection to the database file named by the connection string's Data Source.</summary>
     public sealed class OleDbConnection : IDisposable
     {
@@ -78,7 +92,7 @@ namespace System.Data.OleDb
         public OleDbCommand(string cmdText, OleDbConnection connection)
         {
             this.connection = connection;
-            Inner = new SqliteCommand(cmdText, connection.Inner);
+            Inner = new SqliteCommand(Jet.ToSqlite(cmdText), connection.Inner);
         }
 
         public OleDbConnection Connection
@@ -109,7 +123,7 @@ namespace System.Data.OleDb
 
         public OleDbDataAdapter(string selectCommandText, OleDbConnection selectConnection)
         {
-            Inner = new SqliteDataAdapter(selectCommandText, selectConnection.Inner);
+            Inner = new SqliteDataAdapter(Jet.ToSqlite(selectCommandText), selectConnection.Inner);
         }
 
         public int Fill(DataTable dataTable)

@@ -23,13 +23,13 @@ namespace CBMSIT.Tests
         private readonly string projectPath;
         private readonly string archivePath;
         private readonly Dictionary<string, string> inputs = new Dictionary<string, string>();
+        private readonly string eligibility = string.Join(" ", Enumerable.Repeat("-1", 21));
 
         public ProjectTests()
         {
             Directory.CreateDirectory(dir);
             projectPath = MakeDatabase("Project.mdb", "InputDB_Template.sql");
             archivePath = MakeDatabase("ArchiveIndex.mdb", "ArchiveIndex_Beta_Install.sql");
-            string eligibility = string.Join(" ", Enumerable.Repeat("-1", 21));
             WriteInput("Classifiers", "/* 'Species'\nPL 'Lodgepole pine'\nHW 'Western hemlock'\n*/\n/* 'SPU'\nPM 'British Columbia - Pacific Maritime'\n*/\n");
             WriteInput("AgeClasses", "AGEID0 0\nAGEID1 10\nAGEID2 10\nAGEID3 10\n");
             WriteInput("DisturbanceTypes", "FIRE 'Wildfire'\nCC 'Clearcut harvesting'\n");
@@ -128,6 +128,19 @@ namespace CBMSIT.Tests
             writer.AbortWrite();
         }
 
+        private ProjectCreationStatus Append()
+        {
+            CBMDBObject archive = new CBMDBObject(archivePath);
+            UserDataSet data = ReadInputs();
+            Log log = new Log();
+            ProjectCreationStatus status = new ProjectCreationStatus(log);
+            ZENREMEXProjectAppender appender = new ZENREMEXProjectAppender(data, Mapping(data), projectPath, archive,
+                frmCBMSIT.LoadDefaultRows(archive), log, status);
+            appender.Write();
+            appender.AbortWrite();
+            return status;
+        }
+
         [Fact]
         public void AppenderAddsUserDataToAnExistingProject()
         {
@@ -138,14 +151,7 @@ namespace CBMSIT.Tests
             Assert.Equal(2, inventory);
             Assert.True(growthCurves > 0 && events > 0);
 
-            CBMDBObject archive = new CBMDBObject(archivePath);
-            UserDataSet data = ReadInputs();
-            Log log = new Log();
-            ProjectCreationStatus status = new ProjectCreationStatus(log);
-            ZENREMEXProjectAppender appender = new ZENREMEXProjectAppender(data, Mapping(data), projectPath, archive,
-                frmCBMSIT.LoadDefaultRows(archive), log, status);
-            appender.Write();
-            appender.AbortWrite();
+            ProjectCreationStatus status = Append();
 
             // add-data mode keeps the project's inventory and adds the rest
             Assert.Equal(inventory, Count("tblInventory"));
@@ -156,6 +162,28 @@ namespace CBMSIT.Tests
             Assert.Equal(1, Count("tblSPU"));
             Assert.Equal(2, Count("tblDisturbanceType"));
             Assert.Contains("Generating growth curves", status.Status);
+        }
+
+        [Fact]
+        public void AppendTakesTheProjectsWildcardValues()
+        {
+            WriteNewProject();
+            WriteInput("DisturbanceEvents", "? PM FALSE 0 200 0 200 " + eligibility + " 1 3 A 40 CC 5\n");
+            Append();
+            Assert.Equal(2, Count("tblDisturbanceEvents"));
+            Assert.Equal(1, Count("tblClassifierSetValues", "ClassifierSetID = (SELECT ClassifierSetID FROM tblClassifierSets WHERE Name = '?,PM') AND ClassifierValueID = 1"));
+        }
+
+        [Fact]
+        public void AppendedInventoryFindsTheProjectsGrowthCurve()
+        {
+            WriteNewProject();
+            long lookups = Count("tblStandInitHistoricGCLookup");
+            WriteInput("Yields", "HW PM HW 0 10 60 120\n");
+            Append();
+            // the appended PL inventory takes the PL curve the project already has
+            Assert.Equal(lookups + 2, Count("tblStandInitHistoricGCLookup"));
+            Assert.Equal(2, Count("tblStandInitHistoricGCLookup", "HistoricGCID = (SELECT GCID FROM tblGC WHERE Name LIKE 'PL,PM %')"));
         }
 
         [Fact]

@@ -51,6 +51,15 @@ Public Class RegimeJobs
         Assert.Equal("P", GetUserValue(r, gidRegenMeth))
     End Sub
 
+    ''' <summary>The spatial-unit list comes from the archive index through the Jet stand-in, with the code's own SQL.</summary>
+    <Fact>
+    Public Sub LoadsSpatialUnitList()
+        Assert.True(Started)
+        Dim spus = Array.ConvertAll(GlobalVars(gidSPU).lst, Function(it) it.text & "=" & it.id)
+        Assert.Equal({"British Columbia - Boreal Cordillera=40", "British Columbia - Boreal Plains=39", "British Columbia - Montane Cordillera=42",
+                      "British Columbia - Pacific Maritime=41", "British Columbia - Taiga Plains=38"}, spus)
+    End Sub
+
     ''' <summary>Overrides in *Regime win, a district picks the spatial unit, and an unknown topic is reported.</summary>
     <Fact>
     Public Sub ReadsOverridesAndReportsUnknownTopics()

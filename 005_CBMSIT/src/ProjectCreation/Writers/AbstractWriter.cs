@@ -1,4 +1,6 @@
+using System;
 using System.Collections.Generic;
+using System.Data;
 using CBMSIT.Controllers;
 using CBMSIT.Mapping;
 using CBMSIT.UserData;
@@ -53,13 +55,25 @@ namespace CBMSIT.ProjectCreation.Writers
 
         /// <summary>
         /// The growth curve of each inventory record written so far: the inventory's classifier set
-        /// is matched against the classifier sets of the written growth curves, the most specific
-        /// (fewest wildcards) first.
+        /// is matched against the classifier sets of the written growth curves (in add-data mode also
+        /// the project's own), the most specific (fewest wildcards) first.
         /// </summary>
         protected Dictionary<int, int> GetGCIDByInventoryID()
         {
+            Dictionary<string, int> gcidByClassifier = new Dictionary<string, int>(projectCreationLookups.GCIDByClassifier);
+            if (AddDataMode)
+            {
+                foreach (DataRow gc in ProjectDataset[ZENREMEXProjectTables.tblGC].Select("GCID > 0"))
+                {
+                    string classifierSet = projectCreationLookups.ClassifierSetNamesByID[Convert.ToInt32(gc["ClassifierSetID"])];
+                    if (!gcidByClassifier.ContainsKey(classifierSet))
+                    {
+                        gcidByClassifier.Add(classifierSet, Convert.ToInt32(gc["GCID"]));
+                    }
+                }
+            }
             ClassifierTree gcTree = new ClassifierTree();
-            foreach (string classifierSet in projectCreationLookups.GCIDByClassifier.Keys)
+            foreach (string classifierSet in gcidByClassifier.Keys)
             {
                 gcTree.Add(classifierSet);
             }
@@ -74,7 +88,7 @@ namespace CBMSIT.ProjectCreation.Writers
                 }
                 foreach (int inventoryID in pair.Value)
                 {
-                    gcidByInventoryID[inventoryID] = projectCreationLookups.GCIDByClassifier[match];
+                    gcidByInventoryID[inventoryID] = gcidByClassifier[match];
                 }
             }
             return gcidByInventoryID;

@@ -189,6 +189,8 @@ namespace CBMSIT.ProjectCreation.Writers
                     int cvID = Convert.ToInt32( cvRow[ "ClassifierValueID" ] );
                     string cvName = cvRow["Name"].ToString();
                     classifierValueByClassifierIDandName[ classifierID ].Add( cvName, cvRow );
+                    if (cvName == "?")
+                        projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(cvName, cvID);
                     if (!maxClassifierValueIDbyClassifierID.ContainsKey(classifierID))
                         maxClassifierValueIDbyClassifierID.Add(classifierID, cvID);
                     if ( maxClassifierValueIDbyClassifierID[classifierID] < cvID )
