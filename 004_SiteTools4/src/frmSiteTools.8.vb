@@ -95,8 +95,8 @@ Partial Public Class frmSiteTools
 
         ' The meaning of the two inputs depends on the method. For the site methods, Var1 is age
         ' and Var2 is height. For the height methods, Var1 is age and Var2 is site index. For
-        ' AgeHeightSite, Var1 is height and Var2 is site index. Var3 is always years to breast
-        ' height.
+        ' AgeHeightSite, Var1 is height and Var2 is site index. For YearsToBH, Var2 is site index.
+        ' Var3 is always years to breast height.
         Select Case cInteractive.eICalc
             Case eICalc.SiteAgeHeightSI, eICalc.SiteAgeHeightGI
                 ' Age is stored in the slot for the currently selected age type.
@@ -110,6 +110,8 @@ Partial Public Class frmSiteTools
                 cInteractive.calcSI = s
             Case eICalc.AgeHeightSite
                 cInteractive.calcHT = v
+                cInteractive.calcSI = s
+            Case eICalc.YearsToBH
                 cInteractive.calcSI = s
         End Select
         cInteractive.calcConvert = chkConvert.Checked

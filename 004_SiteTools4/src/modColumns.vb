@@ -282,6 +282,9 @@ Module modColumns
             sb.AppendLine("SortAge=" & .bSortAge.ToString)
             sb.AppendLine("SortHeight=" & .bSortHeight.ToString)
             sb.AppendLine("SortSite=" & .bSortSite.ToString)
+            sb.AppendLine("SiteIndexEstMeth=" & Convert.ToInt32(.SiteIndexEstMeth).ToString)
+            sb.AppendLine("SiteIndexUseGI=" & .SiteIndexUseGI.ToString)
+            sb.AppendLine("SurrogatesShareGI=" & .SurrogatesShareGI.ToString)
             sb.AppendLine("")
         End With
     End Sub
@@ -503,10 +506,10 @@ Module modColumns
                                     .name = f(1)
                                     .bIntCst = Convert.ToBoolean(f(2))
                                     .bNatPla = Convert.ToBoolean(f(3))
-                                    .cSpecCurve(0, 0) = New clsSpecCurve(f(4), f(4), eRegen.PLanted, eLocation.Coast)
-                                    .cSpecCurve(0, 1) = New clsSpecCurve(f(5), f(4), eRegen.PLanted, eLocation.Interior)
-                                    .cSpecCurve(1, 0) = New clsSpecCurve(f(6), f(4), eRegen.Natural, eLocation.Coast)
-                                    .cSpecCurve(1, 1) = New clsSpecCurve(f(7), f(4), eRegen.Natural, eLocation.Interior)
+                                    .cSpecCurve(0, 0) = New clsSpecCurve(f(4), f(4), eRegen.Natural, eLocation.Coast)
+                                    .cSpecCurve(0, 1) = New clsSpecCurve(f(5), f(4), eRegen.Natural, eLocation.Interior)
+                                    .cSpecCurve(1, 0) = New clsSpecCurve(f(6), f(4), eRegen.Planted, eLocation.Coast)
+                                    .cSpecCurve(1, 1) = New clsSpecCurve(f(7), If(f(5) = "", f(4), f(5)), eRegen.Planted, eLocation.Interior)
                                 End With
                             End If
 
@@ -593,10 +596,10 @@ Module modColumns
                                         .name = f(1)
                                         .bIntCst = Convert.ToBoolean(f(2))
                                         .bNatPla = Convert.ToBoolean(f(3))
-                                        .cSpecCurve(0, 0) = New clsSpecCurve(f(4), f(4), eRegen.PLanted, eLocation.Coast)
-                                        .cSpecCurve(0, 1) = New clsSpecCurve(f(5), f(4), eRegen.PLanted, eLocation.Interior)
-                                        .cSpecCurve(1, 0) = New clsSpecCurve(f(6), f(4), eRegen.Natural, eLocation.Coast)
-                                        .cSpecCurve(1, 1) = New clsSpecCurve(f(7), f(4), eRegen.Natural, eLocation.Interior)
+                                        .cSpecCurve(0, 0) = New clsSpecCurve(f(4), f(4), eRegen.Natural, eLocation.Coast)
+                                        .cSpecCurve(0, 1) = New clsSpecCurve(f(5), f(4), eRegen.Natural, eLocation.Interior)
+                                        .cSpecCurve(1, 0) = New clsSpecCurve(f(6), f(4), eRegen.Planted, eLocation.Coast)
+                                        .cSpecCurve(1, 1) = New clsSpecCurve(f(7), If(f(5) = "", f(4), f(5)), eRegen.Planted, eLocation.Interior)
                                     End With
                                 End If
                             Case eSectTemplate.InputData
@@ -619,6 +622,7 @@ Module modColumns
             ' Unlike LoadSTI, a batch file with no [PREF] section replaces cPref with a new
             ' clsPref.
             If Not bPref Then cPref = New clsPref    'use current, setting just use current selections in windows 
+            If .cFiles.GetUpperBound(0) > -1 Then .curFileID = 0
             If bHasTemplate Then
                 .cTemplate.TemplateName = "{imported from .stb}"
                 ' Slot 0 is the blank template reserved by LoadTemplates, so the imported template

@@ -861,6 +861,7 @@ Module modSiteTools
         If bBatch Then
             frmSiteTools.tabsMain.SelectedIndex = 2
             LoadSTB(sPath & sFile)
+            frmSiteTools.ToScreen()
         Else
             frmSiteTools.tabsMain.SelectedIndex = 1
             LoadSTI(sPath & sFile)

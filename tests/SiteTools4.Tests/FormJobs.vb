@@ -224,4 +224,77 @@ Public Class FormJobs
         Assert.True(CDbl(lines(1).Substring(19)) > 0)
         Assert.Equal("SINDEX", lines(0).Substring(19).Trim)
     End Sub
+
+    <Fact>
+    Public Sub Calculator_YearsToBH_FollowsTheSiteIndexTypedIn()
+        f.tabsMain.SelectedIndex = 0
+        SelectSpecies("Fd")
+        f.cmbMethod.SelectedIndex = 3 ' Years to bh - by site index
+        Run("UpdateCalcuTable")
+        f.txtVar2.Text = "40"
+        Run("UpdateCalculator")
+        Dim y40 As Double = CDbl(f.txtOut1.Text)
+        f.txtVar2.Text = "20"
+        Run("UpdateCalculator")
+        Assert.True(CDbl(f.txtOut1.Text) > y40)
+    End Sub
+
+    ''' <summary>Output preferences kept by Save Defaults (SaveSTI) come back when the file is read.</summary>
+    <Fact>
+    Public Sub SavedPreferences_KeepEstimationAndGI()
+        Dim sti As String = Path.Combine(Path.GetTempPath(), "st4-pref.sti")
+        cPref.SiteIndexEstMeth = eEstimate.Direct
+        cPref.SiteIndexUseGI = False
+        cPref.SurrogatesShareGI = True
+        SaveSTI(sti)
+        cPref = New clsPref
+        LoadSTI(sti)
+        Assert.Equal(eEstimate.Direct, cPref.SiteIndexEstMeth)
+        Assert.False(cPref.SiteIndexUseGI)
+        Assert.True(cPref.SurrogatesShareGI)
+        cPref = New clsPref
+    End Sub
+
+    ''' <summary>A reopened species table puts the interior code, not the coast one, in the planted-interior slot.</summary>
+    <Fact>
+    Public Sub ReopenedSpeciesTable_PlantedInteriorIsInterior()
+        Dim sti As String = Path.Combine(Path.GetTempPath(), "st4-species.sti")
+        Dim stb As String = Path.ChangeExtension(sti, ".stb")
+        f.NewProject()
+        SaveSTI(sti)
+        SaveSTB(stb)
+        For Each load As Action In {Sub() LoadSTI(sti), Sub() LoadSTB(stb)}
+            load()
+            Dim fd As modSINDEXspecies.clsAllSpecies = Array.Find(modSINDEXspecies.cAllSpecies, Function(a) a.code = "Fd")
+            Assert.Equal("Fdi", fd.cSpecCurve(eRegen.Planted, eLocation.Interior).cSpec.code)
+        Next
+        f.ToScreen()
+    End Sub
+
+    ''' <summary>A batch project of two files, saved and opened again, is shown and processed.</summary>
+    <Fact>
+    Public Sub BatchProject_ReopenedIsShownAndProcessed()
+        f.tabsMain.SelectedIndex = 2
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "st4-stb")
+        Directory.CreateDirectory(dir)
+        Dim a As String = Path.Combine(dir, "a.csv"), b As String = Path.Combine(dir, "b.csv")
+        File.WriteAllText(a, "Plot,Species,BH Age,Height" & vbCrLf & "1,Fd,50,30" & vbCrLf)
+        File.WriteAllText(b, "Plot,Species,BH Age,Height" & vbCrLf & "7,Sw,60,25" & vbCrLf)
+        f.NewProject()
+        LoadTemplate(Path.Combine(BinDir, "templates", "plots.stt"), cBatch.cTemplate)
+        ReDim cBatch.cFiles(1)
+        cBatch.cFiles(0) = New clsFileInfo : cBatch.cFiles(1) = New clsFileInfo
+        f.LoadFile(a, 0)
+        f.LoadFile(b, 1)
+        cPref.Loc = cLocation(1)
+        Dim stb As String = Path.Combine(dir, "two.stb")
+        SaveSTB(stb)
+        f.NewProject()
+        f.ToScreen()
+        LoadST(stb)
+        Assert.True(f.cmdProcess.Enabled)
+        Assert.Same(cLocation(1), f.cmbLocation.SelectedItem)
+        Run("CalcBatch", cPref, False, 1)
+        Assert.Contains("7,Sw,60,25", CStr(Run("TextBatch", 1)))
+    End Sub
 End Class
