@@ -115,4 +115,12 @@ Public Class frmMonitor
         ReDim Preserve cMonitor(cMonitor.GetUpperBound(0) - 1)
         ShowMonitor()
     End Sub
+
+    Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
+        ' Mono raises no MouseClick on a ListView and ignores the ItemCheck revert, so the ticks
+        ' are taken as shown.
+        For i As Integer = 0 To lsvMonitor.Items.Count - 1
+            cMonitor(i).IsMonitoring = lsvMonitor.Items.Item(i).Checked
+        Next
+    End Sub
 End Class

@@ -707,6 +707,8 @@ Partial Public Class frmPlotsy2
         ' whatever the result.
         If f.ShowDialog <> DialogResult.Cancel Then
             UpdateMonitoring()
+            RefreshDS()
+            RefreshDSOV()
         End If
 
         f.Dispose()

@@ -889,20 +889,21 @@ Partial Public Class frmPlotsy2
 
 
 		sValue = rgkPlotsy.GetValue("DisplayMode", "").ToString
-		' An empty value leaves the toolbar buttons as they are.
+		' An empty value leaves the toolbar buttons as they are; a saved mode is set up as its
+		' button's click does.
 		If sValue = "" Then
 		Else
 			Select Case CInt(sValue)
 				Case eDisplayMode.Full
-					tsbSingle.Checked = True
+					tsbArrange_Click(tsbSingle, EventArgs.Empty)
 				Case eDisplayMode.Horizontal
-					tsbHorz.Checked = True
+					tsbArrange_Click(tsbHorz, EventArgs.Empty)
 				Case eDisplayMode.Vertical
-					tsbVert.Checked = True
+					tsbArrange_Click(tsbVert, EventArgs.Empty)
 				Case eDisplayMode.Four
-					tsbFour.Checked = True
+					tsbArrange_Click(tsbFour, EventArgs.Empty)
 				Case eDisplayMode.custom
-					tsbCustom.Checked = True
+					tsbArrange_Click(tsbCustom, EventArgs.Empty)
 			End Select
 
 		End If

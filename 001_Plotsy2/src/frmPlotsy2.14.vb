@@ -56,7 +56,7 @@ Partial Public Class frmPlotsy2
             Diagnostics.Process.Start(s)
         End If
     End Sub
-    Private Sub tsmSaveGraph_Click(sender As Object, e As EventArgs) Handles tsmSaveGraph.Click
+    Private Sub tsmSaveGraph_Click(sender As Object, e As EventArgs) Handles tsmSaveGraph.Click, tsbSaveGraph.Click
         Dim cGT As clsGraphTemplate = Nothing
         Dim cDS As clsDataSource = Nothing
         For iPage As Integer = 0 To cPages.GetUpperBound(0)

@@ -619,8 +619,12 @@ Partial Public Class frmPlotsy2
                 gPageWidth = diaPageSetup.PageSettings.PaperSize.Width * 10
                 gPageHeight = diaPageSetup.PageSettings.PaperSize.Height * 10
             End If
-
-            UpdatePanels()
+            ' A layout's own page size wins over the global one, so the chosen paper goes into
+            ' every layout; as for a new layout, the cached layouts are dropped and pages redrawn.
+            For Each cLay As clsLayout In cLayouts
+                cLay.PageWidth = gPageWidth : cLay.PageHeight = gPageHeight
+            Next
+            cmbLayout_SelectedIndexChanged(cmbLayout, EventArgs.Empty)
         End If
 
     End Sub

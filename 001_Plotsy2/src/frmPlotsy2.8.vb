@@ -425,6 +425,9 @@ Partial Public Class frmPlotsy2
         ' i below 1 covers both no selection and the first item.
         If i < 1 Then Exit Sub
         Dim sd As clsDataSource = CType(lstDataSource.Items(i), clsDataSource)
+        ' RefreshDS lists cDataSource in its order, so the two swap places there too.
+        Dim j As Integer = Array.IndexOf(cDataSource, sd), k As Integer = Array.IndexOf(cDataSource, lstDataSource.Items(i - 1))
+        cDataSource(j) = cDataSource(k) : cDataSource(k) = sd
         lstDataSource.Items.RemoveAt(i)
         lstDataSource.Items.Insert(i - 1, sd)
         lstDataSource.SelectedIndex = i - 1
@@ -435,6 +438,9 @@ Partial Public Class frmPlotsy2
         ' The last item cannot move down.
         If i < 0 OrElse i >= lstDataSource.Items.Count - 1 Then Exit Sub
         Dim sd As clsDataSource = CType(lstDataSource.Items(i), clsDataSource)
+        ' RefreshDS lists cDataSource in its order, so the two swap places there too.
+        Dim j As Integer = Array.IndexOf(cDataSource, sd), k As Integer = Array.IndexOf(cDataSource, lstDataSource.Items(i + 1))
+        cDataSource(j) = cDataSource(k) : cDataSource(k) = sd
         lstDataSource.Items.RemoveAt(i)
         lstDataSource.Items.Insert(i + 1, sd)
         lstDataSource.SelectedIndex = i + 1

@@ -212,13 +212,13 @@ Public Class frmStyle
             ' LineTypeID is a position in the DashStyle list built just above. It has to be below
             ' the item count, or setting SelectedIndex throws.
             .cmbLineStyle.SelectedIndex = LineStyle(lstLineStyles.SelectedIndex).LineTypeID
-            .numThickness.Value = LineStyle(lstLineStyles.SelectedIndex).Thickness
+            .numThickness.Value = LineStyle(lstLineStyles.SelectedIndex).Thickness / 1000
             .txtname.Text = LineStyle(lstLineStyles.SelectedIndex).name
 
 
             If .ShowDialog = DialogResult.OK Then
                 LineStyle(lstLineStyles.SelectedIndex).LineTypeID = .cmbLineStyle.SelectedIndex
-                LineStyle(lstLineStyles.SelectedIndex).LineTypename = .cmbLineStyle.SelectedText
+                LineStyle(lstLineStyles.SelectedIndex).LineTypename = .cmbLineStyle.Text
                 ' The stored thickness is the picker value times 1000, so a picker value of 0.5 is
                 ' saved as 500.
                 LineStyle(lstLineStyles.SelectedIndex).Thickness = .numThickness.Value * 1000

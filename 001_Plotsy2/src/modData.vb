@@ -366,14 +366,14 @@ Module modData
                                     Else
                                         Dim ColIDs() As String = LineBuf.Split(vbTab)
                                         ' Maps each file column to an app info column. IDs are
-                                        ' accepted only within 0 to ColAmt, the range SetColAmt
-                                        ' has just given iDStoAI from this row's width.
-                                        ' Non-numeric entries keep the identity mapping set there.
+                                        ' accepted only within the app info's columns.
+                                        ' Non-numeric entries keep the identity mapping set by
+                                        ' SetColAmt.
                                         SetColAmt(cDS, ColIDs.GetUpperBound(0))
                                         For iCol As Integer = 0 To ColIDs.GetUpperBound(0)
                                             If IsNumeric(ColIDs(iCol)) Then
                                                 Dim ID As Integer = CInt(ColIDs(iCol))
-                                                If ID >= 0 And ID <= .iDStoAI.GetUpperBound(0) Then
+                                                If ID >= 0 And ID <= .cAppInfo.cCol.GetUpperBound(0) Then
                                                     .iDStoAI(iCol) = ID
                                                 Else
                                                     .iDStoAI(iCol) = -1 'not Essential
@@ -825,7 +825,13 @@ Module modData
                                     ' but the passed app info is kept. Column lines before this
                                     ' one were resolved against whatever cAI held at that point.
                                     If cAI Is Nothing Then
-                                        cAI = LoadColumns(path, sTab(1).Trim)
+                                        If String.Compare(sTab(1).Trim, "STANDARD", True) = 0 Then
+                                            ' STANDARD uses the built-in app info, made as LoadDataSource makes it.
+                                            If cStandardAppInfo Is Nothing Then makeStandardAppInfo() : AutoLoadGraphTemplates(cStandardAppInfo)
+                                            cAI = cStandardAppInfo
+                                        Else
+                                            cAI = LoadColumns(path, sTab(1).Trim)
+                                        End If
                                         If cAI Is Nothing Then ErrMsg &= "'" & sTab(1).Trim & "' AppType in graph template not found!" & nl
                                         'changed to reload the appinfo if necessary
                                     ElseIf String.Compare(cAI.AppType, sTab(1).Trim, True) <> 0 Then
@@ -881,6 +887,7 @@ Module modData
                                     [Enum].TryParse(Of modGraph.enumSeriesType)(sTab(1), cGT.eSeriesType)
                                 Case "ShareXaxisColumn"
                                     cGT.cShareXaxisColumn = getColumn(cAI, sTab(1))
+                                    If cGT.cShareXaxisColumn Is Nothing AndAlso cAI Is cStandardAppInfo Then cGT.cShareXaxisColumn = getStandardColumn(sTab(1).Trim)
                                 Case "ThemePalette"
                                     cGT.cPaletteTheme = GetPalette(sTab(1))
                                 Case "Palette"
@@ -1112,7 +1119,8 @@ Module modData
         'add default column names etc here, before closing
         If cGT.cAppInfo Is cStandardAppInfo Then
             ' For STANDARD templates, names left in tmpColName are matched ignoring case against
-            ' the standard codes; unmatched ones stay without a column.
+            ' the standard codes; an unmatched one gets its standard column made from the code, as a
+            ' data file's *ColName makes it.
             For iCol As Integer = 0 To cGT.cColumns.GetUpperBound(0)
                 Dim cColumn As modGraph.clsColumn = cGT.cColumns(iCol)
                 If cColumn.cAppInfoCol Is Nothing AndAlso cColumn.tmpColName <> "" Then
@@ -1123,6 +1131,7 @@ Module modData
                             Exit For
                         End If
                     Next
+                    If cColumn.cAppInfoCol Is Nothing Then cColumn.cAppInfoCol = getStandardColumn(cColumn.tmpColName)
                 End If
             Next
         End If
@@ -1957,11 +1966,11 @@ Module modData
             If iAIC > Me.ColAmt Then Return ""
             If RowID < 0 Then Return ""
             If RowID > Me.RowAmt Then Return ""
-            'no need for DataIndex - accessing a standard column (Graph not RunInfo), so no lookups and variable mapped
-            If Me.cAppInfo.cLookup(iAIC).FieldType = eFieldType.lookup Then
-                Return Me.cAppInfo.cLookup(iAIC).Words(CInt(Me.Data(DS_ColID, RowID)))
+            ' As in GetValueDbl, iAIC indexes Data and the app info column indexes cLookup.
+            If Me.cAppInfo.cLookup(DS_ColID).FieldType = eFieldType.lookup Then
+                Return Me.cAppInfo.cLookup(DS_ColID).Words(CInt(Me.Data(iAIC, RowID)))
             Else
-                Return Me.Data(DS_ColID, RowID).ToString
+                Return Me.Data(iAIC, RowID).ToString
             End If
         End Function
         ''' <summary>

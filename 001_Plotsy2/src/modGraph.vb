@@ -469,7 +469,8 @@ Module modGraph
             'Saves the column title,unit, column name link 
             sb.Append(sTitle)
             sb.Append(tab)
-            sb.Append(tmpColName)
+            ' A standard column added in this session saves its code, so load can link it by code.
+            If tmpColName = "" AndAlso cAppInfoCol.cStandardLinkage IsNot Nothing Then sb.Append(cAppInfoCol.cStandardLinkage.sCode) Else sb.Append(tmpColName)
             sb.Append(tab)
             sb.Append(sUnit)
             sb.Append(tab)
@@ -487,10 +488,11 @@ Module modGraph
             sTitle = itm(0).Trim
             sUnit = itm(2).Trim
             ' For the standard app info with a saved column name, linking is deferred: cAppInfoCol
-            ' stays Nothing and tmpColName keeps the saved name.
-            If cAI Is cStandardAppInfo AndAlso itm(1) <> "" Then
+            ' stays Nothing and tmpColName keeps the saved name (the linked name when none was
+            ' saved and the standard app info has no such column yet).
+            If cAI Is cStandardAppInfo AndAlso (itm(1) <> "" OrElse getColumn(cAI, itm(3)) Is Nothing) Then
                 cAppInfoCol = Nothing
-                tmpColName = itm(1)
+                tmpColName = If(itm(1) <> "", itm(1), itm(3).Trim)
             Else
                 ' The next line dereferences the result, so a column must be found here.
                 cAppInfoCol = LookupColumn(itm(3).Trim, cAI)

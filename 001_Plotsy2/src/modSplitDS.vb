@@ -19,6 +19,7 @@ Module modSplitDS
     Friend Sub SplitByCol(ByVal cAppInfo As modAppInfo.clsAppInfo, ByVal cDS As modData.clsDataSource, ByVal cCol As modAppInfo.clsCol)
         'Used to split cDS into multiple source by lookup code (i.e. create multiple tmp srcs, one per code in use)
         Dim iCol As Integer = cCol.aiColID
+        If cDS.iAItoDS.GetUpperBound(0) = -1 Then cDS.UpdateColIndex()
         Dim iData As Integer = cDS.iAItoDS(iCol)
         'lookup column
         Dim i As Integer

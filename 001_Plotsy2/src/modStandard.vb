@@ -227,6 +227,15 @@ Module modStandard
         End With
     End Function
 
+    ''' <summary>
+    ''' The standard app info's column for a code, added as a data file's *ColName adds it when it
+    ''' is not there yet.
+    ''' </summary>
+    Friend Function getStandardColumn(ByVal code As String) As clsCol
+        Dim iCol As Integer = addStandardLinkage(getStandardLinkage(code)).iStandardColID
+        Return cStandardAppInfo.cCol(iCol)
+    End Function
+
     Friend Function getStandardLinkage(ByVal code As String) As clsStandardLinkage
         Dim vCode As String = code.Trim.ToLower
         ' legacy column renames

@@ -137,4 +137,73 @@ Public Class PlotsyTests
         Assert.Equal("[Y2Series] [Y2Unit]", cGT.cAxes(2).sTitleText)
     End Sub
 
+    <Fact>
+    Public Sub TipsyRegimeFile_ColumnsFoundByTheIdsTipsyWrites()
+        MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_rgm_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        ' The TIPSY45 layout of 002's regime files: *ColID holds TIPSY's column numbers.
+        File.WriteAllText(dir & "stand.rgm", "*AppType" & vbLf & "TIPSY45" & vbLf & "*View" & vbLf & "XAxisColID" & vbTab & "0" & vbLf &
+                          "*ColID" & vbLf & "0" & vbTab & "21" & vbTab & "215" & vbLf & "*Data" & vbLf & "50" & vbTab & "28.6" & vbTab & "0.4" & vbLf)
+        Dim cDS As clsDataSource = LoadDataSource(dir, "stand.rgm", Nothing, Nothing)   ' the column list ships beside the exe
+        Assert.Equal("Height", cDS.cAppInfo.cCol(21).name)
+        Assert.Equal(28.6, cDS.GetValueDbl(21, False, 0))
+        Assert.Equal(0.4, cDS.GetValueDbl(215, False, 0))   ' an ID past the file's own width
+    End Sub
+
+    <Fact>
+    Public Sub ImportedSource_SplitByAColumn()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_split_test.csv")
+        File.WriteAllText(f, "Plot,Species" & vbLf & "P1,Fd" & vbLf & "P2,Hw" & vbLf & "P3,Fd" & vbLf)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
+        modImport.LoadTxtFile(f, False)
+        Using frm As New frmImport
+            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
+        End Using
+        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
+            c.Process = True
+        Next
+        modImport.cTextFile.cTemplate.TemplateName = "SplitTest"
+        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        modSplitDS.SplitByCol(cDS.cAppInfo, cDS, cDS.cAppInfo.cCol(ColumnOf(cDS, "Species")))
+        Assert.Equal("Fd (2)|Hw (1)", String.Join("|", CType(modSplitDS.cSplit, Object())))
+    End Sub
+
+    <Fact>
+    Public Sub StandardTemplate_OpenedBeforeAnyData_DrawsTheDataLoadedAfter()
+        MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_grt_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "vol.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf &
+                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Series2" & vbLf &
+                          "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "Volume" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf)
+        cStandardAppInfo = Nothing                        ' first in a session: no STANDARD data loaded yet
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "vol.grt", Nothing)   ' as File > Open Graph Template
+        Assert.Same(cStandardAppInfo, cGT.cAppInfo)
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Assert.Equal(100.0, cDS.GetValueDbl(cGT.cShareXaxisColumn.aiColID, False, 10))
+        Assert.Equal(502.7, cDS.GetValueDbl(cGT.cColumns(0).cAppInfoCol.aiColID, False, 10))
+    End Sub
+
+    <Fact>
+    Public Sub LineStyleEdit_KeepsThicknessAndDashName()
+        MainForm()
+        Dim i As Integer = Array.FindIndex(modPlotsy2.LineStyle, Function(l) l.name = "Line2")   ' Dash,20 in style.txt
+        Using frm As New frmStyle, tim As New Timer With {.Interval = 200}
+            frm.Show()
+            CType(frm.Controls.Find("lstLineStyles", True)(0), ListBox).SelectedIndex = i
+            AddHandler tim.Tick, Sub()                     ' OK on the line style dialog once it shows
+                                     For Each f As Form In Application.OpenForms
+                                         If TypeOf f Is frmLineStyle Then tim.Stop() : CType(f, frmLineStyle).cmdOk.PerformClick() : Exit For
+                                     Next
+                                 End Sub
+            tim.Start()
+            GetType(frmStyle).GetMethod("EditLineStyle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+        End Using
+        Assert.Equal(20, modPlotsy2.LineStyle(i).Thickness)
+        Assert.Equal("Dash", modPlotsy2.LineStyle(i).LineTypename)
+    End Sub
+
 End Class
