@@ -159,14 +159,15 @@ namespace CBMSIT.Controllers
             object[] Parms = new object[2];
 
             Parms[0] = connectionString;
-            Parms[1] = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\\tempdb.mdb;Jet OLEDB:Engine Type=5";
+            string tempPath = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".mdb");
+            Parms[1] = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + tempPath + ";Jet OLEDB:Engine Type=5";
 
             object objJetEngine = Activator.CreateInstance(Type.GetTypeFromProgID("JRO.JetEngine"));
 
             objJetEngine.GetType().InvokeMember("CompactDatabase", BindingFlags.InvokeMethod, null, objJetEngine, Parms);
 
             File.Delete(mdwfilename);
-            File.Move("C:\\tempdb.mdb", mdwfilename);
+            File.Move(tempPath, mdwfilename);
 
             Marshal.ReleaseComObject(objJetEngine);
             objJetEngine = null;
