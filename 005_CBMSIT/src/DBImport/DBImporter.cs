@@ -725,7 +725,7 @@ namespace CBMSIT.DBImport
 
                 initInv.SpatialReference = ConvertToInt32(row[spatialref_col].ToString(), spatialref_col.ColumnName);
                 initInv.Age = ConvertToInt32(row[age_col].ToString(), age_col.ColumnName);
-                initInv.Area = ConvertToInt32(row[area_col].ToString(), area_col.ColumnName);
+                initInv.Area = (float)ConvertToDouble(row[area_col].ToString(), area_col.ColumnName);
                 initInv.CreationDisturbance = row[creationdist_col].ToString();
                 initInv.YearsSinceLUC = ConvertToInt32(row[yearslinceluc_col].ToString(), yearslinceluc_col.ColumnName);
                 initInv.VFSoilPoolC_AG = (float)ConvertToDouble(row[vfsoilpoolc_ag_col].ToString(), vfsoilpoolc_ag_col.ColumnName);
