@@ -59,7 +59,13 @@ namespace CBMSIT
                         ThreadTimeout = 0;
                         if (LogPath != "")
                         {
-                            File.AppendAllText(LogPath, FileBuffer.ToString());
+                            try
+                            {
+                                File.AppendAllText(LogPath, FileBuffer.ToString());
+                            }
+                            catch (IOException)
+                            {
+                            }
                         }
                         FileBuffer = new StringBuilder();
                     }
