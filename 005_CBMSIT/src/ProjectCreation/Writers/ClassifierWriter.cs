@@ -189,8 +189,6 @@ namespace CBMSIT.ProjectCreation.Writers
                     int cvID = Convert.ToInt32( cvRow[ "ClassifierValueID" ] );
                     string cvName = cvRow["Name"].ToString();
                     classifierValueByClassifierIDandName[ classifierID ].Add( cvName, cvRow );
-                    if (cvName == "?")
-                        projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(cvName, cvID);
                     if (!maxClassifierValueIDbyClassifierID.ContainsKey(classifierID))
                         maxClassifierValueIDbyClassifierID.Add(classifierID, cvID);
                     if ( maxClassifierValueIDbyClassifierID[classifierID] < cvID )
@@ -209,6 +207,7 @@ namespace CBMSIT.ProjectCreation.Writers
                 DataRow cRow = classifierByName[classifier_user.Name];
                 int classifierID = Convert.ToInt32(cRow["ClassifierID"]);
                 int nextClassifierValueID = maxClassifierValueIDbyClassifierID[classifierID] + 1;
+                HashSet<string> existingNamesAdded = new HashSet<string>();
                 foreach (ClassifierValue classifierValue_user in classifier_user.ClassifierValues)
                 {
                     if (!classifierValueByClassifierIDandName[classifierID].ContainsKey(classifierValue_user.Name))
@@ -230,7 +229,19 @@ namespace CBMSIT.ProjectCreation.Writers
                         // an existing classifier value in the database and this is perfectly okay. 
                         DataRow cvRow = classifierValueByClassifierIDandName[classifierID][classifierValue_user.Name];
                         projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(cvRow["Name"].ToString(), Convert.ToInt32(cvRow["ClassifierValueID"]));
+                        existingNamesAdded.Add(classifierValue_user.Name);
                     }
+                }
+                // Existing project values (including the wildcard) not listed by the user.
+                foreach (KeyValuePair<string, DataRow> existing in classifierValueByClassifierIDandName[classifierID])
+                {
+                    if (!existingNamesAdded.Contains(existing.Key))
+                        projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(existing.Key, Convert.ToInt32(existing.Value["ClassifierValueID"]));
+                }
+                // Existing project aggregates.
+                foreach (DataRow aRow in ProjectDataset[ZENREMEXProjectTables.tblClassifierAggregate].Select("ClassifierID = " + classifierID))
+                {
+                    projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(aRow["Name"].ToString(), Convert.ToInt32(aRow["AggregateID"]));
                 }
             }
             
