@@ -52,6 +52,7 @@ namespace CBMSIT.ProjectCreation.Writers
                     //
                     // Write tblClimateEffects
                     //
+                    if (SPUID == SPUIDs[0])
                     foreach (DataRow row in lookup.tblClimateEffectsDefault.Rows)
                     {
 
