@@ -28,6 +28,10 @@ namespace CBMSIT.ProjectCreation.Writers
             {
                 return 1;
             }
+            if (RightClassifierValues.Length <= mapping.SpatialUnitOptions.SPUClassifier.Index)
+            {
+                return -1;
+            }
             string LeftClassifierValue = LeftClassifierValues[mapping.SpatialUnitOptions.SPUClassifier.Index];
             string RightClassifierValue = RightClassifierValues[mapping.SpatialUnitOptions.SPUClassifier.Index];
 
