@@ -68,7 +68,6 @@ namespace CBMSIT.ProjectCreation.Writers
                     //User maps to a non forest result, so use NonForestSpeciesType instead
                     DefaultSpeciesTypeName = NonForestSpeciesType;
                 }
-                else
                 {
 
                     DataRow DefaultRow = defaultRowMapping.DefaultSpeciesTypeRowsByName[DefaultSpeciesTypeName];
