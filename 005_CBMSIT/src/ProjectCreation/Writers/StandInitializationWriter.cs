@@ -75,15 +75,22 @@ namespace CBMSIT.ProjectCreation.Writers
 				DataRow newRow = ProjectDataset[ZENREMEXProjectTables.tblStandInitDistScenarioLookup].NewRow();
 				if (!projectCreationLookups.NonForestInventory.ContainsKey(pair.Key))
 				{
-					if (pair.Value.HistoricDisturbance == null)
+					if (pair.Value.HistoricDisturbance == null || !this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup.ContainsKey(pair.Value.HistoricDisturbance))
 					{
 						newRow["HistoricDistTypeID"] = projectCreationLookups.WildFireDisturbanceTypeID;
 						newRow["LastPassDistTypeID"] = projectCreationLookups.WildFireDisturbanceTypeID;
 					}
-					else if (this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup.ContainsKey(pair.Value.HistoricDisturbance))
+					else
 					{
 						newRow["HistoricDistTypeID"] = this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup[pair.Value.HistoricDisturbance];
-						newRow["LastPassDistTypeID"] = this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup[pair.Value.MostRecentDisturbance];
+						if (pair.Value.MostRecentDisturbance != null && this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup.ContainsKey(pair.Value.MostRecentDisturbance))
+						{
+							newRow["LastPassDistTypeID"] = this.projectCreationLookups.UserDistTypeNameToDistTypeIDLookup[pair.Value.MostRecentDisturbance];
+						}
+						else
+						{
+							newRow["LastPassDistTypeID"] = projectCreationLookups.WildFireDisturbanceTypeID;
+						}
 					}
 
 					string key = newRow["HistoricDistTypeID"].ToString() + "," + newRow["LastPassDistTypeID"];
