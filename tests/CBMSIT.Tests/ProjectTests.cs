@@ -165,6 +165,14 @@ namespace CBMSIT.Tests
         }
 
         [Fact]
+        public void TransitionRemainderStaysInTheSourceSet()
+        {
+            WriteInput("TransitionRules", "PL PM FALSE -1 -1 -1 -1 CC HW PM 0 0 60\n");
+            WriteNewProject();
+            Assert.Equal(1, Count("tblTransitionRuleOptionsLookup", "ABS(Proportion - 0.4) < 0.0001 AND ClassifierSetID = (SELECT ClassifierSetID FROM tblClassifierSets WHERE Name = 'PL,PM')"));
+        }
+
+        [Fact]
         public void AppendTakesTheProjectsWildcardValues()
         {
             WriteNewProject();

@@ -103,7 +103,7 @@ namespace CBMSIT.ProjectCreation.Writers
                 }
                 else if (sum < 1)
                 {
-                    int classifierSetID = projectCreationLookups.GetClassifierSetID(classifierIndexing.GetClassifierSetName(kvp.Key.TargetClassifierValues));
+                    int classifierSetID = projectCreationLookups.GetClassifierSetID(classifierIndexing.GetClassifierSetName(kvp.Key.SourceClassifierValues));
                     DataRow row = ProjectDataset[ZENREMEXProjectTables.tblTransitionRuleOptionsLookup].NewRow();
                     row["OptionID"] = ruleID;
                     row["OptionNumber"] = colIndex;
