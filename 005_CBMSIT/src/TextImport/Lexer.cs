@@ -366,6 +366,7 @@ namespace CBMSIT.TextImport
                     Buffer.Append(currentChar);
                 } // if Char Key Lookup
             } // while chars from stream
+            this.stream.Dispose();
 
 
             // end of charactor stream

@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -9,7 +10,7 @@ namespace CBMSIT.TextImport
     /// Stream class for breaking a text stream into chars, and allowing read ahead functionality
     /// (peeking of upcoming chars in the date stream)
     /// </summary>
-    public class ReadAheadStream
+    public class ReadAheadStream : IDisposable
     {
 
         StreamReader FileStreamReader;
@@ -127,6 +128,19 @@ namespace CBMSIT.TextImport
 
             block = readAheadBlock.ToString();
             return true;
+        }
+
+
+        /// <summary>
+        /// Closes the underlying reader and stream
+        /// </summary>
+        public void Dispose()
+        {
+            if (this.FileStreamReader != null)
+            {
+                this.FileStreamReader.Dispose();
+                this.FileStreamReader = null;
+            }
         }
 
     }
