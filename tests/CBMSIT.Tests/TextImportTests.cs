@@ -80,6 +80,10 @@ namespace CBMSIT.Tests
             Assert.Single(rules);
             Assert.Equal("HW", rules[0].TargetClassifierValues[1]);
             Assert.Equal(100.0, rules[0].Percent);
+            // a rule's optional spatial reference ends its line
+            rules = importer.ParseTransitionRules(Write("spatial_transitions.txt",
+                "SW ? FALSE -1 -1 -1 -1 CC HW S1 0 0 100 4\nHW ? FALSE -1 -1 -1 -1 FIRE SW S1 0 0 100\n"));
+            Assert.Equal(new[] { 4, -1 }, rules.Select(r => r.SpatialReference));
 
             var yields = importer.ParseYields(Write("yields.txt", "! species spu leading 3 volumes\nSW S1 SW 0 50.5 120\n? ? HW 0 10 20\n"));
             Assert.Equal(2, yields.Count);

@@ -262,6 +262,8 @@ namespace CBMSIT.TextImport
                 {
                     tr.SpatialReference = Convert.ToInt32(current.Value);
                     current = lexer.GetNextToken(IsMatchClassifier);
+                    if (current.Data.Name == "CR" || current.Data.Name == "LF" || current.Data.Name == "CRLF")
+                        current = lexer.GetNextToken(true);
                 }
 
 
