@@ -273,7 +273,7 @@ Public Class DBUtil
 
         For Each row In tableSchema.Rows
 
-            tableNames.Add(row.Item(2))
+            tableNames.Add(row.Item(Numeric.SchemaTableNameIndex))
 
         Next
 
