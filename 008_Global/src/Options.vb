@@ -1979,8 +1979,8 @@ Public NotInheritable Class Options
         Set(ByVal Value As Integer)
             ' An invalid value throws, unlike ReportType and ProjectType, which trace it and
             ' keep the old value.
-            If Value < 1 OrElse Value > 10 Then
-                Throw New ArgumentOutOfRangeException(String.Format(StringUtilities.GetStringResource("Options_NG_NG_MaxViewNum"), Options.Defaults.Numeric.INPUT_SIMULATION_ID, Options.Defaults.Numeric.MAX_VIEW_NUM))
+            If Value < Options.Defaults.Numeric.MIN_VIEW_NUM OrElse Value > Options.Defaults.Numeric.MAX_VIEW_NUM Then
+                Throw New ArgumentOutOfRangeException(String.Format(StringUtilities.GetStringResource("Options_NG_NG_MaxViewNum"), Options.Defaults.Numeric.MIN_VIEW_NUM, Options.Defaults.Numeric.MAX_VIEW_NUM))
             End If
             setOption("MaxViewNum", Value)
         End Set
@@ -2132,13 +2132,12 @@ Public NotInheritable Class Options
 
     Public Property DMEdefaultView() As Integer
         Get
-            ' The default 1 equals Defaults.Numeric.DME_LIST_VIEW.
-            Return CType(GetOptionOrUseDefault("DMEdefaultView", Options.Defaults.Numeric.INPUT_SIMULATION_ID), Integer)
+            Return CType(GetOptionOrUseDefault("DMEdefaultView", Options.Defaults.Numeric.DME_LIST_VIEW), Integer)
         End Get
         Set(ByVal Value As Integer)
             ' Anything other than 1 (list) or 2 (grid) is turned into 1 instead of being
             ' rejected.
-            If Value <> 1 And Value <> 2 Then Value = 1
+            If Value <> Options.Defaults.Numeric.DME_LIST_VIEW And Value <> Options.Defaults.Numeric.DME_GRID_VIEW Then Value = Options.Defaults.Numeric.DME_LIST_VIEW
             setOption("DMEdefaultView", Value)
         End Set
     End Property
