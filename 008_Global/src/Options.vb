@@ -1066,13 +1066,13 @@ Public NotInheritable Class Options
         ' as they were.
         If currentDbConnection Is Nothing Then Return
         '======define the value for the categories==============================================================================================
-        fillDefinitions(nodeAsmp(0), GetNodeRows(DBName.TBL_RUN_BIO_CONV_SCENARIO, "Select RunBiomassConversionScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(1), GetNodeRows(DBName.TBL_RUN_BIO_TURN_SCENARIO, "Select RunBiomassTurnoverScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(2), GetNodeRows(DBName.TBL_RUN_CLIMATE_SCENARIO, "Select RunClimateScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(3), GetNodeRows(DBName.TBL_RUN_DIST_MAN_SCENARIO, "Select RunDisturbanceScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(4), GetNodeRows(DBName.TBL_RUN_DM_SCENARIO, "Select RunDMScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(5), GetNodeRows(DBName.TBL_RUN_DOM_TURN_SCENARIO, "Select RunDOMTurnoverScenarioID, Name from "))
-        fillDefinitions(nodeAsmp(6), GetNodeRows(DBName.TBL_RUN_GROWTH_SCENARIO, "Select RunGrowthScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.BIOMASS_CONVERSION), GetNodeRows(DBName.TBL_RUN_BIO_CONV_SCENARIO, "Select RunBiomassConversionScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.BIOMASS_TURNOVER), GetNodeRows(DBName.TBL_RUN_BIO_TURN_SCENARIO, "Select RunBiomassTurnoverScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.CLIMATE), GetNodeRows(DBName.TBL_RUN_CLIMATE_SCENARIO, "Select RunClimateScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.DISTURBANCE), GetNodeRows(DBName.TBL_RUN_DIST_MAN_SCENARIO, "Select RunDisturbanceScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.DIST_MATRIX), GetNodeRows(DBName.TBL_RUN_DM_SCENARIO, "Select RunDMScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.DOM_TURNOVER), GetNodeRows(DBName.TBL_RUN_DOM_TURN_SCENARIO, "Select RunDOMTurnoverScenarioID, Name from "))
+        fillDefinitions(nodeAsmp(XmlUtil.GROWTH), GetNodeRows(DBName.TBL_RUN_GROWTH_SCENARIO, "Select RunGrowthScenarioID, Name from "))
         '======================================================================================================================================
         currentDbConnection.Close()
 
