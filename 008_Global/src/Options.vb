@@ -791,13 +791,13 @@ Public NotInheritable Class Options
         Dim optionInfoType As Type = GetType(OptionNodes)
         Dim optionsName As System.Reflection.FieldInfo
         Dim optionFields() As System.Reflection.FieldInfo = optionInfoType.GetFields
-        Dim tempOptionI As Type = GetType(Options)
+        Dim optionsType As Type = GetType(Options)
         Dim currentOption As String = ""
 
         For Each optionsName In optionFields
             ' GetValue(Nothing) works because the fields are Const and so shared.
             currentOption = optionsName.GetValue(Nothing)
-            Dim myProperty As System.Reflection.PropertyInfo = tempOptionI.GetProperty(currentOption)
+            Dim myProperty As System.Reflection.PropertyInfo = optionsType.GetProperty(currentOption)
             Dim value As String = ""
             If Not myProperty Is Nothing Then
                 ' Reading the property runs its getter. A value already present in either
@@ -817,9 +817,9 @@ Public NotInheritable Class Options
     End Sub
 
     Private Sub setOptionAttribute(ByRef tempnode As XmlNode, ByRef attributeValue As String)
-        Dim mapsp As XmlAttribute = projectXmlDoc.CreateAttribute("value")
-        tempnode.Attributes.Append(mapsp)
-        mapsp.Value = attributeValue
+        Dim valueAttr As XmlAttribute = projectXmlDoc.CreateAttribute("value")
+        tempnode.Attributes.Append(valueAttr)
+        valueAttr.Value = attributeValue
 
     End Sub
 
@@ -925,17 +925,17 @@ Public NotInheritable Class Options
             ' Scenario keys are read by column name, so every run row needs all seven
             ' Run...ScenarioID columns. The id and name come from the first two columns of
             ' "Select *".
-            Dim podID As Integer = CInt(row("RunDisturbanceScenarioID"))
-            addSimRunStandEntry(par, podID, DBName.TBL_RUN_DIST_MAN_SCENARIO, "Disturbance")
+            Dim disturbanceID As Integer = CInt(row("RunDisturbanceScenarioID"))
+            addSimRunStandEntry(par, disturbanceID, DBName.TBL_RUN_DIST_MAN_SCENARIO, "Disturbance")
 
-            Dim ecoID As Integer = CInt(row("RunGrowthScenarioID"))
-            addSimRunStandEntry(par, ecoID, DBName.TBL_RUN_GROWTH_SCENARIO, "Growth")
+            Dim growthID As Integer = CInt(row("RunGrowthScenarioID"))
+            addSimRunStandEntry(par, growthID, DBName.TBL_RUN_GROWTH_SCENARIO, "Growth")
 
-            Dim eimID As Integer = CInt(row("RunClimateScenarioID"))
-            addSimRunStandEntry(par, eimID, DBName.TBL_RUN_CLIMATE_SCENARIO, "Climate")
+            Dim climateID As Integer = CInt(row("RunClimateScenarioID"))
+            addSimRunStandEntry(par, climateID, DBName.TBL_RUN_CLIMATE_SCENARIO, "Climate")
 
-            Dim gycID As Integer = CInt(row("RunBiomassConversionScenarioID"))
-            addSimRunStandEntry(par, gycID, DBName.TBL_RUN_BIO_CONV_SCENARIO, "Biomass_Conversion")
+            Dim bioConvID As Integer = CInt(row("RunBiomassConversionScenarioID"))
+            addSimRunStandEntry(par, bioConvID, DBName.TBL_RUN_BIO_CONV_SCENARIO, "Biomass_Conversion")
 
             Dim biomT As Integer = CInt(row("RunBiomassTurnoverScenarioID"))
             addSimRunStandEntry(par, biomT, DBName.TBL_RUN_BIO_TURN_SCENARIO, "Biomass_Turnover")
@@ -971,14 +971,14 @@ Public NotInheritable Class Options
 
             ' Stand rows are read for the same scenario columns as runs except disturbance, so
             ' the stand table must carry these Run...ScenarioID columns.
-            Dim ecoID As Integer = CInt(row("RunGrowthScenarioID"))
-            addSimRunStandEntry(par, ecoID, DBName.TBL_RUN_GROWTH_SCENARIO, "Growth")
+            Dim growthID As Integer = CInt(row("RunGrowthScenarioID"))
+            addSimRunStandEntry(par, growthID, DBName.TBL_RUN_GROWTH_SCENARIO, "Growth")
 
-            Dim eimID As Integer = CInt(row("RunClimateScenarioID"))
-            addSimRunStandEntry(par, eimID, DBName.TBL_RUN_CLIMATE_SCENARIO, "Climate")
+            Dim climateID As Integer = CInt(row("RunClimateScenarioID"))
+            addSimRunStandEntry(par, climateID, DBName.TBL_RUN_CLIMATE_SCENARIO, "Climate")
 
-            Dim gycID As Integer = CInt(row("RunBiomassConversionScenarioID"))
-            addSimRunStandEntry(par, gycID, DBName.TBL_RUN_BIO_CONV_SCENARIO, "Biomass_Conversion")
+            Dim bioConvID As Integer = CInt(row("RunBiomassConversionScenarioID"))
+            addSimRunStandEntry(par, bioConvID, DBName.TBL_RUN_BIO_CONV_SCENARIO, "Biomass_Conversion")
 
             Dim biomT As Integer = CInt(row("RunBiomassTurnoverScenarioID"))
             addSimRunStandEntry(par, biomT, DBName.TBL_RUN_BIO_TURN_SCENARIO, "Biomass_Turnover")
@@ -1438,13 +1438,13 @@ Public NotInheritable Class Options
     Public Shared ReadOnly Property DefaultProjectFilePath() As String
         Get
             ' This is the path to the projects directories.
-            Dim deltaStartupPath As String = StartupPath
-            If EqualsBuildTempPath(deltaStartupPath) Then
+            Dim appStartupPath As String = StartupPath
+            If EqualsBuildTempPath(appStartupPath) Then
                 'if we're temporarily running from our designated build directory, ignore it
                 Return _defaultZenremexProjectFilePath
             Else
                 ' ZENREMEXToolbox.xml and the default Global.cbmproj both live in this directory.
-                Return deltaStartupPath
+                Return appStartupPath
             End If
 
         End Get
