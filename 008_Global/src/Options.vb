@@ -496,7 +496,7 @@ Public NotInheritable Class Options
         ' This check runs before the extension is forced, and Option Compare Text makes it
         ' case-insensitive. Passing C:\P\a.xml while C:\P\a.cbmproj is loaded does not match
         ' here, so the file is loaded again.
-        If CStr(ProjectFile) = xmlFilePath Then
+        If ProjectFile = xmlFilePath Then
             ' The option file has already been set up for the specified project file so
             ' there is no need to set it up again.
             Return
@@ -605,7 +605,7 @@ Public NotInheritable Class Options
         If Not viewRegkey Is Nothing Then
             viewRegkey.Close()
         Else
-            Dim registHandler As RegistryKey = Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
+            Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
         End If
     End Sub
 #End Region
@@ -1276,7 +1276,7 @@ Public NotInheritable Class Options
         XmlUtil.AddXmlNewLine(projectXmlDoc, par, 3 * XmlUtil.INDENT)
         ' Readers find this element under the name Simulaiton_Options, exactly as written
         ' here.
-        Dim result As XmlNode = XmlUtil.AddXmlElement(projectXmlDoc, par, "Simulaiton_Options")
+        XmlUtil.AddXmlElement(projectXmlDoc, par, "Simulaiton_Options")
 
     End Sub
 
@@ -1879,7 +1879,7 @@ Public NotInheritable Class Options
 
                 Return defaultViews
             Else
-                Dim viewRegistHandler As RegistryKey = Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
+                Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
             End If
 
             Return Nothing
@@ -1910,7 +1910,7 @@ Public NotInheritable Class Options
 
                 Return defaultViews
             Else
-                Dim viewRegistHandler As RegistryKey = Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
+                Registry.CurrentUser.CreateSubKey(_defaultPathOfViewsInRegistry)
             End If
 
             ' Exit Property leaves the result Nothing, matching what Views returns for a
