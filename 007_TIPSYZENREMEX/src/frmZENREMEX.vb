@@ -21,7 +21,7 @@ Public Class frmZENREMEX
         ' This deletes every file with the regime extension in pathTemp, loaded or not.
         If OnExitDeleteTemp Then
             Dim fln, fls() As String
-            fls = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(1))
+            fls = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(eFileType.Regime))
             For Each fln In fls
                 IO.File.Delete(fln)
             Next
@@ -35,7 +35,7 @@ Public Class frmZENREMEX
         LoadCBMdata()                               ' load ecozones, habitats, disturbance types, etc. from ZENREMEX database
         PopulateData()                              ' populates the combo/list boxes with loaded ZENREMEX data
         If OnLoadOpenFiles Then         ' the user chose to load old TIPSY-ZENREMEX temp files on open
-            Dim fls As String() = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(1))
+            Dim fls As String() = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(eFileType.Regime))
             Dim fs As Integer
             For fs = 0 To fls.GetUpperBound(0)
                 ' Only the file name is kept (under Mono the folder part need not be pathTemp's
@@ -97,7 +97,7 @@ Public Class frmZENREMEX
 
     Private Sub tsbLoadRegime_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbLoadRegime.Click, tsmLoadRegime.Click
         Dim ofd As New OpenFileDialog
-        ofd.Filter = "Regime File (*" & ExtFileName(1) & ")|*" & ExtFileName(1)
+        ofd.Filter = "Regime File (*" & ExtFileName(eFileType.Regime) & ")|*" & ExtFileName(eFileType.Regime)
         ofd.Multiselect = True 'allow multiple files to be selected
         ofd.FilterIndex = 1
         ofd.InitialDirectory = pathUser
@@ -172,7 +172,7 @@ Public Class frmZENREMEX
     ''' </summary>
     Private Sub watchTemp_Created(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles watchTemp.Created
         ' add file the temp folder, if it is one of ours...
-        If e.Name.EndsWith(ExtFileName(1)) Then
+        If e.Name.EndsWith(ExtFileName(eFileType.Regime)) Then
             If WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
             Me.BringToFront()
             Dim fls(0) As String
