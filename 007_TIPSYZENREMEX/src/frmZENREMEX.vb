@@ -145,10 +145,10 @@ Public Class frmZENREMEX
             SetCombo(cmbUNFCCC, GetUserValue(cRGM(ID), gidUNFCCC))
             SetCombo(cmbDistHistoric, GetUserValue(cRGM(ID), gidDistHistoric))
             SetCombo(cmbDistRecent, GetUserValue(cRGM(ID), gidDistRecent))
-            Dim studyTable As String = GetUserValue(cRGM(ID), gidArea)
+            Dim areaText As String = GetUserValue(cRGM(ID), gidArea)
             ' check if area is numeric prior to trying to convert it
-            If IsNumeric(studyTable) Then
-                numArea.Value = Convert.ToDecimal(studyTable)
+            If IsNumeric(areaText) Then
+                numArea.Value = Convert.ToDecimal(areaText)
             End If
             ' Convert.ToDecimal throws on non-numeric text, and Value throws outside 0 to 500.
             numAgeCurrent.Value = Convert.ToDecimal(GetUserValue(cRGM(ID), gidAgeCurrent))

@@ -140,13 +140,13 @@ Partial Module modRegime
     ''' </summary>
     Friend Function LoadRegimeFromTemp(ByVal path As String, Filename As String) As Integer
         Dim ArrayOfLine() As String
-        Dim dtSart As Date = Now
+        Dim dtStart As Date = Now
         Do
             Try
                 ArrayOfLine = System.IO.File.ReadAllLines(path & Filename, System.Text.Encoding.UTF7)
                 Exit Do
             Catch ex As Exception
-                If (Now - dtSart).TotalSeconds > 10.0 Then
+                If (Now - dtStart).TotalSeconds > 10.0 Then
                     MessageBox.Show("File was not readable after 10 seconds" & vbCrLf & ex.Message)
                     Return -1
                 End If
