@@ -1,4 +1,4 @@
-' frmInput: the one-line input dialog behind gInputBox (modPlotsy2.vb, frmPlotsy2.8.vb), missing from the
+' frmInput: the one-line input dialog behind gInputBox (modPlotsy2.vb, frmPlotsy2.PagePanels.vb), missing from the
 ' first commit and written for this port: a caption label, a text box and OK/Cancel.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmInput
