@@ -134,8 +134,8 @@ Public Class frmData
                 If curDataSource.ColImported(iDSCol) > 0 Then
                     Dim iAppInfoCol As Integer = curDataSource.iDStoAI(iDSCol)
                     iC += 1
-                    ' A stored value of -100000000.0 is shown as "--" rather than as a number.
-                    If curDataSource.Data(iDSCol, iDSRow) = -100000000.0 Then
+                    ' A stored BADVAL is shown as "--" rather than as a number.
+                    If curDataSource.Data(iDSCol, iDSRow) = BADVAL Then
                         grdData.Rows(iDSRow).Cells(iC).Value = "--"
                     Else
                         If curDataSource.cAppInfo.cLookup(iAppInfoCol).FieldType = modAppInfo.eFieldType.lookup Then
@@ -230,7 +230,7 @@ Public Class frmData
                             If iC <> 0 Then
                                 s &= delim
                             End If
-                            If cDS.Data(iDSCol, iDSRow) = -100000000.0 Then
+                            If cDS.Data(iDSCol, iDSRow) = BADVAL Then
                                 s &= "--"
                             Else
                                 If cDS.cAppInfo.cLookup(iAppInfoCol).FieldType = modAppInfo.eFieldType.lookup Then

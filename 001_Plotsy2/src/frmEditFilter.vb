@@ -91,8 +91,8 @@ Public Class frmEditFilter
                     cSplit(n).count = 0
                 Next
                 For r As Integer = 0 To cDS.Data.GetUpperBound(1)
-                    ' Cells equal to -100000000.0 are not counted.
-                    If cDS.Data(cCol.aiColID, r) <> -100000000.0 Then
+                    ' Cells equal to BADVAL are not counted.
+                    If cDS.Data(cCol.aiColID, r) <> BADVAL Then
                         cSplit(CInt(cDS.Data(cCol.aiColID, r))).count += 1
                     End If
                 Next
@@ -103,7 +103,7 @@ Public Class frmEditFilter
                 Dim count As Integer
                 Dim last As Integer
                 For r As Integer = 0 To cDS.Data.GetUpperBound(1)
-                    If cDS.Data(cCol.aiColID, r) <> -100000000.0 Then
+                    If cDS.Data(cCol.aiColID, r) <> BADVAL Then
                         dTmp(r) = cDS.Data(cCol.aiColID, r)
                     End If
                 Next

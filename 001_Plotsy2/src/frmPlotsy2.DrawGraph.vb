@@ -161,9 +161,9 @@ Partial Public Class frmPlotsy2
 
                             Dim tSngle As Single
                             For Each cPnt As clsGPoint In cPT.cPoint
-                                ' -1E8 in either coordinate marks a point that has no value, so it
+                                ' BADVAL in either coordinate marks a point that has no value, so it
                                 ' is not drawn.
-                                If cPnt.x <> -100000000.0 AndAlso cPnt.y <> -1.0E+08 Then
+                                If cPnt.x <> BADVAL AndAlso cPnt.y <> BADVAL Then
                                     ' Marker radius grows with the point's size. For example,
                                     ' iShapeSize 10, size 5 and sizMax 20 give 2.5 pixels, so a
                                     ' 5-pixel circle.

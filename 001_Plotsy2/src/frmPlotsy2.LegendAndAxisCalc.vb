@@ -400,8 +400,8 @@ Partial Public Class frmPlotsy2
         Dim FirstTime As Boolean = True
         Dim n2 As Integer, tmppt As clsGPoint, tmpL As clsGLine, tmpBar As clsGBar
         For Each tmppt In cP.cPoint
-            ' A coordinate equal to -100000000 removes that point from the range.
-            If tmppt.x <> -100000000 AndAlso tmppt.y <> -100000000 Then
+            ' A coordinate equal to BADVAL removes that point from the range.
+            If tmppt.x <> BADVAL AndAlso tmppt.y <> BADVAL Then
                 If FirstTime Then
                     cP.xMin = tmppt.x
                     cP.xMax = tmppt.x
@@ -422,19 +422,19 @@ Partial Public Class frmPlotsy2
         Next
         For Each tmpL In cP.cLine
             For n2 = 0 To tmpL.x.GetUpperBound(0)
-                If tmpL.x(n2) <> -100000000 Then
+                If tmpL.x(n2) <> BADVAL Then
                     If FirstTime Then
                         cP.xMin = tmpL.x(n2)
                         cP.xMax = tmpL.x(n2)
                         ' When the first usable line x has no y1, the y range is not seeded here.
                         ' It may then keep values from an earlier calculation until a later y1 or
                         ' y2 replaces them.
-                        If tmpL.y1(n2) <> -100000000 Then
+                        If tmpL.y1(n2) <> BADVAL Then
                             cP.yMin = tmpL.y1(n2)
                             cP.yMax = tmpL.y1(n2)
                         End If
                         ' y2 is optional. An empty y2 array means the line has a single y series.
-                        If tmpL.y2.GetUpperBound(0) > -1 AndAlso tmpL.y2(n2) <> -100000000 Then
+                        If tmpL.y2.GetUpperBound(0) > -1 AndAlso tmpL.y2(n2) <> BADVAL Then
                             If cP.yMin > tmpL.y2(n2) Then cP.yMin = tmpL.y2(n2)
                             If cP.yMax < tmpL.y2(n2) Then cP.yMax = tmpL.y2(n2)
                         End If
@@ -442,12 +442,12 @@ Partial Public Class frmPlotsy2
                     Else
                         If cP.xMin > tmpL.x(n2) Then cP.xMin = tmpL.x(n2)
                         If cP.xMax < tmpL.x(n2) Then cP.xMax = tmpL.x(n2)
-                        If tmpL.y1(n2) <> -100000000 Then
+                        If tmpL.y1(n2) <> BADVAL Then
                             If cP.yMin > tmpL.y1(n2) Then cP.yMin = tmpL.y1(n2)
                             If cP.yMax < tmpL.y1(n2) Then cP.yMax = tmpL.y1(n2)
                         End If
 
-                        If tmpL.y2.GetUpperBound(0) > -1 AndAlso tmpL.y2(n2) <> -100000000 Then
+                        If tmpL.y2.GetUpperBound(0) > -1 AndAlso tmpL.y2(n2) <> BADVAL Then
                             If cP.yMin > tmpL.y2(n2) Then cP.yMin = tmpL.y2(n2)
                             If cP.yMax < tmpL.y2(n2) Then cP.yMax = tmpL.y2(n2)
                         End If
@@ -456,7 +456,7 @@ Partial Public Class frmPlotsy2
             Next
         Next
         For Each tmpBar In cP.cBar
-            If tmpBar.group <> -100000000 AndAlso tmpBar.val <> -100000000 Then
+            If tmpBar.group <> BADVAL AndAlso tmpBar.val <> BADVAL Then
                 If FirstTime Then
                     cP.xMin = tmpBar.group
                     ' A bar occupies its group slot from group to group + 1, so group 3 widens the

@@ -257,8 +257,8 @@ Partial Public Class frmPlotsy2
                     For Each cp3 In edtPage.cParts ' for each part
                         For Each clp As clsSelected In cp3.cSelected ' for each selected point
                             cf = cf + 1
-                            ' -100000000 marks a missing value and is shown as an empty cell.
-                            If clp.cDS.Data(clp.cDS.iAItoDS(aic), clp.rw) = -100000000 Then
+                            ' BADVAL marks a missing value and is shown as an empty cell.
+                            If clp.cDS.Data(clp.cDS.iAItoDS(aic), clp.rw) = BADVAL Then
                                 cd(cf) = Nothing
                             Else
                                 If .cLookup(aic).Words.Count() = 0 Then

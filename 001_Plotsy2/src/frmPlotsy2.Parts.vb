@@ -65,11 +65,11 @@ Partial Public Class frmPlotsy2
             ' the used length when the segment closes.
             Dim iXstep As Integer = 1000
             For jj = 0 To cDS.Data.GetUpperBound(1)
-                ' Rows whose shared x or this column's value reads as -100000000 are skipped,
+                ' Rows whose shared x or this column's value reads as BADVAL are skipped,
                 ' which also breaks the line there.
                 If curGT.cShareXaxisColumn Is Nothing Then
-                ElseIf cDS.getvaluedbl(curGT.cShareXaxisColumn.aiColID, False, jj) = -100000000 Then
-                ElseIf cDS.getvaluedbl(curGT.cColumns(ii).cAppInfoCol.aiColID, False, jj) = -100000000 Then
+                ElseIf cDS.getvaluedbl(curGT.cShareXaxisColumn.aiColID, False, jj) = BADVAL Then
+                ElseIf cDS.getvaluedbl(curGT.cColumns(ii).cAppInfoCol.aiColID, False, jj) = BADVAL Then
                 Else
                     Dim ibreak As Boolean = False
                     ' A row is kept only if every row filter accepts it; all filters run even

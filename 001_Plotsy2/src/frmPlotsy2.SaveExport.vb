@@ -665,8 +665,8 @@ SkipAdd:
                             ai = cDS.iDStoAI(i)
                             dis += 1
                             If dis <> 0 Then s &= del
-                            ' -100000000.0 marks a missing value and is exported as "--".
-                            If cDS.Data(i, j) = -100000000.0 Then
+                            ' BADVAL marks a missing value and is exported as "--".
+                            If cDS.Data(i, j) = BADVAL Then
                                 s &= "--"
                             ElseIf cDS.cAppInfo.cLookup(ai).FieldType = eFieldType.lookup Then
                                 ' For lookup fields, the stored number is an index into the word
