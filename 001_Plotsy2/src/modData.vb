@@ -984,10 +984,10 @@ Module modData
                                         bSeriesLvl = True
                                     End If
                                 Case "Bar"
-                                    If cGT.eSeriesType = 0 Then cGT.eSeriesType = modGraph.enumSeriesType.Bar
+                                    If cGT.eSeriesType = modGraph.enumSeriesType.notset Then cGT.eSeriesType = modGraph.enumSeriesType.Bar
                                     bSeriesLvl = True
                                 Case "Cluster"
-                                    If cGT.eSeriesType = 0 Then cGT.eSeriesType = modGraph.enumSeriesType.Bar
+                                    If cGT.eSeriesType = modGraph.enumSeriesType.notset Then cGT.eSeriesType = modGraph.enumSeriesType.Bar
                                 Case "Column", "Theme"
 
                                 Case Else
