@@ -716,23 +716,23 @@ Public Class frmImport
         Dim nc As Integer
 
         With cTextFile.cTemplate
-            Dim magic1() As Integer = {}
+            Dim nonBlankCount() As Integer = {}
             For l As Integer = .RowFirst To cTextFile.DataRows.GetUpperBound(0)
                 Dim ch() As Char = cTextFile.DataRows(l).ToCharArray
-                If magic1.GetUpperBound(0) < ch.GetUpperBound(0) Then
-                    ReDim Preserve magic1(ch.GetUpperBound(0))
+                If nonBlankCount.GetUpperBound(0) < ch.GetUpperBound(0) Then
+                    ReDim Preserve nonBlankCount(ch.GetUpperBound(0))
                 End If
                 For j As Integer = 0 To ch.GetUpperBound(0)
-                    If Not ch(j) = " " Then magic1(j) += 1
+                    If Not ch(j) = " " Then nonBlankCount(j) += 1
                 Next
             Next
             ReDim .cColumns(-1)
             st = 0
             nc = 1
-            For j As Integer = 0 To magic1.GetUpperBound(0)
+            For j As Integer = 0 To nonBlankCount.GetUpperBound(0)
                 If st = -1 Then
-                    If magic1(j) > nc Then st = j
-                ElseIf magic1(j) <= nc Then
+                    If nonBlankCount(j) > nc Then st = j
+                ElseIf nonBlankCount(j) <= nc Then
                     ' Requires at least two positions. Example: a run over positions 3 to 8 gives
                     ' AddColumn(3, 8), a 6-character column.
                     If st < j - 1 Then
@@ -742,7 +742,7 @@ Public Class frmImport
                 End If
             Next
             If st <> -1 Then
-                AddColumn(st, magic1.GetUpperBound(0), False)
+                AddColumn(st, nonBlankCount.GetUpperBound(0), False)
             End If
         End With
     End Sub

@@ -592,7 +592,7 @@ Partial Public Class frmPlotsy2
 
                 'Determine the total number of pages
 
-                Dim uprole As Int32 = cPages.GetUpperBound(0)
+                Dim lastBasePage As Int32 = cPages.GetUpperBound(0)
 
                 Dim nPagesBase As Int32 = cPages.GetLength(0)
                 Dim nPagesOV As Int32 = lstDataSourceOV.SelectedItems.Count
@@ -608,9 +608,9 @@ Partial Public Class frmPlotsy2
                 'N in overlay
 
                 Dim DSPageIncNew As Int32
-                DSPageIncNew = uprole
+                DSPageIncNew = lastBasePage
 
-                For i = 0 To uprole
+                For i = 0 To lastBasePage
                     'First create the 2nd through Nth pages based on page i
                     For iov = 1 To nPagesOV - 1
                         DSPageIncNew += 1

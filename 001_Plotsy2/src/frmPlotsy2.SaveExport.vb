@@ -510,7 +510,7 @@ SkipAdd:
                     Dim g As Graphics
                     Dim re As Rectangle
                     Dim mf As Imaging.Metafile
-                    Dim gold As Graphics
+                    Dim oldG As Graphics
 
                     g = CreateGraphics()
                     re = New Rectangle(0, 0, cPG.cPanel.pnl.Width, cPG.cPanel.pnl.Height)
@@ -518,7 +518,7 @@ SkipAdd:
 
                     ' The page draws through cPG.g, so it is pointed at the metafile for the EMF
                     ' pass and put back afterwards.
-                    gold = cPG.g
+                    oldG = cPG.g
 
                     Dim oldusefullalpha As Boolean = useAlphaOnSolidFills
                     ' Alpha on solid fills is switched off only while drawing the metafile, and
@@ -532,7 +532,7 @@ SkipAdd:
                     g.ReleaseHdc()
                     g.Dispose()
                     cPG.g.Dispose()
-                    cPG.g = gold
+                    cPG.g = oldG
                     useAlphaOnSolidFills = oldusefullalpha
                 Case 3
                     RedrawImage(cPG)

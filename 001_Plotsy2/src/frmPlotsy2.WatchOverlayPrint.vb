@@ -30,14 +30,14 @@ Partial Public Class frmPlotsy2
 
 		Dim iNewDSAmt As Int32
 
-		Dim myTest() As String
+		Dim existingFiles() As String
 
 		iNewDSAmt = 0
 
 		' Files already in the folder are loaded before the watcher starts; afterwards only
 		' Created and Renamed events bring in changes.
-		myTest = Directory.GetFiles(cMon.Folder, cMon.Filter)
-		For Each filename In myTest
+		existingFiles = Directory.GetFiles(cMon.Folder, cMon.Filter)
+		For Each filename In existingFiles
 
 
 			If cMon.cInputTemplate Is Nothing Then

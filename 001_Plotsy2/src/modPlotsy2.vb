@@ -617,18 +617,18 @@ Module modPlotsy2
                brsh = Brushes.Black
             End If
             e.Graphics.DrawString("ABCD", .fnt, brsh, New RectangleF(e.Bounds.X, e.Bounds.Y, 50, e.Bounds.Height))
-            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + DefaultRowInc, e.Bounds.Y + 5, e.Bounds.Width, e.Bounds.Height))
+            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y + 5, e.Bounds.Width, e.Bounds.Height))
             e.DrawFocusRectangle()
          End With
       End If
    End Sub
 
    ''' <summary>
-   ''' DefaultRowInc is the left offset of the text in each list entry, leaving room for the
+   ''' ListTextOffset is the left offset of the text in each list entry, leaving room for the
    ''' preview.
    ''' </summary>
    Const DefaultRowAmt As Int32 = 350
-   Const DefaultRowInc As Int32 = 50
+   Const ListTextOffset As Int32 = 50
 
    Friend Function NextShape(iShp As Int32, offset As Int32) As Int32
       If iShp <= 0 Then Return 0
@@ -719,7 +719,7 @@ Module modPlotsy2
             name = "Font"
          End If
          If ShapeID And eShape.filled Then name &= " Filled"
-         e.Graphics.DrawString(name, e.Font, brsh, New RectangleF(e.Bounds.X + DefaultRowInc, e.Bounds.Y, e.Bounds.Width - DefaultRowInc, e.Bounds.Height))
+         e.Graphics.DrawString(name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y, e.Bounds.Width - ListTextOffset, e.Bounds.Height))
          e.DrawFocusRectangle()
       End If
    End Sub
@@ -741,7 +741,7 @@ Module modPlotsy2
             Dim rr As New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, 47, e.Bounds.Height - 3)
             e.Graphics.FillRectangle(New SolidBrush(.SolidColour), rr)
             e.Graphics.DrawRectangle(pen, rr)
-            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + DefaultRowInc, e.Bounds.Y, e.Bounds.Width - DefaultRowInc, e.Bounds.Height))
+            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y, e.Bounds.Width - ListTextOffset, e.Bounds.Height))
             e.DrawFocusRectangle()
          End With
       End If
@@ -765,7 +765,7 @@ Module modPlotsy2
             pen.Width = .Thickness \ 10
             pen.DashStyle = .LineTypeID
             e.Graphics.DrawLine(pen, e.Bounds.X + 1, y, 47, y)
-            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + DefaultRowInc, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
             e.DrawFocusRectangle()
          End With
          pen.Dispose()
