@@ -616,7 +616,7 @@ Module modPlotsy2
             Else
                brsh = Brushes.Black
             End If
-            e.Graphics.DrawString("ABCD", .fnt, brsh, New RectangleF(e.Bounds.X, e.Bounds.Y, 50, e.Bounds.Height))
+            e.Graphics.DrawString("ABCD", .fnt, brsh, New RectangleF(e.Bounds.X, e.Bounds.Y, ListTextOffset, e.Bounds.Height))
             e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y + 5, e.Bounds.Width, e.Bounds.Height))
             e.DrawFocusRectangle()
          End With
