@@ -603,7 +603,7 @@ Partial Public Class frmPlotsy2
                     If existingTemplate.TemplateName = "{New Template}" Then
                         Dim templateName As String = ""
                         For i As Integer = 0 To existingTemplate.cColumns.GetUpperBound(0)
-                            templateName &= CType(existingTemplate.cColumns(i).Name(0), String)
+                            templateName &= existingTemplate.cColumns(i).Name(0)
                         Next
                         existingTemplate.TemplateName = templateName
                     End If
