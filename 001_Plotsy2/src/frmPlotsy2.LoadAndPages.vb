@@ -241,7 +241,7 @@ Partial Public Class frmPlotsy2
 
     End Sub
 
-    Private Sub tsbOverlayDS_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOverlayDS.Click
+    Private Sub tsbOverlayDS_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOverlayDS.Click
         ' The two overlay modes exclude each other. Turning on the overlay group clears and
         ' disables the single-page overlay.
         tsbOverlay.Enabled = Not tsbOverlayDS.Checked
