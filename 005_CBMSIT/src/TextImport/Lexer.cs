@@ -226,7 +226,7 @@ namespace CBMSIT.TextImport
             List<TokenData> ExactMatchCandidates;
 
 
-            bool GattringsGottFlag = false;
+            bool noExactMatchFound = false;
             while (this.stream.GetNextChar(out currentChar))
             {
                 // see if matches first character
@@ -240,7 +240,7 @@ namespace CBMSIT.TextImport
                         // sort list so that lexer tests longest possible matches first
                         ExactMatchCandidates.Sort(new TokenExactMatchLengthComparer());
 
-                        GattringsGottFlag = true;
+                        noExactMatchFound = true;
 
                         // test the possible exact matches, if match yield the deffined token.
                         foreach (TokenData ExactMatchCandidate in ExactMatchCandidates) 
@@ -274,7 +274,7 @@ namespace CBMSIT.TextImport
                             // test for exact string match
                             if (ExactMatchCandidate.ExactMatch == currentChar + ReadAheadBlock)
                             {
-                                GattringsGottFlag = false;
+                                noExactMatchFound = false;
                                 // match found. YIELD buffer
 
                                 // yield the buffer contentes as a token
@@ -353,7 +353,7 @@ namespace CBMSIT.TextImport
 
                         // if we found a collision.
                         // add the first char of a bufferd string match and "replay" rest on next loop
-                        if (GattringsGottFlag)
+                        if (noExactMatchFound)
                         {
 
                             Buffer.Append(currentChar);
