@@ -62,11 +62,11 @@ namespace CBMSIT.ProjectCreation.Writers
                     NewRow["RunGrowthScenarioID"] = projectCreationLookups.RunGrowthScenarioID;
                     NewRow["SPUGroupGrowthScenarioID"] = row["SPUGroupGrowthScenarioID"];
                     NewRow["SPUID"] = SPUID;
-                    int DefaultEcoBoundaryID = projectCreationLookups.UserSPUIDToDefaultSPUDataLookup[SPUID][0];
-                    NewRow["SoftwoodTopProportion"] = lookup.GetDefaultSWTopProportion(DefaultEcoBoundaryID);
-                    NewRow["SoftwoodStumpProportion"] = lookup.GetDefaultSWStumpProportion(DefaultEcoBoundaryID);
-                    NewRow["HardwoodTopProportion"] = lookup.GetDefaultHWTopProportion(DefaultEcoBoundaryID);
-                    NewRow["HardwoodStumpProportion"] = lookup.GetDefaultHWStumpProportion(DefaultEcoBoundaryID);
+                    int DefaultSPUID = projectCreationLookups.UserSPUIDToDefaultSPUDataLookup[SPUID][0];
+                    NewRow["SoftwoodTopProportion"] = lookup.GetDefaultSWTopProportion(DefaultSPUID);
+                    NewRow["SoftwoodStumpProportion"] = lookup.GetDefaultSWStumpProportion(DefaultSPUID);
+                    NewRow["HardwoodTopProportion"] = lookup.GetDefaultHWTopProportion(DefaultSPUID);
+                    NewRow["HardwoodStumpProportion"] = lookup.GetDefaultHWStumpProportion(DefaultSPUID);
                     ProjectDataset[ZENREMEXProjectTables.tblRunGrowthTopStumpProportion].Rows.Add(NewRow);
                 }
             }
