@@ -634,7 +634,7 @@ namespace CBMSIT.DBImport
         private List<InitializedInventory> ImportInitializedInventory(DataTable InitializedInventoryTable)
         {
             List<InitializedInventory> inventory = new List<InitializedInventory>();
-            DataColumn[] VM0bound_cols = new DataColumn[6] 
+            DataColumn[] kyotoflag_cols = new DataColumn[6] 
             { 
                 InitializedInventoryTable.Columns[NumberOfClassifiers],
                 InitializedInventoryTable.Columns[NumberOfClassifiers + 1],
@@ -648,7 +648,7 @@ namespace CBMSIT.DBImport
             DataColumn age_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 7];
             DataColumn area_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 8];
             DataColumn creationdist_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 9];
-            DataColumn yearslinceluc_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 10];
+            DataColumn yearssinceluc_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 10];
             DataColumn vfsoilpoolc_ag_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 11];
             DataColumn vfsoilpoolc_bg_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 12];
             DataColumn fsoilpoolc_ag_col = InitializedInventoryTable.Columns[NumberOfClassifiers + 13];
@@ -718,7 +718,7 @@ namespace CBMSIT.DBImport
 
                 for (int i = 0; i < 6; ++i)
                 {
-                    initInv.KyotoFlags.Add(ConvertToInt32(row[VM0bound_cols[i]].ToString(), VM0bound_cols[i].ColumnName));
+                    initInv.KyotoFlags.Add(ConvertToInt32(row[kyotoflag_cols[i]].ToString(), kyotoflag_cols[i].ColumnName));
                 }
 
                 #endregion
@@ -727,7 +727,7 @@ namespace CBMSIT.DBImport
                 initInv.Age = ConvertToInt32(row[age_col].ToString(), age_col.ColumnName);
                 initInv.Area = (float)ConvertToDouble(row[area_col].ToString(), area_col.ColumnName);
                 initInv.CreationDisturbance = row[creationdist_col].ToString();
-                initInv.YearsSinceLUC = ConvertToInt32(row[yearslinceluc_col].ToString(), yearslinceluc_col.ColumnName);
+                initInv.YearsSinceLUC = ConvertToInt32(row[yearssinceluc_col].ToString(), yearssinceluc_col.ColumnName);
                 initInv.VFSoilPoolC_AG = (float)ConvertToDouble(row[vfsoilpoolc_ag_col].ToString(), vfsoilpoolc_ag_col.ColumnName);
                 initInv.VFSoilPoolC_BG = (float)ConvertToDouble(row[vfsoilpoolc_bg_col].ToString(), vfsoilpoolc_bg_col.ColumnName);
                 initInv.FSoilPoolC_AG = (float)ConvertToDouble(row[fsoilpoolc_ag_col].ToString(), fsoilpoolc_ag_col.ColumnName);
@@ -1017,11 +1017,11 @@ namespace CBMSIT.DBImport
                     temp.DisturbanceType = disttype;
                 }
                 #endregion
-                int tempdelrowcount = 0;
+                int classifierIndex = 0;
                 for (int i = target_classifier_col_offset; i < NumberOfClassifiers + target_classifier_col_offset; ++i)
                 {
                     string cv_value = itr[i].ToString();
-                    if (cv_value != "?" && !ClassifierValueLookup[tempdelrowcount].Contains(cv_value))
+                    if (cv_value != "?" && !ClassifierValueLookup[classifierIndex].Contains(cv_value))
                     {
                         string msg = string.Format(DBImportErrorStrings.UndefinedClassifierValueInTransitionRules,
                             cv_value, ruleCount);
@@ -1029,7 +1029,7 @@ namespace CBMSIT.DBImport
                     }                    
 
                     temp.TargetClassifierValues.Add(i - target_classifier_col_offset + FirstClassifierIndex, cv_value);
-                    tempdelrowcount += 1;
+                    classifierIndex += 1;
                 }
                 temp.RegenDelay = 
                     ConvertToDouble(itr[regenDelay_col].ToString(), regenDelay_col.ColumnName);
