@@ -165,7 +165,7 @@ namespace CBMSIT.ProjectCreation.Writers
                 int sortType;
                 if (distEvent.Sort == SortType.SVOID)
                 {
-                    sortType = 5;
+                    sortType = (int)SortType.SVOID;
                     thisDistFormat = 1;
                     recordProp = 1;
                 }
@@ -183,7 +183,7 @@ namespace CBMSIT.ProjectCreation.Writers
 
                         case TargetType.Merchantable:
                             thisDistFormat = 2;
-                            sortType = 2;//merchCSort_Total
+                            sortType = (int)SortType.MERCHCSORT_TOTAL;
                             distArea = 0;
                             merchCToDist = distEvent.TargetSum;
                             recordProp = 0;
@@ -191,7 +191,7 @@ namespace CBMSIT.ProjectCreation.Writers
 
                         case TargetType.Proportion:
                             thisDistFormat = 3;
-                            sortType = 1;
+                            sortType = (int)SortType.PROPORTION_OF_EVERY_RECORD;
                             distArea = 0;
                             merchCToDist = 0;
                             recordProp = distEvent.TargetSum;
