@@ -261,7 +261,7 @@ namespace CBMSIT.TextImport
                                 }
                                 else
                                 {
-                                    currentToken = this.ResolveToken(Buffer.ToString() + ReadAheadBlock.ToString(), Line);
+                                    currentToken = this.ResolveToken(Buffer.ToString() + ReadAheadBlock, Line);
                                     yield return currentToken;
                                 }
 
