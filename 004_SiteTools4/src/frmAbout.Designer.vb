@@ -1,5 +1,4 @@
-' frmAbout.Designer.vb: missing from the first commit, written for this port. The Help menu's About
-' box.
+' frmAbout.Designer.vb: the Help menu's About box.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmAbout
     Inherits System.Windows.Forms.Form

@@ -1,5 +1,4 @@
-' frmAbout.vb: missing from the first commit, written for this port. Shows the program name and
-' version, the agency and the SINDEX library version.
+' frmAbout.vb: shows the program name and version, the agency and the SINDEX library version.
 Public Class frmAbout
 
     Private Sub frmAbout_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -1,5 +1,5 @@
-' frmColOut.Designer.vb: missing from the first commit, written for this port. Holds the controls
-' frmSiteTools.EditColumnOut sets and reads for one output column.
+' frmColOut.Designer.vb: holds the controls frmSiteTools.EditColumnOut sets and reads for one
+' output column.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmColOut
     Inherits System.Windows.Forms.Form

@@ -1,5 +1,5 @@
-' frmColOut.vb: missing from the first commit, written for this port. The dialog for one batch
-' output column; frmSiteTools.EditColumnOut fills its controls and reads them back on OK.
+' frmColOut.vb: the dialog for one batch output column; frmSiteTools.EditColumnOut fills its
+' controls and reads them back on OK.
 Public Class frmColOut
 
     Private Sub formHelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked

@@ -3,9 +3,6 @@ Option Compare Text
 Imports System.IO
 Imports System.Globalization
 
-' frmSiteTools.9.vb: members that the other frmSiteTools files and modColumns call and the first
-' commit lacks, and the handlers of events that nothing joined. Written for this port from their
-' callers.
 Partial Public Class frmSiteTools
     Inherits System.Windows.Forms.Form
 

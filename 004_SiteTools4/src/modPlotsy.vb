@@ -1,8 +1,7 @@
 Option Compare Text
 ''' <summary>
-''' Written for this port from its callers (frmSiteTools DrawBatch, cmdOutput, cmdProcess and
-''' cmdProcessAll; frmOutput): builds a batch output file name from the input file name and the
-''' template's output pattern (sOutputPattern), whose fields are {path}, {file}, {ext} and {user}.
+''' Builds a batch output file name from the input file name and the template's output pattern
+''' (sOutputPattern), whose fields are {path}, {file}, {ext} and {user}.
 ''' </summary>
 Module modPlotsy
 

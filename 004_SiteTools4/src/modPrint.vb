@@ -1,10 +1,8 @@
 Option Compare Text
 Imports System.Drawing.Printing
 ''' <summary>
-''' Written for this port from its callers (modReport.SetupStyles, frmImport.DrawInput and
-''' frmSiteTools.prnTable_PrintPage): prints the report rows (repRows) page by page with the print
-''' fonts, brushes and pens of the styles, a header with the document name and a footer with the page
-''' number.
+''' Prints the report rows (repRows) page by page with the print fonts, brushes and pens of the
+''' styles, a header with the document name and a footer with the page number.
 ''' </summary>
 Module modPrint
     Friend BrushHeadFoot As Brush = Nothing

@@ -1,5 +1,5 @@
-' My Project/Application.Designer.vb: missing from the first commit, written for this port. Starts the
-' program on frmSiteTools, whose default instance (My.Forms.frmSiteTools) the modules reach.
+' My Project/Application.Designer.vb: starts the program on frmSiteTools, whose default instance
+' (My.Forms.frmSiteTools) the modules reach.
 Option Strict On
 Option Explicit On
 

@@ -1,5 +1,4 @@
-' My Project/AssemblyInfo.vb: missing from the first commit, written for this port. ProgName reads
-' the major and minor version ("SiteTools 4.0").
+' My Project/AssemblyInfo.vb: ProgName reads the major and minor version ("SiteTools 4.0").
 Imports System.Reflection
 Imports System.Runtime.InteropServices
 
