@@ -150,7 +150,6 @@ Partial Public Class frmSiteTools
     End If
 
 
-    '19 - 4/27/04 - CalcuTable only showing one line in "Interactive" mode
     If eView = eViewMode.calculator Then
       ReDim cInteractive.Data(-1, -1)
       ReDim cInteractive.Cols(-1)
@@ -179,8 +178,6 @@ Partial Public Class frmSiteTools
         Else
           dAG = dAGTemp
         End If
-
-        'end 19 - 4/27/04 - calcY2BH returning NaN
 
         cInteractive.calcSI = calcSite(cCurve.cidx, cInteractive.calcHT, cInteractive.calcAG(ageType), ageType, cPref.SiteIndexEstMeth)
         ' Growth intercept is used only for breast-height ages 1 to 50 inclusive.
@@ -426,9 +423,9 @@ Partial Public Class frmSiteTools
                 If ageType = eAgeType.Total Then
                   ' A NaN here means Y2BH was not precomputed, so a site from total age is found
                   ' first and Y2BH taken from it.
-                  If Double.IsNaN(BHDiam) Then 'correction added 6/29/04
+                  If Double.IsNaN(BHDiam) Then
                     dSI = calcSite(cCurve.cidx, RowVals(eFieldsIn.Height), dAGTemp, eAgeType.Total, cPref.SiteIndexEstMeth)
-                    BHDiam = calcY2BH(cCurve.cidx, dSI) 'end correction added 6/29/04
+                    BHDiam = calcY2BH(cCurve.cidx, dSI)
                   End If
                   ' Negative infinity is carried through so the 1 to 50 test below fails and the
                   ' SI curve is used.
@@ -611,7 +608,6 @@ Partial Public Class frmSiteTools
   End Sub
 
   Private Sub RefreshReport()
-    'timer is a little smarter now.  6/17/03
     cProject.tmpNumChanges += 1
     ' Disabling and re-enabling restarts the interval, so a burst of changes gives one refresh
     ' after the last one.
@@ -642,7 +638,6 @@ Partial Public Class frmSiteTools
 
   Private Sub lstAxis_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstAxisX.MouseClick, lstAxisY.MouseClick
     Dim s As CheckedListBox = sender
-    'fix for list box very slow multiselect, 6/11/03
     If e.X < 15 Then
       For iItem As Integer = 0 To s.Items.Count - 1
         If e.Y >= s.GetItemRectangle(iItem).Top Then
