@@ -67,7 +67,7 @@ Public Class frmOutput
         End If
     End Sub
 
-    Private Sub txtFolder_TextChanged(sender As Object, e As EventArgs) Handles txtUserVar.TextChanged
+    Private Sub txtUserVar_TextChanged(sender As Object, e As EventArgs) Handles txtUserVar.TextChanged
         ' Text set in InitializeComponent fires this before Setup, while eCurrentOpt is still
         ' none.
         If eCurrentOpt <> eOutputOption.none Then

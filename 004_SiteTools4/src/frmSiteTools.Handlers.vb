@@ -35,16 +35,16 @@ Partial Public Class frmSiteTools
         SavePreferences()
     End Sub
 
-    Private Sub lblPreferences_Click(sender As Object, e As EventArgs) Handles mnuOutputPreferences.Click
+    Private Sub mnuOutputPreferences_Click(sender As Object, e As EventArgs) Handles mnuOutputPreferences.Click
         OutputPreferences()
         RefreshReport()
     End Sub
 
-    Private Sub cmbRegenB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRegen.SelectedIndexChanged
+    Private Sub cmbRegen_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRegen.SelectedIndexChanged
         SetPreferences(cPref, True)
     End Sub
 
-    Private Sub cmbLocationB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLocation.SelectedIndexChanged
+    Private Sub cmbLocation_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLocation.SelectedIndexChanged
         SetPreferences(cPref, True)
     End Sub
 
