@@ -106,17 +106,17 @@ Partial Public Class frmSiteTools
     ''' Load a .BTH (batch file) as the template.
     ''' </summary>
     Private Sub mnuImportBTH_Click(sender As Object, e As EventArgs) Handles mnuImportBTH.Click
-        Dim btn As New OpenFileDialog
-        btn.Filter = "Batch Files|*.BTH"
-        btn.Multiselect = False
-        btn.InitialDirectory = PathImport
-        If btn.ShowDialog = DialogResult.OK AndAlso CloseProject() Then
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "Batch Files|*.BTH"
+        dlg.Multiselect = False
+        dlg.InitialDirectory = PathImport
+        If dlg.ShowDialog = DialogResult.OK AndAlso CloseProject() Then
             tabsMain.SelectedIndex = 2
-            ImportBTH(btn.FileName)
+            ImportBTH(dlg.FileName)
             Call ShowStatus()
             ApplyTemplate()
         End If
-        btn.Dispose()
+        dlg.Dispose()
     End Sub
     Friend Sub ImportSTI(ByVal filename As String)
         Dim C = cInteractive
@@ -476,19 +476,19 @@ Partial Public Class frmSiteTools
 #End Region
 
     Private Sub tsmOpen_Click(sender As Object, e As EventArgs) Handles tsmOpen.Click, tsbOpen.Click
-        Dim btn As New OpenFileDialog()
-        btn.Filter = "SiteTools Interactive (*.sti)|*.sti|SiteTools Batch (*.stb)|*.stb"
-        btn.Multiselect = False
+        Dim dlg As New OpenFileDialog()
+        dlg.Filter = "SiteTools Interactive (*.sti)|*.sti|SiteTools Batch (*.stb)|*.stb"
+        dlg.Multiselect = False
         ' Tab index 1 preselects the .stb filter; any other tab preselects .sti.
-        btn.FilterIndex = If(tabsMain.SelectedIndex = 1, 2, 1)
-        btn.InitialDirectory = pathSave
+        dlg.FilterIndex = If(tabsMain.SelectedIndex = 1, 2, 1)
+        dlg.InitialDirectory = pathSave
         ' CloseProject runs only after a file is chosen; if it returns False nothing is loaded.
-        If btn.ShowDialog = DialogResult.OK AndAlso CloseProject() Then
-            LoadST(btn.FileName)
+        If dlg.ShowDialog = DialogResult.OK AndAlso CloseProject() Then
+            LoadST(dlg.FileName)
             ApplyTemplate()
         End If
         ShowStatus()
-        btn.Dispose()
+        dlg.Dispose()
     End Sub
 
     Private Sub tsmNew_Click(sender As Object, e As EventArgs) Handles tsmNew.Click, tsbNew.Click

@@ -31,7 +31,7 @@ Partial Public Class frmSiteTools
     Dim iRowIdx As Integer
     Dim enum1Val As Double
     Dim enum2Val As Double
-    Dim BHDiam As Double
+    Dim dY2BH As Double
     Dim iCurveIdx As Integer
 
 
@@ -390,17 +390,17 @@ Partial Public Class frmSiteTools
           For Each enum2Val In AxisYtemp
 
             If sCalc.eInputY <> eFieldsIn.none Then RowVals(sCalc.eInputY) = enum2Val
-            BHDiam = Double.NaN
+            dY2BH = Double.NaN
             If iSiteAt = 1 Then
               ' Before the increment below, iColIdx is the position of the current Y value, which
               ' here is a site index, so it picks the matching precomputed Y2BH.
-              BHDiam = Y2BHval(iColIdx)
+              dY2BH = Y2BHval(iColIdx)
             ElseIf iHTAt = 1 Then
-              BHDiam = Y2BHval(iRowIdx)
+              dY2BH = Y2BHval(iRowIdx)
             Else
               ' Site calculators cannot know years to breast height before the site is found, so
-              ' BHDiam stays NaN for them.
-              If Not (sCalc.eICalc = eICalc.SiteAgeHeightSI Or sCalc.eICalc = eICalc.SiteAgeHeightGI) Then BHDiam = calcY2BH(cCurve.cidx, RowVals(eFieldsIn.SiteIndex))
+              ' dY2BH stays NaN for them.
+              If Not (sCalc.eICalc = eICalc.SiteAgeHeightSI Or sCalc.eICalc = eICalc.SiteAgeHeightGI) Then dY2BH = calcY2BH(cCurve.cidx, RowVals(eFieldsIn.SiteIndex))
             End If
 
             iColIdx += 1
@@ -408,13 +408,13 @@ Partial Public Class frmSiteTools
             Select Case sCalc.eICalc
 
               Case eICalc.HeightSmoothAgeSite
-                cInteractive.Data(iColIdx, iRowIdx) = calcHeightSmooth(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Age), BHDiam, cPref.AgeType.iValue, cNoFTGSeedAge, cNoFTGSeedHt)
+                cInteractive.Data(iColIdx, iRowIdx) = calcHeightSmooth(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Age), dY2BH, cPref.AgeType.iValue, cNoFTGSeedAge, cNoFTGSeedHt)
 
               Case eICalc.HeightoldAgeSite
-                cInteractive.Data(iColIdx, iRowIdx) = calcHeight(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Age), BHDiam, cPref.AgeType.iValue)
+                cInteractive.Data(iColIdx, iRowIdx) = calcHeight(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Age), dY2BH, cPref.AgeType.iValue)
 
               Case eICalc.AgeHeightSite
-                cInteractive.Data(iColIdx, iRowIdx) = calcAge(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Height), BHDiam, cPref.AgeType.iValue, False, False)
+                cInteractive.Data(iColIdx, iRowIdx) = calcAge(iCurveIdx, RowVals(eFieldsIn.SiteIndex), RowVals(eFieldsIn.Height), dY2BH, cPref.AgeType.iValue, False, False)
 
               Case eICalc.SiteAgeHeightSI, eICalc.SiteAgeHeightGI
                 ageType = cPref.AgeType.iValue
@@ -423,16 +423,16 @@ Partial Public Class frmSiteTools
                 If ageType = eAgeType.Total Then
                   ' A NaN here means Y2BH was not precomputed, so a site from total age is found
                   ' first and Y2BH taken from it.
-                  If Double.IsNaN(BHDiam) Then
+                  If Double.IsNaN(dY2BH) Then
                     dSI = calcSite(cCurve.cidx, RowVals(eFieldsIn.Height), dAGTemp, eAgeType.Total, cPref.SiteIndexEstMeth)
-                    BHDiam = calcY2BH(cCurve.cidx, dSI)
+                    dY2BH = calcY2BH(cCurve.cidx, dSI)
                   End If
                   ' Negative infinity is carried through so the 1 to 50 test below fails and the
                   ' SI curve is used.
-                  If Double.IsNegativeInfinity(BHDiam) Then
+                  If Double.IsNegativeInfinity(dY2BH) Then
                     dAG = Double.NegativeInfinity
                   Else
-                    dAG = dAGTemp - BHDiam
+                    dAG = dAGTemp - dY2BH
                   End If
                 Else
                   dAG = dAGTemp
@@ -445,10 +445,10 @@ Partial Public Class frmSiteTools
                 Else
                   cInteractive.Data(iColIdx, iRowIdx) = calcSite(cCurve.cidx, RowVals(eFieldsIn.Height), dAGTemp, ageType, cPref.SiteIndexEstMeth)
                 End If
-                If ageType = eAgeType.Breast Then BHDiam = calcY2BH(cCurve.cidx, cInteractive.Data(iColIdx, iRowIdx))
+                If ageType = eAgeType.Breast Then dY2BH = calcY2BH(cCurve.cidx, cInteractive.Data(iColIdx, iRowIdx))
 
               Case eICalc.YearsToBH
-                cInteractive.Data(iColIdx, iRowIdx) = BHDiam
+                cInteractive.Data(iColIdx, iRowIdx) = dY2BH
 
               Case Else
                 cInteractive.Data(iColIdx, iRowIdx) = Double.NaN
