@@ -788,7 +788,7 @@ Public Class frmImport
         If Not curCol = -1 Then
             Dim i As Integer = CInt(CType(sender, ToolStripItem).Tag)
             cBatch.cTemplate.cColIn(curCol).eType = CType(i, eInput)
-            mnuType.Text = "Type: " & sInput(CInt(i))
+            mnuType.Text = "Type: " & sInput(i)
             ShowInput()
             DrawInput(0)
         End If

@@ -40,9 +40,9 @@ Public Class frmOutput
         If opt.Checked Then
             ' Saves the previous option's text before switching; the button being unchecked also
             ' raises this event but is skipped above.
-            If eCurrentOpt <> eOutputOption.none Then userVars(CInt(eCurrentOpt)) = txtUserVar.Text.Trim
+            If eCurrentOpt <> eOutputOption.none Then userVars(eCurrentOpt) = txtUserVar.Text.Trim
             eCurrentOpt = CType(CInt(opt.Tag), eOutputOption)
-            txtUserVar.Text = userVars(CInt(eCurrentOpt))
+            txtUserVar.Text = userVars(eCurrentOpt)
             txtUserVar.Top = opt.Top
             ' Contains is case-sensitive, so the pattern is lowered first.
             txtUserVar.Visible = sOutputPattern(eCurrentOpt).ToLower().Contains("{user}")
@@ -71,7 +71,7 @@ Public Class frmOutput
         ' Text set in InitializeComponent fires this before Setup, while eCurrentOpt is still
         ' none.
         If eCurrentOpt <> eOutputOption.none Then
-            userVars(CInt(eCurrentOpt)) = DirectCast(sender, TextBox).Text
+            userVars(eCurrentOpt) = DirectCast(sender, TextBox).Text
             Dim outfile As String = ""
             lblOutput.Text = OutputFileName(inputFilename, sOutputPattern(eCurrentOpt), userVars(eCurrentOpt), outfile)
             If outfile = "" Then

@@ -192,23 +192,23 @@ Partial Public Class frmSiteTools
                 ' Without a matched species nothing is calculated. outVal keeps the previous row's
                 ' values, but every calculated column for this row is written empty below.
                 If sp IsNot Nothing Then
-                    Dim idx As Integer = sp.cSpecCurve(CShort(Rgn), loc).cCurv.cidx
+                    Dim idx As Integer = sp.cSpecCurve(Rgn, loc).cCurv.cidx
                     Dim giIDX As Integer = -1
                     Dim rSpIDX As Integer = -1
-                    If sp.cSpecCurve(CShort(Rgn), loc).cGI IsNot Nothing Then
-                        giIDX = sp.cSpecCurve(CShort(Rgn), loc).cGI.cidx
+                    If sp.cSpecCurve(Rgn, loc).cGI IsNot Nothing Then
+                        giIDX = sp.cSpecCurve(Rgn, loc).cGI.cidx
                     End If
                     ' When both reference columns are linked and the reference species is found,
                     ' the converted value replaces any SI column value. If the reference site
                     ' index cannot be parsed, sSI is blanked even when the SI column held a
                     ' number.
                     If refSp IsNot Nothing Then
-                        If refSp.cSpecCurve(CShort(Rgn), loc).cSpec IsNot Nothing Then
-                            rSpIDX = refSp.cSpecCurve(CShort(Rgn), loc).cSpec.idx
+                        If refSp.cSpecCurve(Rgn, loc).cSpec IsNot Nothing Then
+                            rSpIDX = refSp.cSpecCurve(Rgn, loc).cSpec.idx
                             If refSI <> -1 And refSpec <> -1 Then
                                 Dim refSIT As Double = Double.NegativeInfinity
                                 If Double.TryParse(cBatch.cFiles(FileID).inputCells(refSI, r), refSIT) Then
-                                    sSI = calcConvertSite(rSpIDX, refSIT, sp.cSpecCurve(CShort(Rgn), loc).cSpec.idx)
+                                    sSI = calcConvertSite(rSpIDX, refSIT, sp.cSpecCurve(Rgn, loc).cSpec.idx)
                                 Else
                                     sSI = Double.NegativeInfinity
                                 End If

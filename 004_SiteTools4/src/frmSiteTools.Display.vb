@@ -149,7 +149,7 @@ Partial Public Class frmSiteTools
 
             For i As Integer = 0 To ColumnWidth.GetUpperBound(0)
                 bndControl.X = bndControl.X + bndControl.Width
-                bndControl.Width = CSng(ColumnWidth(i))
+                bndControl.Width = ColumnWidth(i)
                 ' Gray applies only from the third column on, and that column is the last one.
                 If i = 2 Then
                     If bIsDesignedFor Then
@@ -193,7 +193,7 @@ Partial Public Class frmSiteTools
             bndControl.Width = 0
             For i As Integer = 0 To ColumnWidth.GetUpperBound(0)
                 bndControl.X = bndControl.X + bndControl.Width
-                bndControl.Width = CSng(ColumnWidth(i))
+                bndControl.Width = ColumnWidth(i)
                 If strItem(i) <> "" Then
                     e.Graphics.DrawString(strItem(i), fntCurrent, bshFont, bndControl)
                 End If

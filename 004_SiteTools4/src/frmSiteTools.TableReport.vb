@@ -69,8 +69,8 @@ Partial Public Class frmSiteTools
 
     ' Seedling age and height are only used for region value 1; a preference of -1 means take them
     ' from the base seedling, then the species seedling, else 0.
-    If CShort(cPref.Rgn.iValue) = 1 Then
-      If cPref.SeedlingAge = CDbl(-1) Then
+    If cPref.Rgn.iValue = 1 Then
+      If cPref.SeedlingAge = -1 Then
         If BaseSeedling IsNot Nothing Then
           cNoFTGSeedAge = BaseSeedling.Age
         ElseIf cSeedling IsNot Nothing Then
@@ -82,7 +82,7 @@ Partial Public Class frmSiteTools
         cNoFTGSeedAge = cPref.SeedlingAge
       End If
 
-      If cPref.SeedlingHeight = CDbl(-1) Then
+      If cPref.SeedlingHeight = -1 Then
         If BaseSeedling IsNot Nothing Then
           cNoFTGSeedHt = BaseSeedling.Height
         ElseIf cSeedling IsNot Nothing Then
@@ -293,7 +293,7 @@ Partial Public Class frmSiteTools
       ReDim cInteractive.Cols(0)
       If sCalc.eInputX <> eFieldsIn.none Then
         ' Column 0 holds the X axis values.
-        cInteractive.Cols(0) = New clsCol(sFields(sCalc.eInputX), sFieldUnits(sCalc.eInputX), sFormatInOut(CType(sCalc.eInputX, eFieldsIn)), 600)
+        cInteractive.Cols(0) = New clsCol(sFields(sCalc.eInputX), sFieldUnits(sCalc.eInputX), sFormatInOut(sCalc.eInputX), 600)
         If sCalc.eInputX = eFieldsIn.Age Then
           ' The age column is labelled breast height or total by the current age type.
           If cPref.AgeType Is cAge(1) Then
@@ -310,7 +310,7 @@ Partial Public Class frmSiteTools
         ' One output column per Y axis value.
         For Each enum2Val In cInteractive.cRange(sCalc.eInputY).Values
           ReDim Preserve cInteractive.Cols(cInteractive.Cols.GetUpperBound(0) + 1)
-          cInteractive.Cols(cInteractive.Cols.GetUpperBound(0)) = New clsCol(enum2Val.ToString(sFormatInOut(CType(sCalc.eInputY, eFieldsIn))), sFieldUnits(sCalc.eOutput), sFormatInOut(sCalc.eOutput), 600)
+          cInteractive.Cols(cInteractive.Cols.GetUpperBound(0)) = New clsCol(enum2Val.ToString(sFormatInOut(sCalc.eInputY)), sFieldUnits(sCalc.eOutput), sFormatInOut(sCalc.eOutput), 600)
         Next
       Else
         ' Without a Y axis there is a single output column, in years.

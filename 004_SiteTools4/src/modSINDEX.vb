@@ -152,7 +152,7 @@ Friend Module modSINDEX
     Friend Function getVersionNumber() As String
         Dim res As Short = Sindex_VersionNumber()
         If sbLog IsNot Nothing Then sbLog.AppendLine("Sindex_VersionNumber()" & vbTab & res.ToString)
-        Return (CDbl(res) / 100.0).ToString("0.00")
+        Return (res / 100.0).ToString("0.00")
     End Function
     ''' <summary>
     ''' Any negative code collapses to -1, and the specific code survives only in the logs.
