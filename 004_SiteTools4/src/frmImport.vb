@@ -237,7 +237,7 @@ Public Class frmImport
                                     rept2G.FillRectangle(Brushes.LightGray, rcf)
                                 End If
                                 rept2G.DrawRectangle(Pens.DarkGreen, rcf)
-                                If CInt(.eType) = 0 Then
+                                If .eType = eInput.Other Then
                                     rept2G.DrawString(.Name & vbCrLf & "[???]", fntb, Brushes.DarkGreen, rcf, fmt)
                                 Else
                                     rept2G.DrawString(.Name & vbCrLf & "[" & .eType.ToString & "]", fntb, Brushes.DarkGreen, rcf, fmt)

@@ -324,7 +324,7 @@ Partial Public Class frmSiteTools
             Dim iSelect As Integer
             ' With no regeneration type chosen, or iValue 0, the natural curve is the default. Any
             ' other value uses the planted curve.
-            If cmbRegen.SelectedItem Is Nothing OrElse CType(cmbRegen.SelectedItem, clsItem).iValue = 0 Then
+            If cmbRegen.SelectedItem Is Nothing OrElse CType(cmbRegen.SelectedItem, clsItem).iValue = eRegen.Natural Then
                 iSelect = .NatCurveID
             Else
                 iSelect = .PlanCurveID

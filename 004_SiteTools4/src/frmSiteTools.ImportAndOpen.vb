@@ -111,7 +111,7 @@ Partial Public Class frmSiteTools
         dlg.Multiselect = False
         dlg.InitialDirectory = PathImport
         If dlg.ShowDialog = DialogResult.OK AndAlso CloseProject() Then
-            tabsMain.SelectedIndex = 2
+            tabsMain.SelectedIndex = eViewMode.batch
             ImportBTH(dlg.FileName)
             Call ShowStatus()
             ApplyTemplate()

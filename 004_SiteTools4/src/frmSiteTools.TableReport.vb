@@ -69,7 +69,7 @@ Partial Public Class frmSiteTools
 
     ' Seedling age and height are only used for region value 1; a preference of -1 means take them
     ' from the base seedling, then the species seedling, else 0.
-    If cPref.Rgn.iValue = 1 Then
+    If cPref.Rgn.iValue = eRegen.Planted Then
       If cPref.SeedlingAge = -1 Then
         If BaseSeedling IsNot Nothing Then
           cNoFTGSeedAge = BaseSeedling.Age
@@ -197,9 +197,8 @@ Partial Public Class frmSiteTools
         End If
       End If
 
-      ' Value 0 gives the smoothed height, which also takes the seedling age and height found
-      ' above.
-      If sCalc.eICalc = 0 Then
+      ' The smoothed height also takes the seedling age and height found above.
+      If sCalc.eICalc = eICalc.HeightSmoothAgeSite Then
         cInteractive.calcHT = calcHeightSmooth(cCurve.cidx, cInteractive.calcSI, cInteractive.calcAG(cPref.AgeType.iValue), dAge, cPref.AgeType.iValue, cNoFTGSeedAge, cNoFTGSeedHt)
         sOut = cInteractive.calcHT.ToString(cPref.sFormatHeight)
       End If
@@ -333,7 +332,7 @@ Partial Public Class frmSiteTools
         If sCalc.eICalc = eICalc.HeightoldAgeSite Then
           iHTAt = 1
           ReDim Preserve cInteractive.Cols(cInteractive.Cols.GetUpperBound(0) + 1)
-          cInteractive.Cols(cInteractive.Cols.GetUpperBound(0)) = New clsCol("Y2BH", sFieldUnits(4), sFormatInOut(4), 600)
+          cInteractive.Cols(cInteractive.Cols.GetUpperBound(0)) = New clsCol("Y2BH", sFieldUnits(eFieldsOut.YearsToBH), sFormatInOut(eFieldsOut.YearsToBH), 600)
         End If
       ElseIf sCalc.eInputY = eFieldsIn.SiteIndex AndAlso (sCalc.eICalc = eICalc.YearsToBH Or sCalc.eICalc = eICalc.HeightoldAgeSite) Then
         iSiteAt = 1
@@ -475,7 +474,7 @@ Partial Public Class frmSiteTools
 
   Private Sub ShowCalcuTable()
     ' The batch tab draws its own report, so the calculator table is not rebuilt there.
-    If tabsMain.SelectedIndex <> 2 Then
+    If tabsMain.SelectedIndex <> eViewMode.batch Then
       CalcCalcuTable()
       InteractiveToReport()
       ReportToPic(reptB, reptG, picReport, cColor(GetColorID("ScreenColour")).C, hlMain)
@@ -588,7 +587,7 @@ Partial Public Class frmSiteTools
     Dim B As Integer
     ' Tab index 2 is the batch view; a batch with partial output is recalculated in full before
     ' saving.
-    If tabsMain.SelectedIndex <> 2 Then Exit Sub 'we're in interactive mode-able to handle partials
+    If tabsMain.SelectedIndex <> eViewMode.batch Then Exit Sub 'we're in interactive mode-able to handle partials
 
     B = cBatch.curFileID
     If cBatch.cFiles(B).OutputPartial = True Then

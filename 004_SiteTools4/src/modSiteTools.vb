@@ -801,7 +801,7 @@ Module modSiteTools
 
     Friend Function SaveST(ForceSaveAs As Boolean) As Boolean
         ' Tab index 2 is the batch tab. Any other tab saves an interactive file.
-        Dim bBatch As Boolean = frmSiteTools.tabsMain.SelectedIndex = 2
+        Dim bBatch As Boolean = frmSiteTools.tabsMain.SelectedIndex = frmSiteTools.eViewMode.batch
         ' The dialog appears only for an unsaved project or Save As. The recent list is updated
         ' only when a new name is chosen. Returns True only if that dialog was cancelled.
         If cProject.SavedFilename = "" OrElse ForceSaveAs Then
@@ -859,7 +859,7 @@ Module modSiteTools
             Exit Sub
         End If
         If bBatch Then
-            frmSiteTools.tabsMain.SelectedIndex = 2
+            frmSiteTools.tabsMain.SelectedIndex = frmSiteTools.eViewMode.batch
             LoadSTB(sPath & sFile)
             frmSiteTools.ToScreen()
         Else
