@@ -119,8 +119,6 @@ Partial Public Class frmSiteTools
         dlg.Dispose()
     End Sub
     Friend Sub ImportSTI(ByVal filename As String)
-        Dim C = cInteractive
-
         ' sub load parse
 
         Dim aText() As String
@@ -340,12 +338,10 @@ Partial Public Class frmSiteTools
 
                                             ' aLine(5)="6" is the line number
                                             Dim cid As Integer = Convert.ToInt32(aLine(5))
-                                            Dim sCodeOnly As String = ""
-                                            sCodeOnly = cSiteSpecies(cCurves(cid).SISpecIDX).code
 
                                             ' Builds code:field5:field7, e.g. code "AB", "1" and
                                             ' "6.0" give "AB:1:6.0".
-                                            Dim s As String = sCodeOnly & ":" & aLine(5).Trim & ":" & aLine(7).Trim
+                                            Dim s As String = cSiteSpecies(cCurves(cid).SISpecIDX).code & ":" & aLine(5).Trim & ":" & aLine(7).Trim
                                             ' Only the first slot carries the entered text; the
                                             ' other three slots get the same curve string with
                                             ' blank entered text.
