@@ -107,7 +107,6 @@ Partial Public Class frmSiteTools
                             Exit For
                         End If
                     Next
-                    Dim idxr As String = cBatch.cFiles(FileID).inputCells(refSpec, r).Trim.ToLower
                 End If
                 Dim sp As clsAllSpecies = Nothing
                 If Species <> -1 Then
