@@ -144,7 +144,6 @@ Partial Public Class frmSiteTools
             ReDim repTabs(2)
             Dim Tab01() As Integer = {7000}
             Dim Tab08() As Integer = {1250, 5750}
-            Dim Blank(1) As Integer
             repTabs(0) = New modReport.clsRepTabs(Tab01)
             repTabs(1) = New modReport.clsRepTabs(cellW)
             repTabs(2) = New modReport.clsRepTabs(Tab08)
@@ -152,7 +151,6 @@ Partial Public Class frmSiteTools
             Dim Fnt01() As Integer = {3}
             Dim Sty00() As Integer = {0}
             Dim Sty01() As Integer = {2}
-            Dim Sty02() As Integer = {2, 0}
 
             If cBatch.cTemplate.OutputFileHeader Then
                 r += 1
