@@ -1,5 +1,5 @@
-' frmAbout: the About box that Help > About opens (frmPlotsy2.LoadAndPages.vb About), missing from the first commit
-' and written for this port: the program's title, version, description and copyright, and a Close button.
+' frmAbout: the About box that Help > About opens (frmPlotsy2.LoadAndPages.vb About):
+' the program's title, version, description and copyright, and a Close button.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmAbout
     Inherits System.Windows.Forms.Form

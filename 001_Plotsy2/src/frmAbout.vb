@@ -1,4 +1,4 @@
-' frmAbout: missing from the first commit, written for this port (see frmAbout.Designer.vb).
+' frmAbout: the About box (see frmAbout.Designer.vb).
 Public Class frmAbout
 
     Private Sub frmAbout_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -1,5 +1,5 @@
-' frmImportColumn: the import wizard's column editor (frmImport.EditColumn), missing from the first
-' commit and written for this port after 004's frmColIn, with the controls that EditColumn reads.
+' frmImportColumn: the import wizard's column editor (frmImport.EditColumn), after
+' 004's frmColIn, with the controls that EditColumn reads.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmImportColumn
     Inherits System.Windows.Forms.Form

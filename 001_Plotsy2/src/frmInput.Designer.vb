@@ -1,5 +1,5 @@
-' frmInput: the one-line input dialog behind gInputBox (modPlotsy2.vb, frmPlotsy2.PagePanels.vb), missing from the
-' first commit and written for this port: a caption label, a text box and OK/Cancel.
+' frmInput: the one-line input dialog behind gInputBox (modPlotsy2.vb, frmPlotsy2.PagePanels.vb):
+' a caption label, a text box and OK/Cancel.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmInput
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,4 @@
-' frmInput: missing from the first commit, written for this port (see frmInput.Designer.vb).
+' frmInput: the one-line input dialog (see frmInput.Designer.vb).
 Public Class frmInput
 
 End Class

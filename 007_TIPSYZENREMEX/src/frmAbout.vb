@@ -1,5 +1,5 @@
 ''' <summary>
-''' Help, About: the program's name and version date. Missing from the first commit, written for this port.
+''' Help, About: the program's name and version date.
 ''' </summary>
 Public Class frmAbout
 

@@ -1,6 +1,5 @@
 ''' <summary>
 ''' The status log: every line AddLog has put on the status label, shown when the label is clicked.
-''' Missing from the first commit, written for this port.
 ''' </summary>
 Public Class frmLog
 

@@ -1,5 +1,4 @@
-' My Project/AssemblyInfo.vb: missing from the first commit, written for this port; frmAbout and the
-' About menu read these through My.Application.Info.
+' My Project/AssemblyInfo.vb: frmAbout and the About menu read these through My.Application.Info.
 Imports System.Reflection
 
 <Assembly: AssemblyTitle("Plotsy")>

@@ -1,5 +1,4 @@
-' My Project/Application.Designer.vb: missing from the first commit, written for this port. Starts the
-' program on frmZENREMEX, whose default instance (frmZENREMEX / My.Forms.frmZENREMEX) the modules reach.
+' My Project/Application.Designer.vb: starts the program on frmZENREMEX, whose default instance (frmZENREMEX / My.Forms.frmZENREMEX) the modules reach.
 Option Strict On
 Option Explicit On
 
