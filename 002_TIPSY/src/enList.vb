@@ -734,7 +734,7 @@ Public Class enList
     ''' selected, or row 0 if it was first. If rows above it were deleted too, that index now points
     ''' further down the list.
     ''' </summary>
-    Friend Sub DeleteSAllelectedItems()
+    Friend Sub DeleteAllSelectedItems()
         'delete all selected stands
         If cSelectedStands Is Nothing = False Then
             'remember last location for new selected item...

@@ -271,7 +271,7 @@ Partial Public Class frmTIPSY
             Select Case MessageBox.Show("Delete " & lstStands.cSelectedStands.Count.ToString("#,0") & " stands." & vbCrLf & yes & vbCrLf & no, "Delete Selected Stands", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 Case DialogResult.Cancel
                 Case DialogResult.Yes
-                    lstStands.DeleteSAllelectedItems()
+                    lstStands.DeleteAllSelectedItems()
                 Case DialogResult.No
                     lstStands.DeleteSelectedItem()
             End Select
@@ -659,7 +659,7 @@ Partial Public Class frmTIPSY
                 cSpecies.cSpecVRI = cmbStandVRIspecies.SelectedItem
                 UIsetupSINDEXspecies(cSpecies)
                 UIsetupSINDEXcurves(cSpecies)
-                USsetupTASSspecies(cSpecies)
+                UIsetupTASSspecies(cSpecies)
             End If
             calcSpecies(cSpecies)
             grpEditSpecies.Tag = cSpecies
@@ -672,7 +672,7 @@ Partial Public Class frmTIPSY
         cmbStandSINDEX.SelectedItem = cSpecies.cSpecVRI.cSINDEX(cReferenceType)
     End Sub
 
-    Private Sub USsetupTASSspecies(cSpecies As clsSpecies)
+    Private Sub UIsetupTASSspecies(cSpecies As clsSpecies)
         Dim cReferenceType As enumCstIntFIZ = cSpecies.cTU.cStand.eCalcCstInt
         If cSpecies.cSpecVRI IsNot Nothing Then
             ' Without a VRI species, the user-chosen TASS database is shown instead.

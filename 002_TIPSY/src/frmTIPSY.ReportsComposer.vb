@@ -213,7 +213,7 @@ Partial Public Class frmTIPSY
         'update for columns
         pnlGraphCol.Visible = cRep.bIsGraph
         pnlReportCol.Visible = Not cRep.bIsGraph
-        chkReportStandIdentInteger.Visible = cRep.isDabase
+        chkReportStandIdentInteger.Visible = cRep.isDatabase
         lstReports.Refresh()
         Me.UpdateReportButtons(cRep)
     End Sub
@@ -230,7 +230,7 @@ Partial Public Class frmTIPSY
         cmbReportType.SelectedIndex = cCR.eReportType
         cmbReportStandIdentifier.SelectedIndex = cCR.eIdentifier
         chkReportStandIdentInteger.Checked = cCR.bUseIntegerStandID
-        chkReportStandIdentInteger.Visible = cCR.isDabase
+        chkReportStandIdentInteger.Visible = cCR.isDatabase
         lstSelected.Items.Clear()
         lstSelected.Items.AddRange(cCR.cColumns)
         pnlGraphCol.Visible = cCR.bIsGraph

@@ -558,7 +558,7 @@ Partial Public Class frmTIPSY
         Dim rHeaders(ent.Columns.Count - 1) As RectangleF
         Dim rHeadersGroup0 As Single = ent.HeaderGroupHeight0 * dTextFontSize
         Dim rHeadersGroup1 As Single = ent.HeaderGroupHeight1 * dTextFontSize
-        Dim eightHeaders(-1) As RectangleF
+        Dim rGroupHeaders(-1) As RectangleF
 
         Dim nGroupFirstCol As Integer = -1
         Dim bg As New SolidBrush(Color.FromArgb(Convert.ToInt32("FFF2F2EE", 16)))
@@ -588,15 +588,15 @@ Partial Public Class frmTIPSY
 
                     Dim iTemp As Integer = col - 1
                     If col = ent.Columns.Count - 1 Then iTemp = col
-                    ' eightHeaders starts empty (upper bound -1) and grows by one for each group
+                    ' rGroupHeaders starts empty (upper bound -1) and grows by one for each group
                     ' band drawn.
-                    ReDim Preserve eightHeaders(eightHeaders.GetUpperBound(0) + 1)
-                    eightHeaders(eightHeaders.GetUpperBound(0)) = New RectangleF(rHeaders(nGroupFirstCol).X, top, rHeaders(iTemp).X + rHeaders(iTemp).Width - rHeaders(nGroupFirstCol).X, rHeadersGroup0)
-                    g.FillRectangle(bg, eightHeaders(eightHeaders.GetUpperBound(0)))
+                    ReDim Preserve rGroupHeaders(rGroupHeaders.GetUpperBound(0) + 1)
+                    rGroupHeaders(rGroupHeaders.GetUpperBound(0)) = New RectangleF(rHeaders(nGroupFirstCol).X, top, rHeaders(iTemp).X + rHeaders(iTemp).Width - rHeaders(nGroupFirstCol).X, rHeadersGroup0)
+                    g.FillRectangle(bg, rGroupHeaders(rGroupHeaders.GetUpperBound(0)))
                     g.DrawString(ent.Columns(nGroupFirstCol).cColumnGroup0.sName,
                                  fontReportHeader,
                                  Brushes.Black,
-                                 eightHeaders(eightHeaders.GetUpperBound(0)),
+                                 rGroupHeaders(rGroupHeaders.GetUpperBound(0)),
                                  fmtC)
 
                     If col <> ent.Columns.Count - 1 Then
@@ -625,7 +625,7 @@ Partial Public Class frmTIPSY
         Next
 
         g.DrawRectangles(Pens.Black, rHeaders)
-        g.DrawRectangles(Pens.Black, eightHeaders)
+        g.DrawRectangles(Pens.Black, rGroupHeaders)
 
         Dim row_height As Single = iRowHeightFactor * dTextFontSize
 

@@ -47,7 +47,7 @@ Partial Public Class frmTIPSY
             UIsetupSINDEXcurves(cSpecies)
 
             'setup TASS species
-            USsetupTASSspecies(cSpecies)
+            UIsetupTASSspecies(cSpecies)
 
         End If
 

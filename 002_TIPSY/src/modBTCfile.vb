@@ -105,9 +105,9 @@ Module modBTCfile
             sl.AppendLine(sBTCsection(eBTCsection.ComposerStands))
 
             ' cBaseStands is an array, so it is copied into a List for FindInUseColumns.
-            Dim blah As New List(Of clsStand)
-            blah.AddRange(cCompRun.cBaseStands)
-            FindInUseColumns(blah, False)
+            Dim baseStands As New List(Of clsStand)
+            baseStands.AddRange(cCompRun.cBaseStands)
+            FindInUseColumns(baseStands, False)
 
 
             sl.Append("#")

@@ -83,12 +83,12 @@ Module modGW
                                 ' The positive-age check keeps Math.Log off zero and negative
                                 ' ratios; NaN rows are skipped entirely.
                                 If dataAll(i, 5) > 0 And dataAll(i, 3) > 0 Then
-                                    Dim dPreGWividend As Double = GW_Coef1 + GW_Coef2 * Math.Log(GW_SelectionAge / dataAll(i, 3))
+                                    Dim dPreGWDividend As Double = GW_Coef1 + GW_Coef2 * Math.Log(GW_SelectionAge / dataAll(i, 3))
                                     ' Gain grows as age falls below rotation age. With selection
                                     ' 12, rotation 60 and half-gain 10: Divisor = 1.02 + 0.308 x
                                     ' ln(0.2), about 0.524. Age 12 then gets 10 x 1.02 / 0.524,
                                     ' about 19.5%, and age 60 gets 10%.
-                                    Dim dPreGWGain As Double = specgain * (dPreGWividend / Divisor)
+                                    Dim dPreGWGain As Double = specgain * (dPreGWDividend / Divisor)
                                     dataAll(i, 5) = dataAll(i, 5) * (1 + dPreGWGain / 100)
                                     ' Column 6 keeps the percent gain applied to that row.
                                     dataAll(i, 6) = dPreGWGain

@@ -932,7 +932,7 @@ Module modOutput
             If String.Compare(sPath, modTIPSY.pathExe, True) = 0 Then ePath = enumPath.installFolder
         End Sub
 
-        Friend Function isDabase() As Boolean
+        Friend Function isDatabase() As Boolean
             Return eReportType = enumReportType.databaseByConDec OrElse
                 eReportType = enumReportType.databaseByEachSpecies OrElse
                 eReportType = enumReportType.databaseByStand OrElse

@@ -329,35 +329,35 @@ Module modSINDEXbtc
                 .code = getSpeciesCode(idx)
                 .name = getSpeciesName(idx)
                 Dim defSpecies(1) As String
-                Dim nati As Integer = idx
-                Dim plan As Integer = idx
+                Dim idxCoast As Integer = idx
+                Dim idxInterior As Integer = idx
 
-                ' Species with their own curves map to themselves. Others are remapped, with nati
-                ' receiving the coast remap and plan the interior remap.
+                ' Species with their own curves map to themselves. Others are remapped, with idxCoast
+                ' receiving the coast remap and idxInterior the interior remap.
                 If getFirstCurve(idx) <> -1 Then
                     ' This is a designed for species
                     .isDesignedFor = True
-                    nati = idx
-                    plan = idx
+                    idxCoast = idx
+                    idxInterior = idx
                     defSpecies(0) = .code
                     defSpecies(1) = ""
                 Else
                     ' Load from remapping
                     .isDesignedFor = False
-                    nati = SpecRemap(.code, modTIPSY.enumCstIntFIZ.Coast)
-                    plan = SpecRemap(.code, modTIPSY.enumCstIntFIZ.Interior)
-                    defSpecies(0) = getSpeciesCode(nati)
-                    defSpecies(1) = getSpeciesCode(plan)
+                    idxCoast = SpecRemap(.code, modTIPSY.enumCstIntFIZ.Coast)
+                    idxInterior = SpecRemap(.code, modTIPSY.enumCstIntFIZ.Interior)
+                    defSpecies(0) = getSpeciesCode(idxCoast)
+                    defSpecies(1) = getSpeciesCode(idxInterior)
                     ' Same as the file format: a blank interior entry means it matches coast.
                     If defSpecies(0) = defSpecies(1) Then defSpecies(1) = ""
                 End If
 
                 ' The index constructor looks species up in cSiteSpecies, so LoadSINDEXspecies
                 ' must run first.
-                .cSpecCurve(0, 0) = New clsSpecCurve(nati, eRegen.Natural)
-                .cSpecCurve(0, 1) = New clsSpecCurve(plan, eRegen.Natural)
-                .cSpecCurve(1, 0) = New clsSpecCurve(nati, eRegen.Planted)
-                .cSpecCurve(1, 1) = New clsSpecCurve(plan, eRegen.Planted)
+                .cSpecCurve(0, 0) = New clsSpecCurve(idxCoast, eRegen.Natural)
+                .cSpecCurve(0, 1) = New clsSpecCurve(idxInterior, eRegen.Natural)
+                .cSpecCurve(1, 0) = New clsSpecCurve(idxCoast, eRegen.Planted)
+                .cSpecCurve(1, 1) = New clsSpecCurve(idxInterior, eRegen.Planted)
                 .bIntCst = (.cSpecCurve(0, 0).textActual <> .cSpecCurve(0, 1).textActual)
                 ' True if natural and planted resolve differently at either location.
                 .bNatPla = .cSpecCurve(0, 0).textActual <> .cSpecCurve(1, 0).textActual Or .cSpecCurve(0, 1).textActual <> .cSpecCurve(1, 1).textActual
