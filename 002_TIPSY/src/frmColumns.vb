@@ -195,7 +195,7 @@ Public Class frmColumns
         ' With this setting on, there is one section per unit. Otherwise a single pre-checked
         ' section with eFieldTU(0) stands for the whole stand, so unit fields are always exported
         ' under it.
-        If modSettings.cSettingItems(37).bVal Then
+        If modSettings.cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal Then
             For i As Integer = 0 To modStand.eFieldTU.GetUpperBound(0)
                 iCount = iCount + 1
                 Me.cStandColumn(iCount) = New clsStandColumn

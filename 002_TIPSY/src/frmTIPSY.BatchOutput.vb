@@ -119,9 +119,9 @@ Partial Public Class frmTIPSY
                             ' With setting 37 off, only index 0 is allowed, which is one treatment
                             ' unit. With it on, indexes 0-4 give five units.
                             Dim iMaxAllowed As Integer = 0
-                            If cSettingItems(37).bVal Then iMaxAllowed = 4
+                            If cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal Then iMaxAllowed = 4
                             If iIndex > iMaxAllowed Then
-                                If cSettingItems(37).bVal Then
+                                If cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal Then
                                     AddMsg("A maximum of 5 treatment units can be added to each stand!", eMsgTyp.warn)
                                     Return
                                 End If
@@ -211,7 +211,7 @@ Partial Public Class frmTIPSY
                         ' Setting 32 chooses the policy: 0 refuses, 1 asks, 2 deletes. Any other
                         ' value matches no case, and WriteAllText below overwrites the file
                         ' anyway.
-                        Select Case ModSettings.cSettingItems(32).iVal
+                        Select Case ModSettings.cSettingItems(enumSettings.eOverWriteOutputFiles).iVal
                             Case 0
                                 Return "File already exists: " & sFilename
                             Case 1

@@ -87,7 +87,7 @@ Partial Public Class frmTIPSY
         ' Name pattern: "Log" + yyyyMMdd + "T" + HHmmss + ".txt".
         Dim sProcessFile As String = sFolder & "Log" & Now.ToString("yyyyMMdd") & "T" & Now.ToString("HHmmss") & ".txt"
         ' Also called at NoProcess, which every exit path after this point reaches.
-        If cSettingItems(26).bVal = True Then SaveProcessingFile(sProcessFile)
+        If cSettingItems(enumSettings.bOuputVersionInfoFile).bVal = True Then SaveProcessingFile(sProcessFile)
 
         SetupStatusLog(sProcessFile)
 
@@ -182,39 +182,39 @@ Partial Public Class frmTIPSY
                             Case enumStandFields.OAF1
                                 iOAF1 = lp2
                                 ' For these factors a setting value of 1 is logged as off.
-                                If cSettingItems(3).dVal = 1 Then
+                                If cSettingItems(enumSettings.DefaultOAF1).dVal = 1 Then
                                     cOAFs(lp2).tmpStatus = "Default off"
                                 Else
-                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(3).getString
+                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(enumSettings.DefaultOAF1).getString
                                 End If
                             Case enumStandFields.OAF2
                                 iOAF2 = lp2
-                                If cSettingItems(4).dVal = 1 Then
+                                If cSettingItems(enumSettings.DefaultOAF2).dVal = 1 Then
                                     cOAFs(lp2).tmpStatus = "Default Off"
                                 Else
-                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(4).getString
+                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(enumSettings.DefaultOAF2).getString
                                 End If
                             Case enumStandFields.OAFarm
                                 iOAFAR = lp2
                                 ' This one is logged as off when the setting is 0.
-                                If cSettingItems(5).iVal = 0 Then
+                                If cSettingItems(enumSettings.eDefaultARM).iVal = 0 Then
                                     cOAFs(lp2).tmpStatus = "Default Off"
                                 Else
-                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(5).getString
+                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(enumSettings.eDefaultARM).getString
                                 End If
                             Case enumStandFields.OAFdsc
                                 iOAFDS = lp2
-                                If cSettingItems(6).dVal = 1 Then
+                                If cSettingItems(enumSettings.DefaultDSC).dVal = 1 Then
                                     cOAFs(lp2).tmpStatus = "Default Off"
                                 Else
-                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(6).getString
+                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(enumSettings.DefaultDSC).getString
                                 End If
                             Case enumStandFields.OAFdsg
                                 iOAFDSG = lp2
-                                If cSettingItems(7).dVal = 1 Then
+                                If cSettingItems(enumSettings.DefaultDSG).dVal = 1 Then
                                     cOAFs(lp2).tmpStatus = "Default Off"
                                 Else
-                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(7).getString
+                                    cOAFs(lp2).tmpStatus = "Default " & cSettingItems(enumSettings.DefaultDSG).getString
                                 End If
 
                         End Select
@@ -250,7 +250,7 @@ Partial Public Class frmTIPSY
                 Next
 
                 lstProcessing.Items.Add("")
-                If cSettingItems(36).bVal = True Then	'1.1.0.7	
+                If cSettingItems(enumSettings.CalculateCstIntfromBEC).bVal = True Then	'1.1.0.7	
                     lstProcessing.Items.Add("Coast/Interior from BEC:")
 
                     'Create BEC conversion list...
@@ -277,13 +277,13 @@ Partial Public Class frmTIPSY
                 If sGWcols <> "" Then lstProcessing.Items.Add(vbTab & "Importing from: " & sGWcols.ToString)
                 ' -1 means ZENLANIA defaults and 0 means off. Any other value is a percentage
                 ' shown to one decimal, e.g. 12.5 gives "12.5%".
-                Select Case cSettingItems(20).dVal
+                Select Case cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                     Case -1
                         lstProcessing.Items.Add(vbTab & "Default Genetic Worth: ZENLANIA defaults")
                     Case 0
                         lstProcessing.Items.Add(vbTab & "Default Genetic Worth: off")
                     Case Else
-                        lstProcessing.Items.Add(vbTab & "Default Genetic Worth: " & cSettingItems(20).dVal.ToString("0.0") & "%")
+                        lstProcessing.Items.Add(vbTab & "Default Genetic Worth: " & cSettingItems(enumSettings.GenWorthtGainDefault).dVal.ToString("0.0") & "%")
                 End Select
 
                 lstProcessing.Items.Add("")
@@ -324,7 +324,7 @@ Partial Public Class frmTIPSY
                 Dim sOutputDelim As Char
                 ' SQL output also separates values with commas. An unknown setting falls back to a
                 ' space.
-                Select Case cSettingItems(31).iVal
+                Select Case cSettingItems(enumSettings.eOutputDelim).iVal
                     Case enumOutputDelim.CSV
                         sOutputDelim = ","c
                     Case enumOutputDelim.TabDelmited
@@ -395,7 +395,7 @@ Partial Public Class frmTIPSY
                     ' setting 30 and the delimiter type in setting 31. Row counts restart for each
                     ' file.
                     If optBatchAppend.Checked = True Then
-                        sOutputFile = CreateFilenameAppend(cFile.sFilename, cSettingItems(30).sValue, cSettingItems(31).iVal)
+                        sOutputFile = CreateFilenameAppend(cFile.sFilename, cSettingItems(enumSettings.sOutputOutAppend).sValue, cSettingItems(enumSettings.eOutputDelim).iVal)
                         sEr = ReadWriteCheck(sOutputFile)
                         If sEr <> "" Then
                             lstProcessing.Items.Add(sEr)
@@ -417,7 +417,7 @@ Partial Public Class frmTIPSY
                         If chkBatchError.Checked = True Then
                             ' The error file name uses setting 29 in the same way the output name
                             ' uses setting 30.
-                            sErrorFile = CreateFilenameAppend(cFile.sFilename, cSettingItems(29).sValue, cSettingItems(31).iVal)   '1.2.2
+                            sErrorFile = CreateFilenameAppend(cFile.sFilename, cSettingItems(enumSettings.sOutputErrAppend).sValue, cSettingItems(enumSettings.eOutputDelim).iVal)   '1.2.2
                             sEr = ReadWriteCheck(sErrorFile)
                             If sEr <> "" Then
                                 lstProcessing.Items.Add(sEr)
@@ -944,7 +944,7 @@ Partial Public Class frmTIPSY
         End Select
 ' Reached after all files are done or when a custom-mode file check fails.
 NoProcess:
-        If cSettingItems(26).bVal = True Then SaveProcessingFile(sProcessFile)
+        If cSettingItems(enumSettings.bOuputVersionInfoFile).bVal = True Then SaveProcessingFile(sProcessFile)
         ' Puts back the change counter saved at the start.
         iBTCchanges = bSaveChanged
 

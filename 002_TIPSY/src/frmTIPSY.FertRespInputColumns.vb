@@ -236,7 +236,7 @@ Partial Public Class frmTIPSY
         frmColSetup.optTIPSY4.Checked = curImport.bTIPSY44
         frmColSetup.optTIPSY5.Checked = Not curImport.bTIPSY44
         ' When this setting is off, treatment units are forced to one and the choice is locked.
-        If cSettingItems(37).bVal Then
+        If cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal Then
             frmColSetup.cmbTU.SelectedIndex = curImport.eTreatmentUnits
         Else
             frmColSetup.cmbTU.SelectedIndex = enumTU.tuOne

@@ -497,7 +497,7 @@ Partial Public Class frmTIPSY
         ' chosen.
         cmdBatchSelectError.Visible = chkBatchError.Checked And optBatchCustom.Checked
         ' The setting is stored as the string "True" or "False".
-        cSettingItems(27).SetValue(IIf(chkBatchError.Checked, "True", "False").ToString)
+        cSettingItems(enumSettings.bOutputErr).SetValue(IIf(chkBatchError.Checked, "True", "False").ToString)
     End Sub
 
     Private Sub optInput_CheckedChanged(sender As Object, e As EventArgs) Handles optInputTASS.CheckedChanged, optInputTxt.CheckedChanged, optInputBTP.CheckedChanged, optInputDBF.CheckedChanged, optInputTIP.CheckedChanged, optInputDat.CheckedChanged, optInputShp.CheckedChanged, optInputRGM.CheckedChanged

@@ -55,12 +55,12 @@ Partial Public Class frmTIPSY
             ' errors. Both use the file type index held in setting 31.
             txtBatchFileOutput.Text =
                 CreateFilenameAppend(sFilename,
-                                      cSettingItems(30).sValue,
-                                      cSettingItems(31).iVal)
+                                      cSettingItems(enumSettings.sOutputOutAppend).sValue,
+                                      cSettingItems(enumSettings.eOutputDelim).iVal)
             txtBatchError.Text =
                 CreateFilenameAppend(sFilename,
-                                      cSettingItems(29).sValue,
-                                      cSettingItems(31).iVal)
+                                      cSettingItems(enumSettings.sOutputErrAppend).sValue,
+                                      cSettingItems(enumSettings.eOutputDelim).iVal)
         End If
     End Sub
 
@@ -181,7 +181,7 @@ Partial Public Class frmTIPSY
         End If
         cmbBatchFileType.Enabled = True
         ' Other report types go back to the file type held in setting 31.
-        cmbBatchFileType.SelectedIndex = cSettingItems(31).iVal
+        cmbBatchFileType.SelectedIndex = cSettingItems(enumSettings.eOutputDelim).iVal
 
     End Sub
 
@@ -239,7 +239,7 @@ Partial Public Class frmTIPSY
 
     Private Sub cmbBatchFileType_SelectedIndexChanged(sender As Object, e As EventArgs) _
         Handles cmbBatchFileType.SelectedIndexChanged
-        cSettingItems(31).SetValue(cmbBatchFileType.SelectedIndex)
+        cSettingItems(enumSettings.eOutputDelim).SetValue(cmbBatchFileType.SelectedIndex)
         Me.UpdateFileNames()
     End Sub
 
@@ -296,8 +296,8 @@ Partial Public Class frmTIPSY
                 txtBatchFileOutput.Text = sOutputFilename
                 If sErrorFilename = "" Then
                     txtBatchError.Text = CreateFilenameAppend(sOutputFilename,
-                                                              cSettingItems(29).sValue,
-                                                              cSettingItems(31).iVal)
+                                                              cSettingItems(enumSettings.sOutputErrAppend).sValue,
+                                                              cSettingItems(enumSettings.eOutputDelim).iVal)
                 Else
                     txtBatchError.Text = sErrorFilename
                 End If

@@ -468,7 +468,7 @@ Partial Public Class frmTIPSY
             lstStand.Items.Add(New modStand.clsAddItem(oTU, eStandPart, modStand.enumStandPart.speciesCon))
             lstStand.Items.AddRange(oTU.err.cError)
         Next
-        If cSettingItems(37).bVal = True Then lstStand.Items.Add(New modStand.clsAddItem(selectedStand, modStand.enumStandPart.stand, modStand.enumStandPart.treatmentUnitPla)) 'allow adding Planted TU
+        If cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal = True Then lstStand.Items.Add(New modStand.clsAddItem(selectedStand, modStand.enumStandPart.stand, modStand.enumStandPart.treatmentUnitPla)) 'allow adding Planted TU
         lstStand.Items.AddRange(selectedStand.err.cError)
         For Each oFert In selectedStand.cFertilization
             lstStand.Items.Add(oFert)

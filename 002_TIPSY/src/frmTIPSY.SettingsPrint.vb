@@ -78,7 +78,7 @@ Partial Public Class frmTIPSY
 
     Private Sub cmdSettingOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdSettingOk.Click
         FinishEditSetting()
-        SaveSettings(pathMyDocVELVERO & "Settings.txt", cSettingItems(51).bVal)
+        SaveSettings(pathMyDocVELVERO & "Settings.txt", cSettingItems(enumSettings.bSettingSaveDifferences).bVal)
     End Sub
 
     Private Sub cmdSettingCancel_Click(sender As System.Object, e As System.EventArgs) Handles cmdSettingCancel.Click
@@ -132,7 +132,7 @@ Partial Public Class frmTIPSY
             lstSettings.Refresh()
             cmdSettingsEdit.Enabled = True
 
-            SaveSettings(pathMyDocVELVERO & "Settings.txt", cSettingItems(51).bVal)
+            SaveSettings(pathMyDocVELVERO & "Settings.txt", cSettingItems(enumSettings.bSettingSaveDifferences).bVal)
 
         End If
     End Sub

@@ -753,9 +753,9 @@ Partial Public Class frmTIPSY
 
                 cmbSetting.Items.AddRange(curLocations)
                 For i = 0 To cmbSetting.Items.Count - 1
-                    ' The current district is read from cSettingItems(35), not from curSetting. No
+                    ' The current district is read from cSettingItems(enumSettings.eDefaultDistrict), not from curSetting. No
                     ' entry is selected if no location matches.
-                    If CType(cmbSetting.Items(i), clsLocation).eLocation = cSettingItems(35).iVal Then
+                    If CType(cmbSetting.Items(i), clsLocation).eLocation = cSettingItems(enumSettings.eDefaultDistrict).iVal Then
                         cmbSetting.SelectedIndex = i
                         Exit For
                     End If
@@ -768,7 +768,7 @@ Partial Public Class frmTIPSY
                 ' Each list type takes its selection from a fixed cSettingItems entry, and iVal is
                 ' used directly as the index. The items must therefore be added in the same order
                 ' as the stored integers.
-                cmbSetting.SelectedIndex = cSettingItems(31).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eOutputDelim).iVal
                 cmbSetting.Visible = True
 
 
@@ -776,7 +776,7 @@ Partial Public Class frmTIPSY
                 cmbSetting.Items.Clear()
                 cmbSetting.Items.Add("Specify Filename")
                 cmbSetting.Items.Add("Append Filename")
-                cmbSetting.SelectedIndex = cSettingItems(28).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eOutputMode).iVal
                 cmbSetting.Visible = True
 
 
@@ -784,7 +784,7 @@ Partial Public Class frmTIPSY
                 cmbSetting.Items.Clear()
                 cmbSetting.Items.Add("Stop processing (TIPSY mode)")
                 cmbSetting.Items.Add("Use last height in the database")
-                cmbSetting.SelectedIndex = cSettingItems(38).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eUserRequestOutside).iVal
                 cmbSetting.Visible = True
 
             Case enumType.eLowMedHigh
@@ -793,7 +793,7 @@ Partial Public Class frmTIPSY
                 cmbSetting.Items.Add("Low")
                 cmbSetting.Items.Add("Medium")
                 cmbSetting.Items.Add("High")
-                cmbSetting.SelectedIndex = cSettingItems(5).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eDefaultARM).iVal
                 cmbSetting.Visible = True
 
             Case enumType.eNoneOneEach
@@ -803,7 +803,7 @@ Partial Public Class frmTIPSY
                 cmbSetting.Items.Add("None")
                 cmbSetting.Items.Add("One")
                 cmbSetting.Items.Add("Each")
-                cmbSetting.SelectedIndex = cSettingItems(46).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eReportAmtColHead).iVal
                 cmbSetting.Visible = True
 
             Case enumType.eNoPromptYes
@@ -812,7 +812,7 @@ Partial Public Class frmTIPSY
                 cmbSetting.Items.Add("Prompt")
                 cmbSetting.Items.Add("Yes")
 
-                cmbSetting.SelectedIndex = cSettingItems(32).iVal
+                cmbSetting.SelectedIndex = cSettingItems(enumSettings.eOverWriteOutputFiles).iVal
                 cmbSetting.Visible = True
 
             Case enumType.fmt

@@ -264,9 +264,9 @@ Partial Public Class frmTIPSY
 
             If cS.cTU.ePNC = TIPSY.enumPNC._default Then
                 If cS.dGWgainAmt <> 0 Then
-                    ' When the gain holds -1, the percentage is drawn only if cSettingItems(20) is
+                    ' When the gain holds -1, the percentage is drawn only if cSettingItems(enumSettings.GenWorthtGainDefault) is
                     ' non-zero. A gain of 0 is never drawn.
-                    If (cS.dGWgainAmt <> -1) OrElse (cSettingItems(20).dVal <> 0) Then
+                    If (cS.dGWgainAmt <> -1) OrElse (cSettingItems(enumSettings.GenWorthtGainDefault).dVal <> 0) Then
                         Dim rPCT As Rectangle = New Rectangle(e.Bounds.X + 222, e.Bounds.Y + 2, 65, 14)
                         Dim sVal As String = cS.GetValue(7, "0.0", True)
                         If sVal <> "" Then

@@ -222,8 +222,8 @@ Module modExport
             Dim ss As String = ""
             ' The text between stands is the setting-44 prefix plus CRLF, repeated setting-50
             ' times. For example, 2 and "#" give "#\r\n#\r\n", and 0 gives nothing.
-            For c As Integer = 1 To cSettingItems(50).iVal
-                ss &= cSettingItems(44).sValue & vbCrLf
+            For c As Integer = 1 To cSettingItems(enumSettings.ReportNewLines).iVal
+                ss &= cSettingItems(enumSettings.ReportComment).sValue & vbCrLf
             Next c
 
             'create delimiter char
@@ -254,13 +254,13 @@ Module modExport
             sb.Clear()
 
             'print the file creation datetime
-            sb.AppendLine(cSettingItems(44).sValue & "Report Generated: " & Now.ToString("MMM d, yyyy - hh:mm:ss tt"))
+            sb.AppendLine(cSettingItems(enumSettings.ReportComment).sValue & "Report Generated: " & Now.ToString("MMM d, yyyy - hh:mm:ss tt"))
             'print description
-            If cSettingItems(43).bVal = True Then
-                If cSettingItems(44).sValue <> "" Then
+            If cSettingItems(enumSettings.ReportProgVer).bVal = True Then
+                If cSettingItems(enumSettings.ReportComment).sValue <> "" Then
                     ' The prefix is inserted after every line break, so each line of a multi-line
                     ' description carries it.
-                    sb.AppendLine(cSettingItems(44).sValue & frmTIPSY.txtAbout.Text.Replace(vbCrLf, vbCrLf & cSettingItems(44).sValue))
+                    sb.AppendLine(cSettingItems(enumSettings.ReportComment).sValue & frmTIPSY.txtAbout.Text.Replace(vbCrLf, vbCrLf & cSettingItems(enumSettings.ReportComment).sValue))
                 Else
                     sb.AppendLine(frmTIPSY.txtAbout.Text)
                 End If
@@ -281,7 +281,7 @@ Module modExport
             End Select
             ' The prefix is added after the "Feature ID" replacement, so prefix text is never
             ' rewritten by it.
-            colHead = cSettingItems(47).sValue & colHead
+            colHead = cSettingItems(enumSettings.ReportColumnHeader).sValue & colHead
 
             For Each stnd As clsStand In cStnd
                 If stnd IsNot Nothing Then
@@ -294,10 +294,10 @@ Module modExport
                         sb.Append(ss)
                     End If
 
-                    If cSettingItems(48).sValue <> "" Then
+                    If cSettingItems(enumSettings.ReportHeader).sValue <> "" Then
                         ' %row% is the 1-based count of non-null stands written so far, %line% is
                         ' LineID, and %id% is the stand's ToString.
-                        sb.AppendLine(cSettingItems(48).sValue.Replace("%row%", stndCount.ToString).Replace("%line%", stnd.LineID.ToString).Replace("%id%", stnd.ToString))
+                        sb.AppendLine(cSettingItems(enumSettings.ReportHeader).sValue.Replace("%row%", stndCount.ToString).Replace("%line%", stnd.LineID.ToString).Replace("%id%", stnd.ToString))
                     End If
 
                     Dim ageIndex As Integer = -1
@@ -326,9 +326,9 @@ Module modExport
                     Next jj
 
                     'print legend
-                    If cSettingItems(45).bVal = True Then
-                        If cSettingItems(44).sValue <> "" Then
-                            sb.AppendLine(cSettingItems(44).sValue & CreateStandDescription(stnd).Replace(vbCrLf, vbCrLf & cSettingItems(44).sValue))
+                    If cSettingItems(enumSettings.ReportStandDescription).bVal = True Then
+                        If cSettingItems(enumSettings.ReportComment).sValue <> "" Then
+                            sb.AppendLine(cSettingItems(enumSettings.ReportComment).sValue & CreateStandDescription(stnd).Replace(vbCrLf, vbCrLf & cSettingItems(enumSettings.ReportComment).sValue))
                         Else
                             sb.AppendLine(CreateStandDescription(stnd))
                         End If
@@ -336,7 +336,7 @@ Module modExport
 
                     ' A value of 3 writes the heading before every stand, and 2 writes it only
                     ' before the first written stand. Any other value writes no heading.
-                    If cSettingItems(46).iVal = 3 OrElse (cSettingItems(46).iVal = 2 AndAlso stndCount = 1) Then
+                    If cSettingItems(enumSettings.eReportAmtColHead).iVal = 3 OrElse (cSettingItems(enumSettings.eReportAmtColHead).iVal = 2 AndAlso stndCount = 1) Then
                         sb.Append(colHead)
                     End If
 
@@ -441,8 +441,8 @@ Module modExport
                             Next rr
                     End Select
 
-                    If cSettingItems(49).sValue <> "" Then
-                        sb.AppendLine(cSettingItems(49).sValue.Replace("%row%", stndCount.ToString).Replace("%line%", stnd.LineID.ToString).Replace("%id%", stnd.ToString))
+                    If cSettingItems(enumSettings.ReportFooter).sValue <> "" Then
+                        sb.AppendLine(cSettingItems(enumSettings.ReportFooter).sValue.Replace("%row%", stndCount.ToString).Replace("%line%", stnd.LineID.ToString).Replace("%id%", stnd.ToString))
                     End If
                 End If
             Next stnd

@@ -312,8 +312,8 @@ Module modInputCSV
         If bMultiple = True Then 'auto set the multiline input option
             ' The setting is forced on, with a warning, only when it was off. The import switches
             ' to natural/planted units either way.
-            If cSettingItems(37).bVal = False Then
-                cSettingItems(37).SetValue("True")
+            If cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal = False Then
+                cSettingItems(enumSettings.AllowMultipleTreatmentUnits).SetValue("True")
                 modMsg.AddMsg("Overriding setting to Allow multiple treatment units.", eMsgTyp.warn)
             End If
             curImport.eTreatmentUnits = enumTU.Natural_Planted

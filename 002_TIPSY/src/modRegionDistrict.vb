@@ -415,7 +415,7 @@ Module modRegionDistrict
             If ApplyDefault Then
                 ' A not_set value is replaced by the stored default setting only when ApplyDefault
                 ' is set.
-                eDist = cSettingItems(35).iVal
+                eDist = cSettingItems(enumSettings.eDefaultDistrict).iVal
             End If
         End If
         Select Case eDist

@@ -90,7 +90,7 @@ Partial Module modStand
                 Dim bDone As Boolean = False
                 ' With setting 36 on, a known BEC zone decides the zone. A BEC of _none falls
                 ' through to the default location in setting 35.
-                If cSettingItems(36).bVal Then
+                If cSettingItems(enumSettings.CalculateCstIntfromBEC).bVal Then
                     Select Case cStnd.eBEC
                         Case enumBEC._none
                         Case enumBEC.CDF, enumBEC.CWH, enumBEC.MH
@@ -102,7 +102,7 @@ Partial Module modStand
                     End Select
                 End If
                 If Not bDone Then
-                    Select Case setCoastInterior(CType(cSettingItems(35).iVal, enumLocation))
+                    Select Case setCoastInterior(CType(cSettingItems(enumSettings.eDefaultDistrict).iVal, enumLocation))
                         Case enumCstInt._first
                             cStnd.eCalcCstInt = enumCstIntFIZ.Coast
                         Case Else
@@ -340,7 +340,7 @@ SkipDefault:
                 tu.dCalcProportion100 <> 0 Then
                 Dim bStockOK As Boolean = False
                 Dim BeetleStartSph As Double = 0
-                If cSettingItems(23).bVal Then
+                If cSettingItems(enumSettings.bUseEqualIntialSpeciesDensityStandInitMode).bVal Then
                     If tu.iRefAge > 0 Then
 
                         BeetleStartSph = PrepStandInit(tu)
@@ -458,8 +458,8 @@ SkipDefault:
                                     ' setting 39 is positive and the site index is at least that
                                     ' value.
                                     If tSp.dAdjustedSiteIndex < oTcrMin.minSI AndAlso
-                                        cSettingItems(39).iVal > 0 AndAlso
-                                        tSp.dAdjustedSiteIndex >= cSettingItems(39).iVal Then
+                                        cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal > 0 AndAlso
+                                        tSp.dAdjustedSiteIndex >= cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal Then
                                         cTc1 = oTcrMin
                                     ElseIf tSp.dAdjustedSiteIndex > oTcrMax.maxSI Then
                                         tSp.err.Add("High Site Index", "Site Index " & tSp.dAdjustedSiteIndex.ToString("0.0") & ", reduced To maximum Site Index Of " & oTcrMax.maxSI.ToString & " For this volume curve ", enumErrorType.Warning, tSp, 0)
@@ -481,7 +481,7 @@ SkipDefault:
                                     ' With a reference age, initial density is estimated back from
                                     ' the reference stems unless setting 23 is on. In that case
                                     ' the PrepStandInit result is used instead.
-                                    If Not cSettingItems(23).bVal Then
+                                    If Not cSettingItems(enumSettings.bUseEqualIntialSpeciesDensityStandInitMode).bVal Then
                                         initialstemsHa = tu.dCalcRefSPH
                                         estimateInitialDensity(tHdtData(spCount).siteData, tu.iRefAge, tu.dRefStemsHa, initialsph, initialstemsHa)
                                     Else
@@ -493,7 +493,7 @@ SkipDefault:
                                 ' With setting 41 on, fewer than 69 initial stems/ha leaves
                                 ' baseData unset for this species. bStockOK only stops the warning
                                 ' from repeating within the unit.
-                                If cSettingItems(41).bVal AndAlso initialstemsHa < 69 Then
+                                If cSettingItems(enumSettings.bBelowMinStemsInDBerror).bVal AndAlso initialstemsHa < 69 Then
                                     If Not bStockOK Then
                                         tu.err.Add("Low initial stems/ha", "Initial  stems/ha Of " & initialstemsHa.ToString("0") & " below minimum - no volume will be calculated.", enumErrorType.Warning, tu, 0)
                                         bStockOK = True
@@ -600,7 +600,7 @@ SkipDefault:
                                                                 tHdtData(spCount).baseData)
                                                 'test for valid DB row, if invalid (row ID is the same as the hiRow, then return NaN for this height
                                                 If siteLoRow = siteHiRow Then
-                                                    Select Case CType(cSettingItems(38).iVal, enumUserRequestOutside)
+                                                    Select Case CType(cSettingItems(enumSettings.eUserRequestOutside).iVal, enumUserRequestOutside)
                                                         Case enumUserRequestOutside.StopReporting
                                                             dbRowOffset = -1
 
@@ -628,7 +628,7 @@ SkipDefault:
                                         Dim tGWamt As Double = 0
                                         ' A gain of -2 means the default from setting 20 is used.
                                         If tSp.dGWgainAmt = -2 Then
-                                            tGWamt = cSettingItems(20).dVal
+                                            tGWamt = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                                         Else
                                             tGWamt = tSp.dGWgainAmt
                                         End If

@@ -100,8 +100,8 @@ Partial Friend Module modStand
                         sTmp = ""
                     Else
                         Dim sGWgain As Double = 0
-                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(20)
-                            sGWgain = cSettingItems(20).dVal
+                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(enumSettings.GenWorthtGainDefault)
+                            sGWgain = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                         Else
                             sGWgain = dGWgainAmt
                         End If
@@ -130,8 +130,8 @@ Partial Friend Module modStand
                         sTmp = ""
                     Else
                         Dim sGWgain As Double = 0
-                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(20)
-                            sGWgain = cSettingItems(20).dVal
+                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(enumSettings.GenWorthtGainDefault)
+                            sGWgain = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                         Else
                             sGWgain = dGWgainAmt
                         End If
@@ -159,8 +159,8 @@ Partial Friend Module modStand
                         sTmp = ""
                     Else
                         Dim sGWgain As Double = 0
-                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(20)
-                            sGWgain = cSettingItems(20).dVal
+                        If dGWgainAmt = -2 Then 'NULL  ie default value defined in Spcls.txt from GUI  - cSettingItems(enumSettings.GenWorthtGainDefault)
+                            sGWgain = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                         Else
                             sGWgain = dGWgainAmt
                         End If

@@ -349,28 +349,28 @@ Partial Module modStand
                                     ' value is used instead. The same applies to OAF2, DSC and DSG
                                     ' below.
                                     If cST.dOAF1 = -1 Then
-                                        oafFCT = cSettingItems(3).dVal  'get user value
+                                        oafFCT = cSettingItems(enumSettings.DefaultOAF1).dVal  'get user value
                                     Else
                                         oafFCT = cST.dOAF1
                                     End If
                                     bValidValue = (oafFCT <> 1.0)
                                 Case "OAF2"
                                     If cST.dOAF2 = -1 Then
-                                        oafFCT = cSettingItems(4).dVal  'get user value
+                                        oafFCT = cSettingItems(enumSettings.DefaultOAF2).dVal  'get user value
                                     Else
                                         oafFCT = cST.dOAF2
                                     End If
                                     bValidValue = (oafFCT <> 1.0)
                                 Case "DSC"
                                     If cST.dOAFdsc = -1 Then
-                                        oafFCT = cSettingItems(6).dVal  'get user value
+                                        oafFCT = cSettingItems(enumSettings.DefaultDSC).dVal  'get user value
                                     Else
                                         oafFCT = cST.dOAFdsc
                                     End If
                                     bValidValue = (oafFCT <> 1.0)
                                 Case "DSG"
                                     If cST.dOAFdsg = -1 Then
-                                        oafFCT = cSettingItems(7).dVal  'get user value
+                                        oafFCT = cSettingItems(enumSettings.DefaultDSG).dVal  'get user value
                                     Else
                                         oafFCT = cST.dOAFdsg
                                     End If
@@ -380,7 +380,7 @@ Partial Module modStand
                                     ' notset defers to the settings level. Any value other than
                                     ' low, medium or high leaves oafPos at -1.
                                     If cST.eOAFarm = enumLowMedHigh.notset Then
-                                        Select Case CType(cSettingItems(5).iVal, enumLowMedHigh)
+                                        Select Case CType(cSettingItems(enumSettings.eDefaultARM).iVal, enumLowMedHigh)
                                             Case enumLowMedHigh.low
                                                 oafPos = 0
                                             Case enumLowMedHigh.medium

@@ -20,7 +20,7 @@ Partial Friend Module modStand
                 Dim tu As Integer = ID \ 1000 - 1
                 ' When setting 37 is off, only the first treatment unit is accepted, and later
                 ' units are dropped without being created.
-                If Not cSettingItems(37).bVal AndAlso tu > 0 Then Return False
+                If Not cSettingItems(enumSettings.AllowMultipleTreatmentUnits).bVal AndAlso tu > 0 Then Return False
 
                 ' Units are created on demand, so IDs may arrive for a unit beyond the current
                 ' array or for an empty slot.
@@ -220,13 +220,13 @@ Partial Friend Module modStand
                     Case 20
                         ' OAF 1 and 2 are bounded by settings 1 and 2, while the dsc and dsg
                         ' factors below use 0 and 1.
-                        Dim d As Double = toOAF(sValue, cSettingItems(1).dVal, cSettingItems(2).dVal)
+                        Dim d As Double = toOAF(sValue, cSettingItems(enumSettings.OAFmin).dVal, cSettingItems(enumSettings.OAFmax).dVal)
                         If dOAF1 = d Then Return False
                         dOAF1 = d
                         Return True
 
                     Case 21
-                        Dim d As Double = toOAF(sValue, cSettingItems(1).dVal, cSettingItems(2).dVal)
+                        Dim d As Double = toOAF(sValue, cSettingItems(enumSettings.OAFmin).dVal, cSettingItems(enumSettings.OAFmax).dVal)
                         If dOAF2 = d Then Return False
                         dOAF2 = d
                         Return True

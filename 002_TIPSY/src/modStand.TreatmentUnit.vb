@@ -373,12 +373,12 @@ Partial Module modStand
                             'however if the value is not set here then its either the system defaults
                             'for planted or above treeline
                             Select Case ePNC
-                                ' A delay of -1 shows the default from cSettingItems(8) for
-                                ' _default PNC, and from cSettingItems(9) for any other PNC.
+                                ' A delay of -1 shows the default from cSettingItems(enumSettings.PlantDelayDefault) for
+                                ' _default PNC, and from cSettingItems(enumSettings.NaturalDelayDefault) for any other PNC.
                                 Case enumPNC._default
-                                    Return "[" & cSettingItems(8).iVal.ToString(fmt) & "]"
+                                    Return "[" & cSettingItems(enumSettings.PlantDelayDefault).iVal.ToString(fmt) & "]"
                                 Case Else
-                                    Return "[" & cSettingItems(9).iVal.ToString(fmt) & "]"
+                                    Return "[" & cSettingItems(enumSettings.NaturalDelayDefault).iVal.ToString(fmt) & "]"
                             End Select
                         Else
                             Return iDelay.ToString(fmt)
@@ -480,7 +480,7 @@ Partial Module modStand
                     Case 6
                         'REFERENCE age maintained by the stand initialization spacer period (post planting)
                         Dim iDelay As Integer
-                        iDelay = toInteger(sValue, cSettingItems(10).iVal, cSettingItems(11).iVal, -1, -1)
+                        iDelay = toInteger(sValue, cSettingItems(enumSettings.DelayMin).iVal, cSettingItems(enumSettings.DelayMax).iVal, -1, -1)
                         If iDelay <> Me.iDelay Then
                             Me.iDelay = iDelay
                             'mark the stand as updated
@@ -956,8 +956,8 @@ Partial Module modStand
                     End If
                 Case 6 'stock height in classic cm
                     Dim dHT As Double = toDouble(sValue,
-                                         cSettingItems(12).iVal,
-                                        cSettingItems(13).iVal, -1, -1)
+                                         cSettingItems(enumSettings.StockHeightcmMin).iVal,
+                                        cSettingItems(enumSettings.StockHeightcmMax).iVal, -1, -1)
                     If dHT <> Me.dStockHeightCM Then
                         Me.dStockHeightCM = dHT
                         Return True
@@ -968,15 +968,15 @@ Partial Module modStand
                         If Double.TryParse(sValue, dGain) Then
                             ' Cases are tried in order. -2 and 0 are kept as typed, any other
                             ' negative becomes -1, and a positive entry is held between
-                            ' cSettingItems(21) and cSettingItems(22). Blank text leaves -2.
+                            ' cSettingItems(enumSettings.GenWorthtGainMin) and cSettingItems(enumSettings.GenWorthtGainMax). Blank text leaves -2.
                             Select Case dGain
                                 Case -2, 0 'special cases as defaults
                                 Case Is < 0 'other negative values are set to -1
                                     dGain = -1
-                                Case Is < cSettingItems(21).iVal
-                                    dGain = cSettingItems(21).iVal
-                                Case Is > cSettingItems(22).iVal
-                                    dGain = cSettingItems(22).iVal
+                                Case Is < cSettingItems(enumSettings.GenWorthtGainMin).iVal
+                                    dGain = cSettingItems(enumSettings.GenWorthtGainMin).iVal
+                                Case Is > cSettingItems(enumSettings.GenWorthtGainMax).iVal
+                                    dGain = cSettingItems(enumSettings.GenWorthtGainMax).iVal
                             End Select
                         Else
                             dGain = -1
@@ -988,16 +988,16 @@ Partial Module modStand
                     End If
                 Case 8 'greenhouse selection age
                     Dim dAge As Double = toDouble(sValue,
-                                   cSettingItems(15).iVal,
-                                  cSettingItems(16).iVal, -1, -1)
+                                   cSettingItems(enumSettings.GenWorthtSelectionAgeMin).iVal,
+                                  cSettingItems(enumSettings.GenWorthtSelectionAgeMax).iVal, -1, -1)
                     If dAge <> Me.dGWselectionAge Then
                         Me.dGWselectionAge = dAge
                         Return True
                     End If
                 Case 9 'greenhouse rotation age
                     Dim dAge As Double = toDouble(sValue,
-                   cSettingItems(18).iVal,
-                  cSettingItems(19).iVal, -1, -1)
+                   cSettingItems(enumSettings.GenWorthtRotationAgeMin).iVal,
+                  cSettingItems(enumSettings.GenWorthtRotationAgeMax).iVal, -1, -1)
                     If dAge <> Me.dGWrotationAge Then
                         Me.dGWrotationAge = dAge
                         Return True

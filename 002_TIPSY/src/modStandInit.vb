@@ -139,8 +139,8 @@ Friend Module modStandInit
                         End If
                     Next
                     'New TIPSY5 changes - Ignore sites below min SI if below settiings override min SI.
-                    If ((c.dAdjustedSiteIndex < minSI.minSI) AndAlso (cSettingItems(39).iVal > 0) AndAlso
-                       (c.dAdjustedSiteIndex >= cSettingItems(39).iVal)) Then
+                    If ((c.dAdjustedSiteIndex < minSI.minSI) AndAlso (cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal > 0) AndAlso
+                       (c.dAdjustedSiteIndex >= cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal)) Then
                         ' An index below the lowest band but at or above setting 39 (when that
                         ' setting is positive) uses the lowest band with no warning. Example: with
                         ' a lowest minSI of 10 and a setting of 8, an index of 9 uses that band

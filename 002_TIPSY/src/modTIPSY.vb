@@ -756,8 +756,8 @@ Module modTIPSY
             Dim d1 As Double = cStand.dOAF1
             Dim d2 As Double = cStand.dOAF2
             ' -1 on the stand means no stand value, so the global setting is used instead.
-            If d1 = -1 Then d1 = cSettingItems(3).dVal
-            If d2 = -1 Then d2 = cSettingItems(4).dVal
+            If d1 = -1 Then d1 = cSettingItems(enumSettings.DefaultOAF1).dVal
+            If d2 = -1 Then d2 = cSettingItems(enumSettings.DefaultOAF2).dVal
 
             ' An excluded OAF is shown as 1, meaning no reduction.
             If cOAFs(0).bExclude Then d1 = 1
@@ -902,7 +902,7 @@ Module modTIPSY
                                 ' -2 means use the global genetic worth setting. GW is only
                                 ' reported for planted units.
                                 If S.dGWgainAmt = -2 Then
-                                    genworth = cSettingItems(20).dVal
+                                    genworth = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                                 Else
                                     genworth = S.dGWgainAmt
                                 End If
@@ -927,7 +927,7 @@ Module modTIPSY
                             If S.cTU.ePNC = enumPNC._default Then
                                 Dim genworth As Double = 0
                                 If S.dGWgainAmt = -2 Then
-                                    genworth = cSettingItems(20).dVal
+                                    genworth = cSettingItems(enumSettings.GenWorthtGainDefault).dVal
                                 Else
                                     genworth = S.dGWgainAmt
                                 End If

@@ -28,11 +28,11 @@ Module modTSR
         Dim TSRsp6 As Integer
 
         ' A setting of 0 keeps the default minimum of 10. The maximum always stays 60.
-        If Not cSettingItems(39).iVal = 0 Then
-            SImin = cSettingItems(39).iVal  'include displaying settings SImin
+        If Not cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal = 0 Then
+            SImin = cSettingItems(enumSettings.OverrideMinimumSiteIndex).iVal  'include displaying settings SImin
         End If
-        GeneticWorthMin = cSettingItems(21).iVal  'include displaying settings min GeneticWorth
-        Dim GeneticWorthMax As Double = cSettingItems(22).iVal
+        GeneticWorthMin = cSettingItems(enumSettings.GenWorthtGainMin).iVal  'include displaying settings min GeneticWorth
+        Dim GeneticWorthMax As Double = cSettingItems(enumSettings.GenWorthtGainMax).iVal
 
         'prep the string db
         For idx = 0 To curImport.cTemplate.cColumns.GetUpperBound(0)
