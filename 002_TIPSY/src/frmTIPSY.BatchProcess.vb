@@ -950,7 +950,7 @@ NoProcess:
 
         lstProcessing.BackColor = SystemColors.Window   'turn off the color
         ' Opaque colour with red 220, green 255 and blue 220.
-        cmdProcessingIssuesClose.BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(220, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(220, Byte), Integer))	'1.1.0.7
+        cmdProcessingIssuesClose.BackColor = Color.FromArgb(255, 220, 255, 220)	'1.1.0.7
         grpImport2.Enabled = True
         ' The processing panel stays visible so the log can be read after the run.
         grpProcessing.Visible = True
