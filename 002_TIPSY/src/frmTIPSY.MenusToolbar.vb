@@ -338,7 +338,7 @@ Partial Public Class frmTIPSY
         End If
     End Sub
 
-    Private Sub tsbSaveMouseUp_Click(sender As Object, e As MouseEventArgs) Handles tsbSaveRegime.MouseUp
+    Private Sub tsbSaveRegime_MouseUp(sender As Object, e As MouseEventArgs) Handles tsbSaveRegime.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ToRegime(lstStands, lstStands.cStands.ToArray, glbRange)
         Else

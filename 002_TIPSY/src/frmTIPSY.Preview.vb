@@ -329,7 +329,7 @@ Partial Public Class frmTIPSY
     End Sub
 #End Region
 #Region "Form level"
-    Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub frmTIPSY_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         ' These drawing objects are disposed only in GUI mode. When bGUI is False they are not
         ' touched.
         If bGUI Then

@@ -66,7 +66,7 @@ Partial Public Class frmTIPSY
         fmtL.LineAlignment = StringAlignment.Center
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmTIPSY_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SetupAlignment()
         ' Must run before SetupInterface, because the command line decides whether the screen is
         ' built at all.
