@@ -164,7 +164,7 @@ Partial Public Class frmTIPSY
             ' The proportion is set to -1, and the box then shows whatever GetValue now returns
             ' for field 1.
             cSpecies.dProportionPercent = -1.0
-            txtStandSpeciesComp.Text = cSpecies.GetValue(1, "", True)
+            txtStandSpeciesComp.Text = cSpecies.GetValue(enumStandSpecies.Proportion, "", True)
             lstStands.RefreshStands()
         End If
     End Sub

@@ -60,7 +60,7 @@ Partial Public Class frmTIPSY
             chkStandSpeciesUseSPH.Checked = True
             txtSpeciesStemsHa.Visible = True
             txtStandSpeciesComp.Text = "[" & (cSpecies.dCalcProportionFactor100 * 100).ToString("0") & "]"
-            txtSpeciesStemsHa.Text = cSpecies.GetValue(2, "#,0", True)
+            txtSpeciesStemsHa.Text = cSpecies.GetValue(enumStandSpecies.RefStemsHa, "#,0", True)
         Else
 
             chkStandSpeciesUseSPH.Checked = False
@@ -84,11 +84,11 @@ Partial Public Class frmTIPSY
             txtStandSpeciesSI.Text = cSpecies.dInputSiteIndex.ToString("0.0")
         End If
 
-        txtStandSpeciesAge.Text = cSpecies.GetValue(5, "0", True)
-        txtStandSpeciesHeight.Text = cSpecies.GetValue(4, "0.0", True)
+        txtStandSpeciesAge.Text = cSpecies.GetValue(enumStandSpecies.SiteTotalAge, "0", True)
+        txtStandSpeciesHeight.Text = cSpecies.GetValue(enumStandSpecies.SiteHeight, "0.0", True)
 
-        txtStandSpeciesFertRespCode.Text = cSpecies.GetValue(13, "", True)
-        txtStandSpeciesFertRespType.Text = cSpecies.GetValue(12, "", True)
+        txtStandSpeciesFertRespCode.Text = cSpecies.GetValue(enumStandSpecies.FertResponseCode, "", True)
+        txtStandSpeciesFertRespType.Text = cSpecies.GetValue(enumStandSpecies.FertResponsePerAbs, "", True)
 
         'show calculated site index
         ShowEditSpeciesSiteIndex(cSpecies)
@@ -138,7 +138,7 @@ Partial Public Class frmTIPSY
         If cSpecies.cTU.ePNC = enumPNC._default Then
             txtStandSpeciesStockHt.Visible = True
             lblStandStockHt.Visible = True
-            txtStandSpeciesStockHt.Text = cSpecies.GetValue(6, "0", True)
+            txtStandSpeciesStockHt.Text = cSpecies.GetValue(enumStandSpecies.StockHeightCM, "0", True)
         Else
             lblStandStockHt.Visible = False
             txtStandSpeciesStockHt.Visible = False
@@ -161,14 +161,14 @@ Partial Public Class frmTIPSY
             ' with a setting of 0.
             chkStandGW.Checked = False
             cSpecies.dGWgainAmt = -1
-            txtStandGWgain.Text = cSpecies.GetValue(7, "0.0", False)
+            txtStandGWgain.Text = cSpecies.GetValue(enumStandSpecies.GWgain, "0.0", False)
             cSpecies.dGWgainAmt = 0
         Else
             chkStandGW.Checked = True
-            txtStandGWgain.Text = cSpecies.GetValue(7, "0.0", False)
+            txtStandGWgain.Text = cSpecies.GetValue(enumStandSpecies.GWgain, "0.0", False)
         End If
-        txtStandGWrotAge.Text = cSpecies.GetValue(9, "0", False)
-        txtStandGWSelAge.Text = cSpecies.GetValue(8, "0", False)
+        txtStandGWrotAge.Text = cSpecies.GetValue(enumStandSpecies.GWrotationAge, "0", False)
+        txtStandGWSelAge.Text = cSpecies.GetValue(enumStandSpecies.GWselectionAge, "0", False)
 
         ' This block sets the final state of chkStandGW in both branches, so the Checked values
         ' set above never remain. Under the _default PNC the box is checked only when GetValue(7,
@@ -176,7 +176,7 @@ Partial Public Class frmTIPSY
         If cSpecies.cTU.ePNC = enumPNC._default Then
             'only show GW info for new and up with thinning
             chkStandGW.Enabled = True
-            If cSpecies.GetValue(7, "0.0", True) = "" Then
+            If cSpecies.GetValue(enumStandSpecies.GWgain, "0.0", True) = "" Then
                 chkStandGW.Checked = False
             Else
                 chkStandGW.Checked = True
@@ -204,7 +204,7 @@ Partial Public Class frmTIPSY
         txtStandTUproportion.Visible = cTU.cStand.cTreatmentUnit.GetUpperBound(0) > 0
 
         'age
-        txtStandDelay.Text = cTU.GetValue(6, "0", False)
+        txtStandDelay.Text = cTU.GetValue(enumStandTreatmentUnit.iDelay, "0", False)
 
         'PNC
         If cTU.ePNC < enumPNC.original Then
@@ -229,11 +229,11 @@ Partial Public Class frmTIPSY
             chkStandReferenceAge.Checked = cTU.iRefAge > 0
             chkTUExclude.Checked = cTU.bExcludedTU
         End If
-        txtStandDensity.Text = cTU.GetValue(3, "#,0", False)
-        txtStandPCT.Text = cTU.GetValue(8, "#,0", False)
-        txtStandReferenceAge.Text = cTU.GetValue(9, "0", False)
-        txtStandTUarea.Text = cTU.GetValue(2, "0.0", False)
-        txtStandTUproportion.Text = cTU.GetValue(1, "0", False)
+        txtStandDensity.Text = cTU.GetValue(enumStandTreatmentUnit.StemsHaTotal, "#,0", False)
+        txtStandPCT.Text = cTU.GetValue(enumStandTreatmentUnit.PCTstemsHa, "#,0", False)
+        txtStandReferenceAge.Text = cTU.GetValue(enumStandTreatmentUnit.ref_age, "0", False)
+        txtStandTUarea.Text = cTU.GetValue(enumStandTreatmentUnit.AreaHa, "0.0", False)
+        txtStandTUproportion.Text = cTU.GetValue(enumStandTreatmentUnit.Proportion, "0", False)
 
         'calculated SPH
         lblStandCalcSPH.Text = cTU.dCalcInitialSPH.ToString("#,0")
@@ -256,8 +256,8 @@ Partial Public Class frmTIPSY
 
         'show values
         chkStandFertExclude.Checked = Not cFert.bEnabled
-        txtStandFertAge.Text = cFert.GetValue(1, "0")
-        txtStandFertEff.Text = cFert.GetValue(2, "0.00")
+        txtStandFertAge.Text = cFert.GetValue(enumFertilization.year, "0")
+        txtStandFertEff.Text = cFert.GetValue(enumFertilization.effectiveness, "0.00")
 
         'store what is being displayed
         grpEditFert.Tag = cFert
@@ -304,27 +304,27 @@ Partial Public Class frmTIPSY
         cmbStandSiteClass.SelectedItem = cSiteClass(cStand.eSiteClass)
         'BEC
         cmbStandBEC.SelectedIndex = cStand.eBEC
-        txtstandBECsubzone.Text = cStand.GetValue(12, "", False, "")
-        txtstandBECvariant.Text = cStand.GetValue(13, "", False, "")
-        txtstandBECphase.Text = cStand.GetValue(14, "", False, "")
+        txtstandBECsubzone.Text = cStand.GetValue(enumStandFields.BECsubzone, "", False, "")
+        txtstandBECvariant.Text = cStand.GetValue(enumStandFields.BECvariant, "", False, "")
+        txtstandBECphase.Text = cStand.GetValue(enumStandFields.BECphase, "", False, "")
         'area
-        txtStandArea.Text = cStand.GetValue(18, "", False, "")
+        txtStandArea.Text = cStand.GetValue(enumStandFields.AreaHa, "", False, "")
         'established
-        txtStandEstablished.Text = cStand.GetValue(16, "", False, "")
+        txtStandEstablished.Text = cStand.GetValue(enumStandFields.YearEstablished, "", False, "")
         'info
-        txtStandFeatureID.Text = cStand.GetValue(3, "", False, "")
-        txtStandOpeningID.Text = cStand.GetValue(4, "", False, "")
-        txtStandMapsheet.Text = cStand.GetValue(1, "", False, "")
-        txtStandPolygon.Text = cStand.GetValue(2, "", False, "")
-        txtStandFilename.Text = cStand.GetValue(5, "", False, "")
-        txtStandRowNumber.Text = cStand.GetValue(6, "", False, "")
-        txtStandOAF1.Text = cStand.GetValue(20, "0.00", False, "")
-        txtStandOAF2.Text = cStand.GetValue(21, "0.00", False, "")
-        txtStandARM.Text = cStand.GetValue(22, "", False, "")
-        txtStandDSC.Text = cStand.GetValue(23, "0.00", False, "")
-        txtStandDSG.Text = cStand.GetValue(24, "0.00", False, "")
+        txtStandFeatureID.Text = cStand.GetValue(enumStandFields.FeatureID, "", False, "")
+        txtStandOpeningID.Text = cStand.GetValue(enumStandFields.OpeningID, "", False, "")
+        txtStandMapsheet.Text = cStand.GetValue(enumStandFields.Mapsheet, "", False, "")
+        txtStandPolygon.Text = cStand.GetValue(enumStandFields.Polygon, "", False, "")
+        txtStandFilename.Text = cStand.GetValue(enumStandFields.readonlyFileName, "", False, "")
+        txtStandRowNumber.Text = cStand.GetValue(enumStandFields.readonlyRowNumber, "", False, "")
+        txtStandOAF1.Text = cStand.GetValue(enumStandFields.OAF1, "0.00", False, "")
+        txtStandOAF2.Text = cStand.GetValue(enumStandFields.OAF2, "0.00", False, "")
+        txtStandARM.Text = cStand.GetValue(enumStandFields.OAFarm, "", False, "")
+        txtStandDSC.Text = cStand.GetValue(enumStandFields.OAFdsc, "0.00", False, "")
+        txtStandDSG.Text = cStand.GetValue(enumStandFields.OAFdsg, "0.00", False, "")
         'slope
-        txtStandSlope.Text = cStand.GetValue(9, "0", False, "")
+        txtStandSlope.Text = cStand.GetValue(enumStandFields.Slope, "0", False, "")
         'site productivity
         lstStandSiteProdLayer.Items.Clear()
         For iTmp As Integer = 0 To cStand.dSiteProductivity.GetUpperBound(0)

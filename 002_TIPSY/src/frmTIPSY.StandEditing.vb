@@ -154,7 +154,7 @@ Partial Public Class frmTIPSY
             Dim curSpecies As clsSpecies = grpEditSpecies.Tag
             ' After saving, the box is reloaded from the stored value, so the text shows what
             ' SetValue actually kept rather than what was typed.
-            txtStandGWgain.Text = curSpecies.GetValue(7, "", True)
+            txtStandGWgain.Text = curSpecies.GetValue(enumStandSpecies.GWgain, "", True)
         End If
     End Sub
 
@@ -177,7 +177,7 @@ Partial Public Class frmTIPSY
         If grpEditSpecies.Tag IsNot Nothing Then
             Dim curSpecies As clsSpecies = grpEditSpecies.Tag
             ' Same reload as for the gain. "0" is the default passed to GetValue here, not "".
-            txtStandSpeciesStockHt.Text = curSpecies.GetValue(6, "0", True)
+            txtStandSpeciesStockHt.Text = curSpecies.GetValue(enumStandSpecies.StockHeightCM, "0", True)
         End If
     End Sub
     Private Sub txtStandSpeciesComp_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStandSpeciesComp.Validated

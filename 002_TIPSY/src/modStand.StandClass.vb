@@ -246,7 +246,7 @@ Partial Module modStand
             cTreatmentUnit(0) = New clsTreatmentUnit
             cTreatmentUnit(0).cStand = Me
             ' Field 5 holds the PNC code.
-            cTreatmentUnit(0).SetValue(5, sPNC(ePNC))
+            cTreatmentUnit(0).SetValue(enumStandTreatmentUnit.ePNC, sPNC(ePNC))
             Return cTreatmentUnit(0)
         End Function
 
@@ -256,12 +256,12 @@ Partial Module modStand
             cTreatmentUnit(0).cStand = Me
             ' Field 0 holds the PNC description and field 5 the code. Index 0 is Planted and index
             ' 1 is Natural, as the import template's treatment units 1 and 2 (Buildcolumns).
-            cTreatmentUnit(0).SetValue(0, sPNCdesc(enumPNC.Planted))
-            cTreatmentUnit(0).SetValue(5, sPNC(enumPNC.Planted))
+            cTreatmentUnit(0).SetValue(enumStandTreatmentUnit.Name, sPNCdesc(enumPNC.Planted))
+            cTreatmentUnit(0).SetValue(enumStandTreatmentUnit.ePNC, sPNC(enumPNC.Planted))
             cTreatmentUnit(1) = New clsTreatmentUnit
             cTreatmentUnit(1).cStand = Me
-            cTreatmentUnit(1).SetValue(0, sPNCdesc(enumPNC.Natural))
-            cTreatmentUnit(1).SetValue(5, sPNC(enumPNC.Natural))
+            cTreatmentUnit(1).SetValue(enumStandTreatmentUnit.Name, sPNCdesc(enumPNC.Natural))
+            cTreatmentUnit(1).SetValue(enumStandTreatmentUnit.ePNC, sPNC(enumPNC.Natural))
         End Sub
 
         ''' <summary>
