@@ -1,5 +1,4 @@
-' My Project/Application.Designer.vb: missing from the first commit, written for this port. Starts the
-' program on frmTIPSY, whose default instance (My.Forms.frmTIPSY) the modules reach.
+' My Project/Application.Designer.vb: starts the program on frmTIPSY, whose default instance (My.Forms.frmTIPSY) the modules reach.
 Option Strict On
 Option Explicit On
 

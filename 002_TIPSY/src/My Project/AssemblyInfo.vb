@@ -1,5 +1,4 @@
-' My Project/AssemblyInfo.vb: missing from the first commit, written for this port. The tests reach the
-' modules' Friend members.
+' My Project/AssemblyInfo.vb: the tests reach the modules' Friend members.
 Imports System.Reflection
 Imports System.Runtime.CompilerServices
 Imports System.Runtime.InteropServices

@@ -1,5 +1,5 @@
-' My Project/Resources.Designer.vb: missing from the first commit, written for this port with the one
-' resource the code reads (plotsy2_32, the Plotsy toolbar image), from My Project/Resources.resx.
+' My Project/Resources.Designer.vb: the one resource the code
+' reads (plotsy2_32, the Plotsy toolbar image), from My Project/Resources.resx.
 Option Strict On
 Option Explicit On
 
