@@ -207,7 +207,6 @@ namespace CBMSIT.ProjectCreation.Writers
                 DataRow cRow = classifierByName[classifier_user.Name];
                 int classifierID = Convert.ToInt32(cRow["ClassifierID"]);
                 int nextClassifierValueID = maxClassifierValueIDbyClassifierID[classifierID] + 1;
-                HashSet<string> existingNamesAdded = new HashSet<string>();
                 foreach (ClassifierValue classifierValue_user in classifier_user.ClassifierValues)
                 {
                     if (!classifierValueByClassifierIDandName[classifierID].ContainsKey(classifierValue_user.Name))
@@ -223,20 +222,12 @@ namespace CBMSIT.ProjectCreation.Writers
 
                         nextClassifierValueID++;
                     }
-                    else
-                    {
-                        // If we get here then we've found a classifier value that has the same name an id as
-                        // an existing classifier value in the database and this is perfectly okay. 
-                        DataRow cvRow = classifierValueByClassifierIDandName[classifierID][classifierValue_user.Name];
-                        projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(cvRow["Name"].ToString(), Convert.ToInt32(cvRow["ClassifierValueID"]));
-                        existingNamesAdded.Add(classifierValue_user.Name);
-                    }
                 }
-                // Existing project values (including the wildcard) not listed by the user.
+                // Every value the project already has: those the user lists again with the same name
+                // (which is perfectly okay), the wildcard, and those the user doesn't list.
                 foreach (KeyValuePair<string, DataRow> existing in classifierValueByClassifierIDandName[classifierID])
                 {
-                    if (!existingNamesAdded.Contains(existing.Key))
-                        projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(existing.Key, Convert.ToInt32(existing.Value["ClassifierValueID"]));
+                    projectCreationLookups.ClassifierValueIDsByName[classifierID].Add(existing.Key, Convert.ToInt32(existing.Value["ClassifierValueID"]));
                 }
                 // Existing project aggregates.
                 foreach (DataRow aRow in ProjectDataset[ZENREMEXProjectTables.tblClassifierAggregate].Select("ClassifierID = " + classifierID))
