@@ -67,7 +67,8 @@ Public Class frmColumns
                 For igDS As Integer = 0 To cDS.GetUpperBound(0)
                     If cDS(igDS).cAppInfo Is curAppInfo Then
                         For Each k As Integer In cDS(igDS).ViewColumns
-                            If Not lstSelected.Items.Contains(.cCol(k)) Then
+                            If Not lstSelected.Items.Contains(.cCol(k)) AndAlso _
+                                Not lstColumns.Items.Contains(.cCol(k)) Then
                                 lstColumns.Items.Add(.cCol(k))
                             End If
                         Next
