@@ -159,6 +159,7 @@ Public Class frmImport
             Dim wdth As Integer = hdrwd + datawd * cwd
             picReport.Height = hght + 1
             picReport.Width = wdth + 1
+            If reptG IsNot Nothing Then reptG.Dispose()
             If reptB IsNot Nothing Then reptB.Dispose()
             reptB = New Bitmap(picReport.Width, picReport.Height)
             reptG = Graphics.FromImage(reptB)
@@ -172,6 +173,7 @@ Public Class frmImport
                 r.Height = hdrht
                 r.X = 0
                 r.Width = hdrwd
+                If TypeOf HeaderBrush Is Drawing2D.LinearGradientBrush Then HeaderBrush.Dispose()
                 HeaderBrush = New Drawing2D.LinearGradientBrush(r, colButtonLight, colButtonDark, Drawing2D.LinearGradientMode.Vertical)
                 reptG.FillRectangle(HeaderBrush, r)
                 reptG.DrawRectangle(HeaderPen, r)
@@ -234,6 +236,7 @@ Public Class frmImport
                 r.Y = hdrht
                 ' A gradient brush cannot be built on a zero-width rectangle.
                 If r.Width > 0 Then
+                    If TypeOf HeaderBrush Is Drawing2D.LinearGradientBrush Then HeaderBrush.Dispose()
                     HeaderBrush = New Drawing2D.LinearGradientBrush(r, colButtonLight, colButtonDark, Drawing2D.LinearGradientMode.Vertical)
                 End If
                 For m As Integer = 0 To Math.Min(maxRows, cTextFile.DataRows.GetUpperBound(0))
@@ -268,7 +271,7 @@ Public Class frmImport
                     For l As Integer = 0 To rowChars.GetUpperBound(0)
                         ' A delimiter jumps the pen to the start of field c+1, which is the right
                         ' edge cols(c).
-                        If rowChars(l) = delim Then
+                        If rowChars(l) = delim AndAlso c <= cols.GetUpperBound(0) Then
                             r.X = hdrwd + cols(c) * cwd
                             c += 1
                         Else
@@ -641,6 +644,7 @@ Public Class frmImport
                 End If
             End If
         End With
+        frmCol.Dispose()
         ShowInput()
         DrawInput()
     End Sub
@@ -717,7 +721,7 @@ Public Class frmImport
 
         With cTextFile.cTemplate
             Dim nonBlankCount() As Integer = {}
-            For l As Integer = .RowFirst To cTextFile.DataRows.GetUpperBound(0)
+            For l As Integer = Math.Max(.RowFirst, 0) To cTextFile.DataRows.GetUpperBound(0)
                 Dim ch() As Char = cTextFile.DataRows(l).ToCharArray
                 If nonBlankCount.GetUpperBound(0) < ch.GetUpperBound(0) Then
                     ReDim Preserve nonBlankCount(ch.GetUpperBound(0))
@@ -880,15 +884,15 @@ Public Class frmImport
     End Sub
 
     ''' <summary>
-    ''' SelectDelim runs before cTemplate is replaced below, so it sets eDel on the previously
+    ''' SelectDelim runs after cTemplate is replaced, so it sets eDel on the newly
     ''' selected template.
     ''' </summary>
     Private Sub cmbTemplate_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbTemplate.SelectedIndexChanged
         If cmbTemplate.SelectedIndex = -1 Then Exit Sub
+        cTextFile.cTemplate = cmbTemplate.SelectedItem
         If cmbTemplate.SelectedIndex = 0 Then
             If cTextFile.cTemplate.cColumns.GetUpperBound(0) = -1 Then SelectDelim()
         End If
-        cTextFile.cTemplate = cmbTemplate.SelectedItem
         Me.Cursor = Cursors.WaitCursor
         ' While Loading is set, the control change handlers neither write back to the template nor
         ' redraw. It must be cleared before FindColumns so that it draws.
