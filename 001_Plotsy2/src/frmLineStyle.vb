@@ -28,6 +28,7 @@ Public Class frmLineStyle
 			' Items must follow DashStyle enumeration order; the index is cast directly.
 			p.DashStyle = CType(Me.cmbLineStyle.SelectedIndex, Drawing2D.DashStyle)
 			Me.g.DrawLine(p, 1, y, CSng(Me.b.Width - 3), y)
+			p.Dispose()
 		End If
 		Me.picPreview.Image = b
 	End Sub
