@@ -109,6 +109,7 @@ Partial Public Class frmPlotsy2
                         pn.DashStyle = CType(theme.PenStyle.LineTypeID, DashStyle)
                         Dim br2 As New SolidBrush(Color.Beige)
                         SetBrush(theme.Colour, 0, 0, br2)
+                        br2.Dispose()
                         br2 = New SolidBrush(theme.Colour.TransparentColour)
                         Dim p(0) As PointF
                         If theme.bFilled Then
@@ -135,6 +136,7 @@ Partial Public Class frmPlotsy2
                             DrawPoints(e.Graphics, p, pn, br, theme.iSymShape, theme.iSymSize / 10)
                         End If
                         pn.Dispose()
+                        br.Dispose()
                         br2.Dispose()
                     Case enumSeriesType.Point
                 End Select
