@@ -373,7 +373,7 @@ Partial Public Class frmPlotsy2
     Private Sub cmdThemeDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdThemeDown.Click
         Dim index As Integer = lstTheme.SelectedIndex
         Dim x As clsTheme
-        If index < lstTheme.Items.Count - 1 Then
+        If index >= 0 AndAlso index < lstTheme.Items.Count - 1 Then
             x = DirectCast(lstTheme.Items(index), clsTheme)
             lstTheme.Items.RemoveAt(index)
             lstTheme.Items.Insert(index + 1, x)
