@@ -146,6 +146,7 @@ Partial Public Class frmPlotsy2
 	Private Sub watch_Renamed(sender As Object, e As RenamedEventArgs)
 
 		Dim upidx As Int32 = modData.cDataSource.GetUpperBound(0)
+		Dim found As Boolean = False
 		For idxDS As Int32 = 0 To upidx
 			Dim cDS As modData.clsDataSource = modData.cDataSource(idxDS)
 
@@ -154,13 +155,22 @@ Partial Public Class frmPlotsy2
 			If String.Compare(e.OldName, cDS.Filename, True) = 0 Then
 				If String.Compare(e.OldFullPath, cDS.Path & cDS.Filename, True) = 0 Then
 					cDS.Filename = e.Name
-					' Assumes list index and cDataSource index line up; reassigning the item makes
+					found = True
+					' Looks the item up in the list; reassigning the item makes
 					' the list redraw its text with the new name.
-					lstDataSource.Items(idxDS) = cDS
+					Dim lstIdx As Int32 = lstDataSource.Items.IndexOf(cDS)
+					If lstIdx >= 0 Then
+						lstDataSource.Items(lstIdx) = cDS
+					End If
 					Exit For
 				End If
 			End If
 		Next idxDS
+
+		' A file renamed into the monitor filter that is not yet loaded is imported as new.
+		If Not found AndAlso e.Name Like CType(sender, FileSystemWatcher).Filter Then
+			ImportWatch(e.FullPath, CType(sender, FileSystemWatcher))
+		End If
 
 	End Sub
 
@@ -626,18 +636,18 @@ Partial Public Class frmPlotsy2
 
 			' Hard margins are in hundredths of an inch, so times 10 converts to drawing units; a
 			' 0.25 inch margin (25) gives an offset of -250. Preview has no hard margin, so
-			' offsets are only set for real printing.
+			' preview uses zero offsets.
 			newx = -ev.PageSettings.HardMarginX * 10
 			newy = -ev.PageSettings.HardMarginY * 10
 
-			For Each cPage As modGraph.clsPage In cPages
-				' Clearing the cached print layout makes it recompute with the new offsets.
-				cPage.cGT.cLayCalcPrint = Nothing
-				cPage.cGT.xoffset = newx
-				cPage.cGT.yoffset = newy
-			Next cPage
-
 		End If
+
+		For Each cPage As modGraph.clsPage In cPages
+			' Clearing the cached print layout makes it recompute with the new offsets.
+			cPage.cGT.cLayCalcPrint = Nothing
+			cPage.cGT.xoffset = newx
+			cPage.cGT.yoffset = newy
+		Next cPage
 
 		glbCurPrintPage += 1
 
