@@ -574,7 +574,7 @@ Partial Public Class frmPlotsy2
 
                 If dFirst.cAppInfo Is d.cAppInfo Then
                     DSPageInc += 1
-                    cPages(0).cDS(i) = d
+                    cPages(0).cDS(DSPageInc) = d
                     CreateParts(d, cPages(0), DSPageInc, i, False)
                 End If
             Next
@@ -587,7 +587,7 @@ Partial Public Class frmPlotsy2
         'Overlay?
         If tsbOverlayDS.Checked Then
 
-            If Overlay Then
+            If Overlay AndAlso lstDataSourceOV.SelectedItems.Count > 0 Then
                 'Create pages per selection in the overlay
 
                 'Determine the total number of pages
