@@ -74,17 +74,29 @@ Partial Public Class frmPlotsy2
             '
             'draw the ax, ay1 and ay2 rectangles so we overwrite all white spaces with the ID colours (for clicking on to find what is under the cursor on the bitmap mouse move event)
             Dim AXrect As New RectangleF(cL.ax.x / cPG.PixelInch, cL.ax.y / cPG.PixelInch, cL.ax.wd / cPG.PixelInch, cL.ax.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 1, 0, 0)), AXrect)
+            Using br As New SolidBrush(Color.FromArgb(255, 1, 0, 0))
+                cPG.gm.FillRectangle(br, AXrect)
+            End Using
             Dim AY1rect As New RectangleF(cL.ay1.x / cPG.PixelInch, cL.ay1.y / cPG.PixelInch, cL.ay1.wd / cPG.PixelInch, cL.ay1.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 2, 0, 0)), AY1rect)
+            Using br As New SolidBrush(Color.FromArgb(255, 2, 0, 0))
+                cPG.gm.FillRectangle(br, AY1rect)
+            End Using
             Dim AY2rect As New RectangleF(cL.ay2.x / cPG.PixelInch, cL.ay2.y / cPG.PixelInch, cL.ay2.wd / cPG.PixelInch, cL.ay2.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 3, 0, 0)), AY2rect)
+            Using br As New SolidBrush(Color.FromArgb(255, 3, 0, 0))
+                cPG.gm.FillRectangle(br, AY2rect)
+            End Using
             Dim drwrect As New RectangleF(cL.drw.x / cPG.PixelInch, cL.drw.y / cPG.PixelInch, cL.drw.wd / cPG.PixelInch, cL.drw.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 4, 0, 0)), drwrect)
+            Using br As New SolidBrush(Color.FromArgb(255, 4, 0, 0))
+                cPG.gm.FillRectangle(br, drwrect)
+            End Using
             Dim lgdrect As New RectangleF(cL.lgd.x / cPG.PixelInch, cL.lgd.y / cPG.PixelInch, cL.lgd.wd / cPG.PixelInch, cL.lgd.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 5, 0, 0)), lgdrect)
+            Using br As New SolidBrush(Color.FromArgb(255, 5, 0, 0))
+                cPG.gm.FillRectangle(br, lgdrect)
+            End Using
             Dim titlerect As New RectangleF(cL.title.x / cPG.PixelInch, cL.title.y / cPG.PixelInch, cL.title.wd / cPG.PixelInch, cL.title.ht / cPG.PixelInch)
-            cPG.gm.FillRectangle(New SolidBrush(Color.FromArgb(255, 6, 0, 0)), titlerect)
+            Using br As New SolidBrush(Color.FromArgb(255, 6, 0, 0))
+                cPG.gm.FillRectangle(br, titlerect)
+            End Using
         Else
             ' Printer coordinates are used unscaled (PixelInch = 1), and alpha on solid fills is
             ' turned off for printing.
@@ -193,7 +205,7 @@ Partial Public Class frmPlotsy2
                             ' keep a step of 1,000,000.
                             Dim range As Double = ax.calcMax - ax.calcMin
                             ax.calcInc = 1000000
-                            Do While ax.calcInc > range And ax.calcInc > 0
+                            Do While ax.calcInc > range And ax.calcInc > 0 And range > 0
                                 ax.calcInc /= 10
                             Loop
                             ' These checks refine the step toward about ten ticks. For a range of
@@ -369,6 +381,7 @@ Partial Public Class frmPlotsy2
         cPG.g.DrawString(sText, f, sbr, rectT, sfT)
         f.Dispose()
         sbr.Dispose()
+        sfT.Dispose()
 
         'layout background box draw
         If Not cPG.cGT.cLay Is Nothing Then
@@ -391,6 +404,7 @@ Partial Public Class frmPlotsy2
             ' These restore the screen Graphics and scale that were swapped out for printing.
             cPG.g = cTempG
             cPG.PixelInch = cTempPIXELInch
+            useAlphaOnSolidFills = bTempAlphaOnSolidFills
         End If
     End Sub
 
