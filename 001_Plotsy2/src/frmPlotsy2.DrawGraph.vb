@@ -311,6 +311,7 @@ Partial Public Class frmPlotsy2
                                 fl = New SolidBrush(MakeTransparentColour(cPT.Colour.TransparentColour, cPT.Opacity))
                             End If
                             cPG.g.FillPolygon(fl, Poly)
+                            fl.Dispose()
                         End If
 
                         ' DrawLines needs at least two points, and a part with no line style only
@@ -319,10 +320,12 @@ Partial Public Class frmPlotsy2
                             cPG.g.DrawLines(Pr, Pnts)
                         End If
                     Next
+                    If Pr IsNot Nothing Then Pr.Dispose()
                 End If
 
                 If yc1 <> -1 AndAlso yAxis(yc1).dMax - yAxis(yc1).dMin <> 0 AndAlso xAxis.dMax - xAxis.dMin <> 0 Then
                     Dim fillT As SolidBrush
+                    DPRPen2.Dispose()
                     If cPT.Opacity = -1 Then
                         fillT = New SolidBrush(cPT.Colour.SolidColour)
                         DPRPen2 = New Pen(Color.Black, 1)
@@ -378,7 +381,12 @@ Partial Public Class frmPlotsy2
                         End If
 
                     Next
+                    fillT.Dispose()
                 End If
+                fillTrans.Dispose()
+                DPRPen.Dispose()
+                DPRPen2.Dispose()
+                labPen.Dispose()
             End If
         Next
         cPG.g.ResetClip()
@@ -419,6 +427,7 @@ Partial Public Class frmPlotsy2
                         Exit For
                     End If
                 Next
+                If m.GetUpperBound(0) > m2.GetUpperBound(0) Then ReDim Preserve m(m2.GetUpperBound(0))
             Next
             cGT.tempBarCommonLabel = Join(m, " ")
         End If
