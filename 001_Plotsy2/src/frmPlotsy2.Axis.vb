@@ -319,7 +319,14 @@ Partial Public Class frmPlotsy2
         off = CSng((cA.dMax - cA.dMin) / 2 * ath.calcScale)
         cPG.g.MeasureString(nam, fntAx)
         If Single.IsNaN(off) Then
-            off = cL.ay1.ht / 2
+            Select Case eAxis
+                Case eAxisType.X
+                    off = cL.ax.wd / 2
+                Case eAxisType.Y2
+                    off = cL.ay2.ht / 2
+                Case Else
+                    off = cL.ay1.ht / 2
+            End Select
         End If
 
         Dim off2 As Single
@@ -359,6 +366,9 @@ Partial Public Class frmPlotsy2
         cPG.g.ResetTransform()
         fntAx.Dispose()
         titleBrush.Dispose()
+        b.Dispose()
+        fntSc.Dispose()
+        sf.Dispose()
 
     End Sub
 
