@@ -452,6 +452,7 @@ Partial Public Class frmPlotsy2
         ' Cancelled is only ever set to True, so callers must start it as False; val is unchanged
         ' on cancel.
         If f.ShowDialog() = DialogResult.OK Then val = f.txtText.Text Else Cancelled = True
+        f.Dispose()
     End Sub
 
     Private Sub cmdDSRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDSRename.Click
