@@ -669,9 +669,11 @@ Partial Public Class frmPlotsy2
             ' raised only while items are added with their bInUse state.
             AllowCheck = True
             Me.lstRowFilter.Items.Clear()
-            For i As Integer = 0 To edtGraph.cRowFilter.GetUpperBound(0)
-                Me.lstRowFilter.Items.Add(edtGraph.cRowFilter(i), edtGraph.cRowFilter(i).bInUse)
+            Dim filters As clsFilter() = edtGraph.cRowFilter
+            For i As Integer = 0 To filters.GetUpperBound(0)
+                Me.lstRowFilter.Items.Add(filters(i), filters(i).bInUse)
             Next
+            SaveRowFilter()
             AllowCheck = False
         End If
 
@@ -728,6 +730,7 @@ Partial Public Class frmPlotsy2
     Private Sub EditFilter(ByVal isNew As Boolean)
 
         If Not edtGraph Is Nothing Then
+            If Not isNew AndAlso lstRowFilter.SelectedItem Is Nothing Then Exit Sub
             Dim s As New frmEditFilter
             s.cAppInfo = edtGraph.cAppInfo
             s.cDS = edtPage.cDS(0)   ' ### Presume only 1 datasource for new plots. Otherwise will just use first
