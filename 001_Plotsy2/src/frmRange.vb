@@ -26,18 +26,17 @@ Public Class frmRange
             Dim iCount As Integer = 0
             For dVal As Double = dFrom To dTo Step dStep
                 iCount += 1
+                ' The count is checked before each add.
+                If iCount > iMaxCount Then
+                    MessageBox.Show("Only the first " & iMaxCount.ToString() & " items were added.")
+                    Exit For
+                End If
                 If chkBetween.Checked Then
                     ' With "between" checked, each entry spans one step. From 5 to 50 step 5 gives
                     ' 5 to 10 up to 50 to 55; unchecked, it gives the ten single values 5 to 50.
                     AddThemeItem(dVal.ToString(sFormat), (dVal + dStep).ToString(sFormat))
                 Else
                     AddThemeItem(dVal.ToString(sFormat), "")
-                End If
-
-                ' The count is checked after each add.
-                If iCount > iMaxCount Then
-                    MessageBox.Show("Only the first " & iMaxCount.ToString() & " items were added.")
-                    Exit For
                 End If
             Next
         End If
@@ -303,6 +302,7 @@ Public Class frmRange
 
             e.DrawFocusRectangle()
         End If
+        sb.Dispose()
     End Sub
 
     Private Sub cmbPaletteTheme_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPaletteTheme.SelectedIndexChanged
