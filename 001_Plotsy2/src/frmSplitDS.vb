@@ -40,13 +40,14 @@ Public Class frmSplitDS
         ' Checks stay locked while the list is cleared and refilled.
         AllowCheck = False
         lstValues.Items.Clear()
+        cmdOk.Enabled = False
         cCol = CType(cmbColumn.SelectedItem, clsCol)
         SplitByCol(cAppInfo, cDS, cCol)
         lstValues.Items.AddRange(cSplit)
         lstValues.Visible = True
         cmdAll.Visible = True
         cmdNone.Visible = True
-        AllowCheck = True
+        AllowCheck = False
     End Sub
 
     Private Sub lstValues_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lstValues.ItemCheck
@@ -55,7 +56,9 @@ Public Class frmSplitDS
         cnt = lstValues.CheckedItems.Count
         ' ItemCheck fires before CheckedItems updates, so the pending state is applied by hand; 0
         ' is Unchecked. Unchecking the only checked item gives 0 and disables OK.
-        If CInt(e.NewValue) = 0 Then cnt -= 1 Else cnt += 1
+        If AllowCheck Then
+            If CInt(e.NewValue) = 0 Then cnt -= 1 Else cnt += 1
+        End If
         cmdOk.Enabled = cnt > 0
     End Sub
 
