@@ -274,7 +274,9 @@ Module modGraph
                         If Single.IsNaN(rct.X) = False AndAlso Single.IsNaN(rct.Y) = False Then
                             rct.Width = (sz + sz) / cPG.PixelInch
                             rct.Height = rct.Width
-                            e.Graphics.FillEllipse(New SolidBrush(Color.FromArgb(64, Color.Red)), rct)
+                            Using hb As New SolidBrush(Color.FromArgb(64, Color.Red))
+                                e.Graphics.FillEllipse(hb, rct)
+                            End Using
                             e.Graphics.DrawEllipse(Pens.Red, rct)
 
                             Dim txt As String = "X: " & cPG.cHover.cDS.Data(cPG.cGT.cShareXaxisColumn.aiColID, cPG.cHover.rw).ToString() & vbCrLf &
@@ -285,6 +287,8 @@ Module modGraph
                         End If
                     End If
 
+                    br.Dispose()
+                    fnt.Dispose()
                 End With
 
             End If
