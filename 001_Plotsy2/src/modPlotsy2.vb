@@ -113,6 +113,7 @@ Module modPlotsy2
             Cancelled = True
          End If
       End With
+      dlgInp.Dispose()
    End Sub
 
    Friend Sub SetupPaths()
@@ -414,6 +415,7 @@ Module modPlotsy2
       Dim ci As Int32 = -1
       Dim tmpCol(itm2.GetUpperBound(0)) As clsColor
       For i As Int32 = 0 To itm2.GetUpperBound(0)
+         If itm2(i) = "" Then Continue For
          ci += 1
          tmpCol(ci) = AddColour(New String() {itm2(i)})
          tmpCol(ci).cPalette = cPalettes(idx)
@@ -421,7 +423,7 @@ Module modPlotsy2
          ' Each palette entry is also appended to the global Colours list. Entries coded with #
          ' are renamed "palette:n", with n counting from 1.
          If tmpCol(ci).name.StartsWith("#") Then
-            tmpCol(ci).name = itm(0) & ":" & (i + 1).ToString
+            tmpCol(ci).name = itm(0) & ":" & (ci + 1).ToString
          End If
       Next
       ReDim Preserve tmpCol(ci)
@@ -739,7 +741,9 @@ Module modPlotsy2
                brsh = Brushes.Black
             End If
             Dim rr As New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, 47, e.Bounds.Height - 3)
-            e.Graphics.FillRectangle(New SolidBrush(.SolidColour), rr)
+            Using fillBrush As New SolidBrush(.SolidColour)
+               e.Graphics.FillRectangle(fillBrush, rr)
+            End Using
             e.Graphics.DrawRectangle(pen, rr)
             e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y, e.Bounds.Width - ListTextOffset, e.Bounds.Height))
             e.DrawFocusRectangle()
@@ -768,8 +772,8 @@ Module modPlotsy2
             e.Graphics.DrawString(.name, e.Font, brsh, New RectangleF(e.Bounds.X + ListTextOffset, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
             e.DrawFocusRectangle()
          End With
-         pen.Dispose()
       End If
+      pen.Dispose()
    End Sub
 
    Friend Sub MakeShape(radius As Single, ShapeID As eShape, ByRef pnt() As PointF)
