@@ -262,6 +262,8 @@ Module modStandard
                     vTmpCode = "," & vTmpCode.Substring(slc.sParts(0).Length)
                 End If
             End If
+            ' A code that is a single literal part must match the whole imported code.
+            If slc.sParts.GetUpperBound(0) = 0 AndAlso Not slc.sParts(0).StartsWith("{") AndAlso vCode <> slc.sParts(0) Then Continue For
             ' A trailing literal part must be a suffix; it is checked only when there is more than
             ' one part.
             If slc.sParts.GetUpperBound(0) > 0 _
@@ -281,13 +283,15 @@ Module modStandard
                     ' Middle literal parts found in the code become separators.
                     If Not slc.sParts(i).StartsWith("{") Then
                         If Not vCode.Contains(slc.sParts(i)) Then
-                            Continue For
+                            bFound = False
+                            Exit For
                         Else
                             vTmpCode = vTmpCode.Replace(slc.sParts(i), ",")
                         End If
                     End If
                 Next
             End If
+            If Not bFound Then Continue For
             cRet = New clsStandardLinkage
             cRet.cStandardColumn = slc
             ' Keeps the code as passed, untrimmed and with its original case.
@@ -340,6 +344,17 @@ L_match_found:
                         End If
                     End If
                 Next
+                ' A segment that no option knows is leftover text, so the column doesn't fit the code.
+                If Not FoundMatch AndAlso csplit(part) <> "" Then iNoMatches += 1
+            Next
+            ' Options after the last segment were never tried; those with a null item take it.
+            For opt = csplit.GetUpperBound(0) + 1 To slc.cOptions.GetUpperBound(0)
+                Dim sop As clsStandardOption = slc.cOptions(opt)
+                If Array.IndexOf(cClashes, sop) >= 0 OrElse cRet.cStandardOptionItems.Exists(Function(o) o.cOption Is sop) Then Continue For
+                If sop.cItems.Exists(Function(o) o.sCode = "") Then
+                    ReDim Preserve cClashes(cClashes.GetUpperBound(0) + 1)
+                    cClashes(cClashes.GetUpperBound(0)) = sop
+                End If
             Next
             ' The column is accepted only when every option tried without a match had a null item.
             If iNoMatches = 0 Then
@@ -359,9 +374,10 @@ L_null_found_and_added:
                 Next
                 Return cRet
             End If
+            cRet = Nothing
 
         Next
-        ' Nothing here only when no standard column passed the literal-part checks; a CUSTOM
+        ' Nothing here when no standard column was accepted; a CUSTOM
         ' column built from the raw code is then registered.
         If cRet Is Nothing Then
             cRet = New clsStandardLinkage
@@ -473,6 +489,7 @@ L_null_found_and_added:
         sPartsDef = sPartsDef.Replace("}", "}|")
         sPartsDef = sPartsDef.Replace("{", "|{")
         cC.sParts = sPartsDef.Split(New String() {"|"}, StringSplitOptions.RemoveEmptyEntries)
+        cC.cOptions = {}
 
         For i = 0 To cC.sParts.GetUpperBound(0)
             Dim si As String = cC.sParts(i)
@@ -493,12 +510,10 @@ L_null_found_and_added:
 
         ' Header and group are created on first use by trimmed name.
         cC.cStandardHeader = getHeader(itm(3).Trim)
-        cC.cStandardHeader.cStandardColumn.Add(cC)
-
-        cStandardColumns.Add(cC)
+        If Not cC.cStandardHeader.cStandardColumn.Contains(cC) Then cC.cStandardHeader.cStandardColumn.Add(cC)
 
         cC.cStandardGroup = getGroup(itm(5).Trim)
-        cC.cStandardGroup.cStandardColumn.Add(cC)
+        If Not cC.cStandardGroup.cStandardColumn.Contains(cC) Then cC.cStandardGroup.cStandardColumn.Add(cC)
     End Sub
 
     ''' <summary>
