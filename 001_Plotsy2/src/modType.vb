@@ -93,7 +93,7 @@ Partial Module modType
             ' A bare number is 0-based here, unlike the 1-based palette and "line" forms.
             Return modPlotsy2.cPalettes(0).ColorArray(idx Mod modPlotsy2.cPalettes(0).ColorArray.GetLength(0))
         ElseIf col.ToLower.StartsWith("line") AndAlso Integer.TryParse(col.Substring(4), idx) Then
-            Return modPlotsy2.cPalettes(0).ColorArray((idx - 1) Mod modPlotsy2.cPalettes(0).ColorArray.GetLength(0))
+            Return modPlotsy2.cPalettes(0).ColorArray(Math.Max(idx - 1, 0) Mod modPlotsy2.cPalettes(0).ColorArray.GetLength(0))
         Else
             For i As Integer = 0 To modPlotsy2.Colours.GetUpperBound(0)
                 If String.Compare(col, modPlotsy2.Colours(i).name, True) = 0 Then
@@ -164,7 +164,7 @@ Partial Module modType
             sb.Append(tab)
             sb.Append(iSymSize)
             sb.Append(tab)
-            sb.Append(PenStyle.name)
+            If PenStyle IsNot Nothing Then sb.Append(PenStyle.name)
             sb.Append(tab)
             ' Booleans are written as True or False, which Boolean.TryParse reads back.
             sb.Append(bStacked)
