@@ -5,11 +5,11 @@
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            If disposing AndAlso components IsNot Nothing Then
-                gList.Dispose()
-                bList.Dispose()
+            If disposing Then
+                If gList IsNot Nothing Then gList.Dispose()
+                If bList IsNot Nothing Then bList.Dispose()
                 brushHighLight2.Dispose()
-                components.Dispose()
+                If components IsNot Nothing Then components.Dispose()
             End If
         Finally
             MyBase.Dispose(disposing)
