@@ -135,6 +135,7 @@ Public Class enList
                 ' With no current stand, IndexOf gives -1, so Down goes to the first row and Up
                 ' clamps to it.
                 Dim tmpIndex As Integer = cFilteredStands.IndexOf(cSelectedStand)
+                If cFilteredStands.Count = 0 Then Return True
 
                 Select Case keyData
                     Case Keys.Down
@@ -323,6 +324,7 @@ Public Class enList
                                          Dim dVal2 As Double = 0.0
 
                                          If Double.TryParse(cLI1.GetValue(clsFld.iID, "", False, ""), dVal1) = False Then
+                                             If Double.TryParse(cLI2.GetValue(clsFld.iID, "", False, ""), dVal2) = False Then Continue For
                                              Return 1
                                          Else
                                              If Double.TryParse(cLI2.GetValue(clsFld.iID, "", False, ""), dVal2) = False Then
@@ -654,10 +656,12 @@ Public Class enList
                     ' covers the range once in either direction: current 3, click 6 gives 3 to 5
                     ' then 6; current 6, click 3 gives 6 to 4 then 3; clicking the current row
                     ' adds only that row.
-                    For I As Integer = cFilteredStands.IndexOf(cSelectedStand) To cFilteredStands.IndexOf(overItem) - iTmpStep Step iTmpStep
-                        cFilteredStands.Item(I).bSelected = True
-                        cSelectedStands.Add(cFilteredStands.Item(I))
-                    Next
+                    If cFilteredStands.IndexOf(cSelectedStand) > -1 Then
+                        For I As Integer = cFilteredStands.IndexOf(cSelectedStand) To cFilteredStands.IndexOf(overItem) - iTmpStep Step iTmpStep
+                            cFilteredStands.Item(I).bSelected = True
+                            cSelectedStands.Add(cFilteredStands.Item(I))
+                        Next
+                    End If
 
                     'need to add in the final record
                     overItem.bSelected = True
