@@ -121,7 +121,7 @@ Imports System.Drawing.Drawing2D
             ' recomputes it from the tmpWd of the first iNumLockedColumns columns.
             iSclLockedWidth = scl(iRowNumberWidth) + 1
             If Not cColumns Is Nothing Then
-                For i As Integer = 0 To Min(iNumLockedColumns, cColumns.Count - 1)
+                For i As Integer = 0 To Min(iNumLockedColumns, cColumns.Count) - 1
                     If Not Columns(i) Is Nothing Then iSclLockedWidth += scl(cColumns(i).iWidth)
                 Next
             End If
@@ -955,7 +955,9 @@ Imports System.Drawing.Drawing2D
         If Not bHasBorders Then iSclRowHeight -= 1
         txtEdit.AutoSize = False
         txtEdit.Height = iSclRowHeight - 2
+        Dim oldEditFont As Font = txtEdit.Font
         txtEdit.Font = New Font("Calibri", CSng(scl(110.0!)), FontStyle.Regular)
+        If oldEditFont IsNot Nothing AndAlso oldEditFont IsNot Control.DefaultFont AndAlso (txtEdit.Parent Is Nothing OrElse oldEditFont IsNot txtEdit.Parent.Font) Then oldEditFont.Dispose()
         txtEdit.TextAlign = HorizontalAlignment.Center
 
         updateRows()
@@ -989,9 +991,11 @@ Imports System.Drawing.Drawing2D
         Dim siHeight As Integer = Height - SystemInformation.HorizontalScrollBarHeight - iSclHeaderHeight
         ' The gradient brushes are rebuilt only when the header or row height has changed.
         If GradientHeaderBrush Is Nothing OrElse GradientHeaderBrush.Rectangle.Height <> iSclHeaderHeight Then
+            If GradientHeaderBrush IsNot Nothing Then GradientHeaderBrush.Dispose()
             GradientHeaderBrush = New LinearGradientBrush(New Rectangle(0, 0, 10, iSclHeaderHeight), clrButtonLight, clrButtonDark, LinearGradientMode.Vertical)
         End If
         If GradientRowBrush Is Nothing OrElse GradientRowBrush.Rectangle.Height <> (iSclRowHeight - 1) Then
+            If GradientRowBrush IsNot Nothing Then GradientRowBrush.Dispose()
             GradientRowBrush = New LinearGradientBrush(New Rectangle(0, 0, 10, iSclRowHeight - 1), clrButtonLight, clrButtonDark, LinearGradientMode.Vertical)
         End If
 
@@ -1327,7 +1331,7 @@ Imports System.Drawing.Drawing2D
                             rec3.Y = 0
                         ElseIf hdrCol.cColumnGroup1 Is Nothing Then
                             rec3.Y = iSclHeaderGroupHeight0
-                            rec3.Height = iSclHeaderHeight - iSclHeaderGroupHeight1
+                            rec3.Height = iSclHeaderHeight - iSclHeaderGroupHeight0
                         Else
                             rec3.Y = iSclHeaderGroupHeight0 + iSclHeaderGroupHeight1
                             rec3.Height = iSclHeaderHeight - iSclHeaderGroupHeight0 - iSclHeaderGroupHeight1
@@ -1612,7 +1616,7 @@ Imports System.Drawing.Drawing2D
                                     lastPosX = e.X
                                     Exit For
                                 Else
-                                    If e.Y < iSclHeaderGroupHeight1 + iSclHeaderGroupHeight1 Then
+                                    If e.Y < iSclHeaderGroupHeight0 + iSclHeaderGroupHeight1 Then
                                         tmpMode = enumMouseMode.overColumnGroup
                                         Exit For
                                     Else
@@ -1680,8 +1684,9 @@ Imports System.Drawing.Drawing2D
                     ' The column moves by the change in boundary since the previous move
                     ' (oldcharID was saved before overCharID was reset), so its width in
                     ' characters stays the same.
-                    cColumns(iMoveFixedCol).iCharFrom += (overCharID - oldcharID)
-                    cColumns(iMoveFixedCol).iCharTo += (overCharID - oldcharID)
+                    Dim chrShift As Integer = Max(overCharID - oldcharID, 1 - cColumns(iMoveFixedCol).iCharFrom)
+                    cColumns(iMoveFixedCol).iCharFrom += chrShift
+                    cColumns(iMoveFixedCol).iCharTo += chrShift
                     ' The new range is mirrored into curImport.cTemplate.cColumns at the same
                     ' index, so that list must stay index-aligned with cColumns.
                     curImport.cTemplate.cColumns(iMoveFixedCol).iFrom = cColumns(iMoveFixedCol).iCharFrom
@@ -1880,6 +1885,7 @@ Imports System.Drawing.Drawing2D
         Dim rec1 As New Region(recTmp3)
         rec1.Xor(recTmp)
         e.Graphics.FillRegion(brSel, rec1)
+        rec1.Dispose()
 
         e.Graphics.DrawRectangle(pnSel, recTmp3)
         If editColID <> -1 AndAlso editRowID <> -1 Then
@@ -2006,10 +2012,11 @@ Imports System.Drawing.Drawing2D
                     End If
 
                     redrawTable()
-                ElseIf eMouseMode = enumMouseMode.moveRowStart Then
-                    eMouseMode = enumMouseMode.none
-                    redrawTable()
                 End If
+                Me.Refresh()
+            ElseIf eMouseMode = enumMouseMode.moveRowStart Then
+                eMouseMode = enumMouseMode.none
+                redrawTable()
                 Me.Refresh()
             ElseIf eMouseMode = enumMouseMode.overCell Then
                 EditCell(overRowID, overColID)
@@ -2096,8 +2103,10 @@ Imports System.Drawing.Drawing2D
                 If bDelimited Then
                     txtEdit.Text = cRows(editRowID).sValues(cColumns(editColID).DataColumnID)
                 Else
-                    ' Substring requires the line to reach the column's iCharTo.
-                    txtEdit.Text = cRows(editRowID).sValues(0).Substring(cColumns(editColID).iCharFrom - 1, cColumns(editColID).iCharTo - cColumns(editColID).iCharFrom + 1)
+                    ' Characters past the end of a short line are left out.
+                    Dim lineTxt As String = cRows(editRowID).sValues(0)
+                    Dim chrStart As Integer = Min(cColumns(editColID).iCharFrom - 1, lineTxt.Length)
+                    txtEdit.Text = lineTxt.Substring(chrStart, Max(0, Min(cColumns(editColID).iCharTo, lineTxt.Length) - chrStart))
                 End If
                 txtEdit.Select()
                 txtEdit.SelectAll()
@@ -2329,7 +2338,7 @@ Imports System.Drawing.Drawing2D
         'Do control keys
         If delKey Then
             ' Delete and Backspace clear only the anchor cell, not the whole range.
-            ClearCell(selRow(0), selCol(0))
+            If bCanEditCells Then ClearCell(selRow(0), selCol(0))
             Exit Sub
         ElseIf chrKey Then
             EditCell(selRow(0), selCol(0), chrChar)
@@ -2521,7 +2530,7 @@ Imports System.Drawing.Drawing2D
             Next
         Next
         Clipboard.Clear()
-        Clipboard.SetText(sb.ToString())
+        If sb.Length > 0 Then Clipboard.SetText(sb.ToString())
         Cursor = Cursors.Default
     End Sub
 
@@ -2529,7 +2538,7 @@ Imports System.Drawing.Drawing2D
         ' CopySelection runs FlipSelection first, so ClearSelection receives bounds already
         ' ordered top-left to bottom-right.
         CopySelection()
-        ClearSelection()
+        If bCanEditCells Then ClearSelection()
     End Sub
 
     Private Sub ClearSelection()
@@ -2585,6 +2594,7 @@ Imports System.Drawing.Drawing2D
     End Sub
 
     Private Sub PasteSelection()
+        If Not bCanEditCells Then Exit Sub
         Cursor = Cursors.WaitCursor
         ' Pasting starts at the top-left of the selection. Clipboard text that ends in CRLF yields
         ' one more empty line, which sets the first pasted column of the following row to an empty
