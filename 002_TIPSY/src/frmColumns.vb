@@ -319,9 +319,12 @@ Public Class frmColumns
             Me.cTUColumn(Me.cSCI.cChild(iTU).iIDs(l) - Me.cSCI.cChild(iTU).iRoot).bChecked = True
         Next
         lstTU.Items.Clear()
+        Dim bAllowTU As Boolean = Me.AllowCheck
+        Me.AllowCheck = True
         For Each cols As clsStandColumn In Me.cTUColumn
             lstTU.Items.Add(cols, cols.bChecked)
         Next
+        Me.AllowCheck = bAllowTU
 
     End Sub
 
@@ -345,9 +348,12 @@ Public Class frmColumns
             Me.cSpeciesColumn(Me.cSCI.cChild(iTU).cChild(iSpecies).iIDs(l) - Me.cSCI.cChild(iTU).cChild(iSpecies).iRoot).bChecked = True
         Next
         lstSpecies.Items.Clear()
+        Dim bAllowSpecies As Boolean = Me.AllowCheck
+        Me.AllowCheck = True
         For Each cols As clsStandColumn In Me.cSpeciesColumn
             lstSpecies.Items.Add(cols, cols.bChecked)
         Next
+        Me.AllowCheck = bAllowSpecies
 
     End Sub
 
@@ -371,7 +377,6 @@ Public Class frmColumns
                             If cTUFieldColumn.bChecked = True Then
                                 If cTUFieldColumn.bIsSection Then
                                     'this is the Species
-                                    Me.lstTU.Items.Add(cTUFieldColumn, cTUFieldColumn.bChecked)
                                     For Each cSPFieldColumn As clsStandColumn In Me.cSpeciesColumn
                                         If cSPFieldColumn.bChecked Then
                                             CurIDcount = CurIDcount + 1
