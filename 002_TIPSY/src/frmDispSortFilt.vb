@@ -143,6 +143,13 @@ Public Class frmDispSortFilt
                     showOperations(modDispSortFilt.sStringOperator(d.eStringOperator))
                 End If
                 txtValue.Text = d.sVal
+            Case modDispSortFilt.enumDisSortFilt.Sort
+                chkNumeric.Checked = d.isNumeric
+                If d.isNumeric Then
+                    showOperations(modDispSortFilt.sNumericOperator(d.eNumericOperator))
+                Else
+                    showOperations(modDispSortFilt.sStringOperator(d.eStringOperator))
+                End If
         End Select
         ' curC is set only after the editor is filled. The next selection change then saves these
         ' values back into this field.
