@@ -28,6 +28,7 @@ End Sub
 
 Private Sub lstColumns_DrawItem(sender As Object, e As System.Windows.Forms.DrawItemEventArgs) Handles lstColumns.DrawItem
 
+    If e.Index = -1 Then Exit Sub
     Dim iCol = DirectCast(lstColumns.Items(e.Index), modDatabase.clsAllColumn)
     Dim myBrush As Brush
     If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
@@ -109,6 +110,8 @@ Private Sub lstSelected_SelectedIndexChanged(sender As Object, e As EventArgs) H
     Call EditSelectedColumns()
 End Sub
 
+Private bFillingColumnEdit As Boolean = False
+
 Private Sub EditSelectedColumns()
 
     lblReportColumnUtil.Visible = False
@@ -127,12 +130,15 @@ Private Sub EditSelectedColumns()
     End If
 
     Dim iCol = DirectCast(lstSelected.SelectedItem, clsOutputColumn)
+    bFillingColumnEdit = True
     ' The type combo is indexed by eAllColumn, so its items must stay in cAllColumns order.
     cmbReportColumnType.SelectedIndex = iCol.eAllColumn
     txtReportColumnHeader1.Text = iCol.sColHeader1
     txtReportColumnHeader2.Text = iCol.sColHeader2
     txtReportColumnUnits.Text = iCol.sUnits
     cmbReportColumnFormat.Text = iCol.sFormat
+    txtReportColumnWidth.Text = iCol.iWidth.ToString
+    txtReportColumnChars.Text = iCol.iWidthChar.ToString
 
     cmbGraphLineStyle.SelectedItem = iCol.cLineStyle
     cmbGraphLineColour.SelectedItem = iCol.cLineColour
@@ -254,6 +260,7 @@ Private Sub EditSelectedColumns()
         If cmbReportColumnFormat.Text.Trim.StartsWith("[") Then cmbReportColumnFormat.Text = "[" & rCol.sFormat & "]"
     End If
 
+    bFillingColumnEdit = False
     grpReportColumnEdit.Visible = True
 End Sub
 
@@ -266,9 +273,9 @@ Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click,
     For Each jCol As modDatabase.clsAllColumn In lstColumns.SelectedItems
         Dim iCol As New clsOutputColumn
         iCol.eAllColumn = jCol.eID
-        ' Wraps the column id into the palette by the array's upper bound. For example, with an
-        ' upper bound of 7, eID 10 picks colour 3.
-        Dim a = (jCol.eID) Mod defaultPalette.ColorArray.GetUpperBound(0)
+        ' Wraps the column id into the palette by the array's length. For example, with 8
+        ' colours, eID 10 picks colour 2.
+        Dim a = (jCol.eID) Mod defaultPalette.ColorArray.Length
         iCol.cLineColour = defaultPalette.ColorArray(a)
         iCol.cLineStyle = LookupLineStyle("line1")
         lstSelected.Items.Add(iCol)
@@ -651,7 +658,7 @@ Private Sub cmbReportColumnType_Validated(sender As Object, e As EventArgs) Hand
 
     ' SelectedIndex -1 is the mixed-values state set by EditSelectedColumns, and it must not
     ' overwrite the selected columns. Hidden combos are skipped the same way.
-    If cmbReportColumnType.SelectedIndex <> -1 AndAlso cmbReportColumnType.Visible Then
+    If cmbReportColumnType.SelectedIndex <> -1 AndAlso cmbReportColumnType.Visible AndAlso Not bFillingColumnEdit Then
         For Each cCol As clsOutputColumn In lstSelected.SelectedItems
             cCol.eAllColumn = cmbReportColumnType.SelectedIndex
         Next
@@ -665,7 +672,7 @@ End Sub
 
 Private Sub cmbReportColumnUtil_Validated(sender As Object, e As EventArgs) Handles cmbReportColumnUtil.Validated, cmbReportColumnUtil.SelectedIndexChanged
 
-    If cmbReportColumnUtil.SelectedIndex <> -1 AndAlso cmbReportColumnUtil.Visible Then
+    If cmbReportColumnUtil.SelectedIndex <> -1 AndAlso cmbReportColumnUtil.Visible AndAlso Not bFillingColumnEdit Then
         For Each cCol As clsOutputColumn In lstSelected.SelectedItems
             cCol.eUtil = cmbReportColumnUtil.SelectedIndex
         Next
@@ -676,7 +683,7 @@ End Sub
 
 Private Sub cmbReportColumnSpecies_Validated(sender As Object, e As EventArgs) Handles cmbReportColumnSpecies.Validated, cmbReportColumnSpecies.SelectedIndexChanged
 
-    If cmbReportColumnSpecies.SelectedIndex <> -1 AndAlso cmbReportColumnSpecies.Visible Then
+    If cmbReportColumnSpecies.SelectedIndex <> -1 AndAlso cmbReportColumnSpecies.Visible AndAlso Not bFillingColumnEdit Then
         For Each cCol As clsOutputColumn In lstSelected.SelectedItems
             cCol.eSpec = cmbReportColumnSpecies.SelectedIndex
         Next
@@ -686,7 +693,7 @@ End Sub
 
 Private Sub cmbReportColumnOAF_Validated(sender As Object, e As EventArgs) Handles cmbReportColumnOAF.Validated, cmbReportColumnOAF.SelectedIndexChanged
 
-    If cmbReportColumnOAF.SelectedIndex <> -1 AndAlso cmbReportColumnOAF.Visible Then
+    If cmbReportColumnOAF.SelectedIndex <> -1 AndAlso cmbReportColumnOAF.Visible AndAlso Not bFillingColumnEdit Then
         For Each cCol As clsOutputColumn In lstSelected.SelectedItems
             cCol.iOAFid = cmbReportColumnOAF.SelectedIndex
         Next
