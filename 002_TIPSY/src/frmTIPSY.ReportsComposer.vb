@@ -163,6 +163,9 @@ Partial Public Class frmTIPSY
         Me.UpdateReportButtons(cRep)
     End Sub
 
+    ' The file type in use before a database report forced index 2; -1 while none is kept.
+    Private iUserBatchFileType As Integer = -1
+
     Private Sub cmbBatchReports_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbBatchReports.SelectedIndexChanged
         cmdBatchEditReport.Enabled = cmbBatchReports.SelectedIndex <> -1
         cmdBatchOuput.Enabled = cmbBatchReports.SelectedIndex <> -1
@@ -176,11 +179,15 @@ Partial Public Class frmTIPSY
             ' Database reports always use file type index 2, and the user may not change it.
             ' Setting SelectedIndex raises cmbBatchFileType_SelectedIndexChanged when the index
             ' changes, which stores the index in setting 31 and rebuilds the file names.
+            If iUserBatchFileType = -1 Then iUserBatchFileType = cSettingItems(enumSettings.eOutputDelim).iVal
             cmbBatchFileType.SelectedIndex = 2
             Exit Sub
         End If
         cmbBatchFileType.Enabled = True
-        ' Other report types go back to the file type held in setting 31.
+        ' Other report types go back to the file type in use before a database report, which the
+        ' combo stores in setting 31 again.
+        If iUserBatchFileType <> -1 Then cmbBatchFileType.SelectedIndex = iUserBatchFileType
+        iUserBatchFileType = -1
         cmbBatchFileType.SelectedIndex = cSettingItems(enumSettings.eOutputDelim).iVal
 
     End Sub
@@ -487,13 +494,12 @@ Partial Public Class frmTIPSY
         End If
         UnHideComposer()
 
-        ' A value of 0 means unassigned. A field held by a group whose iID is 0 therefore also
-        ' counts as unassigned and goes into the base group.
+        ' A value of -1 means unassigned. Such fields go into the base group.
         Dim iGroupLoc(cCompRun.allViewIDs.GetUpperBound(0)) As Integer
         Dim j As Integer, iNewLoc As Integer
 
         For i As Integer = 0 To cCompRun.allViewIDs.GetUpperBound(0)
-            iGroupLoc(i) = 0
+            iGroupLoc(i) = -1
         Next i
 
         'remove fields and create the base group
@@ -523,7 +529,7 @@ Partial Public Class frmTIPSY
         ' fields that no group holds. If all fields are grouped it ends empty.
         ReDim cCompRun.cBaseGroup.cCompFields(cCompRun.allViewIDs.GetUpperBound(0))
         For i As Integer = 0 To cCompRun.allViewIDs.GetUpperBound(0)
-            If iGroupLoc(i) = 0 Then
+            If iGroupLoc(i) = -1 Then
                 iNewLoc += 1
                 cCompRun.cBaseGroup.cCompFields(iNewLoc) = New clsComposerField
                 cCompRun.cBaseGroup.cCompFields(iNewLoc).iFieldID = cCompRun.allViewIDs(i)
@@ -588,6 +594,7 @@ Partial Public Class frmTIPSY
             'send a message
             MessageBox.Show("Go to the 'Stands' tab and select the stands to use in composer", "No Stands Selected",
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
         End If
 
         If MessageBox.Show("Resetting the composer will create a new composer run with the current stands and fields.",
