@@ -434,6 +434,7 @@ Partial Public Class frmTIPSY
                 ' The sample line runs from x 5 to 30 at mid-height, and the title starts at x 35
                 ' so it clears the sample.
                 e.Graphics.DrawLine(p, 5, e.Bounds.Y + vspc, 30, e.Bounds.Y + vspc)
+                p.Dispose()
             End If
 
             e.Graphics.DrawString(sTitle, e.Font, txtBrush, e.Bounds.X + 35, e.Bounds.Y)
@@ -522,6 +523,7 @@ Partial Public Class frmTIPSY
 
     End Sub
     Private Sub updateQuickGraph()
+        If cStandGraph Is Nothing Then Return
 
         Dim iCnt As Integer = lstQuickGraphColumns.Items.Count - 1
 
