@@ -492,7 +492,7 @@ Partial Public Class frmTIPSY
 
         'Determine last line of stand description
         Dim last_desc_line As Integer = 0
-        Do While Not aLines(last_desc_line).Contains("++++++")
+        Do While last_desc_line <= aLines.GetUpperBound(0) AndAlso Not aLines(last_desc_line).Contains("++++++")
             last_desc_line += 1
             If last_desc_line > aLines.GetUpperBound(0) Then Exit Do
         Loop
@@ -500,7 +500,7 @@ Partial Public Class frmTIPSY
         ' This steps back from the marker line, or from one past the end, to the last line that is
         ' actually printed.
         last_desc_line -= 1
-        Do While aLines(last_desc_line) = ""
+        Do While last_desc_line >= 0 AndAlso aLines(last_desc_line) = ""
             last_desc_line -= 1
         Loop
 
@@ -516,7 +516,7 @@ Partial Public Class frmTIPSY
     Private Sub PrintGraph(ByVal g As System.Drawing.Graphics, ByRef top As Single, ByVal GraphWidth As Single, ByVal GraphHeight As Single, ByVal MarginLeft As Single)
 
         'Draw the graph
-        Dim r_graph As RectangleF = New RectangleF(MarginLeft + XOffset, top, GraphWidth, GraphHeight)
+        Dim r_graph As RectangleF = New RectangleF(MarginLeft, top, GraphWidth, GraphHeight)
 
         Dim iGraph As Double = 1
 
@@ -539,9 +539,6 @@ Partial Public Class frmTIPSY
         Dim dTextFontSize As Single = 1
         Dim iRowHeightFactor As Single = 175
 
-        Dim fontReportHeader As New Font("Calibri", 6 * dTextFontSize, FontStyle.Bold)
-        Dim fontReportText As New Font("Calibri", 7 * dTextFontSize)
-
         'Calculate a total table width that fits the report
         Dim table_widths As Single = 0
 
@@ -552,6 +549,9 @@ Partial Public Class frmTIPSY
         ' The table is shrunk proportionally when it is too wide. For example, column widths
         ' totalling 9000 on a 7500-wide page scale every width and height by 0.8333.
         If table_widths > ReportWidth Then dTextFontSize = ReportWidth / table_widths
+
+        Dim fontReportHeader As New Font("Calibri", 6 * dTextFontSize, FontStyle.Bold)
+        Dim fontReportText As New Font("Calibri", 7 * dTextFontSize)
 
         Dim x_pos As Single = 0
 
@@ -741,6 +741,8 @@ Partial Public Class frmTIPSY
             If pnlStandGraph.Height < 200 Then pnlStandGraph.Height = 200
 
             ' The bitmap must match the new panel size, so it is rebuilt on every layout change.
+            If gGraphStands IsNot Nothing Then gGraphStands.Dispose()
+            If bGraphStands IsNot Nothing Then bGraphStands.Dispose()
             bGraphStands = New Bitmap(pnlStandGraph.Width, pnlStandGraph.Height)
             gGraphStands = Graphics.FromImage(bGraphStands)
             gGraphStands.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
@@ -802,6 +804,7 @@ Partial Public Class frmTIPSY
     End Sub
 
     Private Sub cmbTableRange_DrawItem(sender As Object, e As System.Windows.Forms.DrawItemEventArgs) Handles cmbTableRange.DrawItem
+        If e.Index < 0 Then Exit Sub
         Dim r As clsRange = DirectCast(cmbTableRange.Items(e.Index), clsRange)
         e.DrawBackground()
         Dim y As Single = e.Bounds.Height \ 2
