@@ -269,6 +269,7 @@ Partial Public Class frmTIPSY
             End If
             e.Graphics.DrawString(s, e.Font, Brushes.Black, r)
             r.X = 0
+            r.Width = w
         Next
 
         fnt.Dispose()
@@ -443,6 +444,7 @@ Partial Public Class frmTIPSY
             Next
         Next
         entPreview.Columns.Clear()
+        ReDim curImport.cTemplate.cColumns(-1)
 
         Dim iFrom, iTo, iColumnID As Integer
         ' iTo is the row-count threshold here, not a position. iFrom = -1 means "not inside a
