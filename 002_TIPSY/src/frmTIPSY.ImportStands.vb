@@ -62,7 +62,7 @@ Partial Public Class frmTIPSY
                 Dim cStandsRGM(curImport.cFiles.GetLength(0)) As clsStand
                 AddMsg("Processing " & curImport.cFiles.GetUpperBound(0).ToString("#,0") & " records.", eMsgTyp.info)
                 tooProgress.Value = 0
-                tooProgress.Maximum = curImport.cFiles.GetUpperBound(0)
+                tooProgress.Maximum = curImport.cFiles.GetLength(0)
                 tooProgress.Visible = True
                 Application.DoEvents()
 
@@ -644,7 +644,7 @@ Partial Public Class frmTIPSY
                     If sHead(iSp + 3).Trim.StartsWith("OAF2") Then
                         Dim sOAF2() As String = sHead(iSp + 4).Trim.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                         cStand.SetValue(enumSTANDVARS.OAF2, sOAF2(2))
-                        iSp += 5
+                        iSp += 4
                     End If
                 End If
             ElseIf ln.StartsWith("SPECIES") = True Then
