@@ -380,7 +380,10 @@ Partial Public Class frmTIPSY
                 pnlMap.Visible = False
             Else
 
-                If bSmallMap IsNot Nothing Then bSmallMap = Nothing
+                If bSmallMap IsNot Nothing Then
+                    bSmallMap.Dispose()
+                    bSmallMap = Nothing
+                End If
 
                 bSmallMap = New Bitmap(pnlMap.Width, pnlMap.Height)
                 Dim gSmallMap As Graphics = Graphics.FromImage(bSmallMap)
@@ -415,6 +418,7 @@ Partial Public Class frmTIPSY
 
                 modTIPSY.DrawMapSmall(bSmallMap, gSmallMap, lstStands.cSelectedStand.cShape,
                                      mmBorder, dScale, lstStands.cSelectedStand.shp_FullLabel)
+                gSmallMap.Dispose()
 
                 ' The bitmap is built even when the map button is off. The panel is shown only
                 ' when the button is checked.
