@@ -377,7 +377,7 @@ Partial Public Class frmTIPSY
                     sbErr.Append("Error")
             End Select
             sbErr.Append(delim)
-            sbErr.Append(e.dWhen.ToString("hh:mm:ss"))
+            sbErr.Append(e.dWhen.ToString("HH:mm:ss"))
             sbErr.Append(delim)
             sbErr.Append(e.sTitle)
             sbErr.Append(delim)
