@@ -429,7 +429,7 @@ Partial Public Class frmTIPSY
         ' Each of these lists needs at least one report, graphs for cmbGraphStands and tables for
         ' the other two, or setting the index throws.
         cmbReportStand.SelectedIndex = 0
-        cmbBatchReports.SelectedIndex = 0
+        If cmbBatchReports.SelectedIndex < 0 Then cmbBatchReports.SelectedIndex = 0
         cmbGraphStands.SelectedIndex = 0
 
         Dim vriFN = FindFile("vriSpecies.txt")
@@ -463,11 +463,11 @@ Partial Public Class frmTIPSY
             Dim cExt As String = s.Substring(s.Length - 3)
             s = s.Remove(s.Length - 4, 4)
 
-            ' Needs at least 10 characters before the extension or Substring throws; together with
+            ' Names shorter than 10 characters before the extension have no species code; together with
             ' the check below, only names of exactly 10 characters are queued.
-            Dim species As String = s.Substring(8, 2)
+            Dim species As String = If(s.Length >= 10, s.Substring(8, 2), "")
 
-            If s.Length <= 10 Then
+            If s.Length = 10 Then
                 ' dbMax packs the indexes of the kept files into slots 0 to iNdx - 1, so the load
                 ' loop below skips the longer names.
                 dbMax(iNdx) = n
@@ -620,7 +620,7 @@ Partial Public Class frmTIPSY
 
         sb.Append("VELVERO Version:")
         sb.Append(vbTab)
-        sb.AppendLine((My.Application.Info.Version.ToString.Replace(".0", "") & " " & ProgType).Trim)
+        sb.AppendLine((System.Text.RegularExpressions.Regex.Replace(My.Application.Info.Version.ToString, "(\.0)+$", "") & " " & ProgType).Trim)
         sb.Append("VELVERO Date:")
         sb.Append(vbTab)
         sb.AppendLine(VersionDate.ToString("MMMM d, yyyy"))
