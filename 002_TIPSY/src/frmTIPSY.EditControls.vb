@@ -145,6 +145,7 @@ Partial Public Class frmTIPSY
         e.Graphics.DrawString(cItem.sCode, e.Font, brush, e.Bounds.X, e.Bounds.Y)
         e.Graphics.DrawString(cItem.iHeightCM.ToString("0") & " cm", font, brush, e.Bounds.X + 60, e.Bounds.Y)
         e.Graphics.DrawString(cItem.iAge.ToString("0") & " yrs", e.Font, brush, e.Bounds.X + 120, e.Bounds.Y)
+        If cItem.bWeighted Then font.Dispose()
         e.DrawFocusRectangle()
     End Sub
 
