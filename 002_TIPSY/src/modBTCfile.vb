@@ -212,6 +212,15 @@ Module modBTCfile
                         Case eBTCsection.Settings
                             ProcessSetting(line)
 
+                        Case eBTCsection.Selected
+                            For Each st As clsStand In frmTIPSY.lstStands.cStands
+                                If String.Compare(st.ToString, line, True) = 0 Then
+                                    st.bSelected = True
+                                    frmTIPSY.lstStands.cSelectedStands.Add(st)
+                                    Exit For
+                                End If
+                            Next
+
                         Case eBTCsection.ComposerStands
 
                             If line(0) = "#"c Then
@@ -443,8 +452,7 @@ MyContinue:
         Dim iFields(cols.GetUpperBound(0)) As Integer
         ReDim curViewIDs(cols.GetUpperBound(0))
         For j = 0 To cols.GetUpperBound(0)
-            iFields(j) = -1
-            Integer.TryParse(cols(j), iFields(j))
+            If Not Integer.TryParse(cols(j), iFields(j)) Then iFields(j) = -1
             curViewIDs(j) = iFields(j)
         Next
         Return iFields
