@@ -283,6 +283,7 @@ Friend cStandardAppInfo As clsAppInfo = Nothing
                             ByRef iFixRegimeCTrow As Integer) As Integer
 
         Dim Topic As eFileTopic
+        Dim iEOF As Integer = -1
 
         rgm.cProductGroups = {}
         rgm.Data = {}
@@ -315,7 +316,8 @@ Friend cStandardAppInfo As clsAppInfo = Nothing
                         Case "*EOF"
                             ' The index of the *EOF line is returned so the caller can continue
                             ' after it. Without one, the last line's index is returned.
-                            Return I
+                            iEOF = I
+                            Exit For
 
                         Case "*AppType"
                             Topic = eFileTopic.datAppType
@@ -566,6 +568,7 @@ Friend cStandardAppInfo As clsAppInfo = Nothing
 
         End If
 
+        If iEOF <> -1 Then Return iEOF
         Return Lnes.GetUpperBound(0)
 
 
