@@ -65,10 +65,16 @@ Module modComposerGroup
             RemoveHandler lst.MouseDown, AddressOf lstMouseDown
             RemoveHandler lst.DrawItem, AddressOf lstDrawItem
             RemoveHandler lst.DoubleClick, AddressOf lstDoubleClick
+            RemoveHandler txt.Validated, AddressOf txtValidated
             frmTIPSY.sptComposer.Panel1.Controls.Remove(lst)
             frmTIPSY.sptComposer.Panel1.Controls.Remove(lbl)
             tab.Controls.Remove(ent)
             frmTIPSY.tabsComposer.Controls.Remove(tab)
+            lst.Dispose()
+            lbl.Dispose()
+            ent.Dispose()
+            txt.Dispose()
+            tab.Dispose()
         End Sub
 
         Friend Sub New(Name As String, idx As Integer, but As Button, lstAll As ListBox)
@@ -309,8 +315,17 @@ Module modComposerGroup
             Case < 26
                 cFld = cStandFields(fldID)
 
-            Case 26 To 52
+            Case 26 To 47
                 cFld = cStandFieldsSite(fldID - 26)
+
+            Case 48 To 52
+                cFld = cStandFieldsShp(fldID - 48)
+
+            Case 53 To 57
+                cFld = cStandFields(fldID - 53 + 26)
+
+            Case 58 To 60
+                cFld = cStandFieldsShp(fldID - 58 + 5)
 
         End Select
 
@@ -328,6 +343,11 @@ Module modComposerGroup
 
     Friend Sub AddLstHandler(lst As ListBox)
 
+        ' Handlers from an earlier reset or load are taken off first, so each is attached once.
+        RemoveHandler lst.DragDrop, AddressOf lstDragDrop
+        RemoveHandler lst.DragEnter, AddressOf lstDragEnter
+        RemoveHandler lst.MouseDown, AddressOf lstMouseDown
+        RemoveHandler lst.DrawItem, AddressOf lstDrawItem
         AddHandler lst.DragDrop, AddressOf lstDragDrop
         AddHandler lst.DragEnter, AddressOf lstDragEnter
         AddHandler lst.MouseDown, AddressOf lstMouseDown
@@ -720,9 +740,9 @@ Module modComposerGroup
         Next
 
         Dim use As Integer = -1
-        ' This holds at most 501 in-use IDs. The ReDim Preserve below trims it, down to an empty
+        ' This holds every possible in-use ID. The ReDim Preserve below trims it, down to an empty
         ' array when no ID is in use.
-        ReDim curViewIDs(500)
+        ReDim curViewIDs(5999)
         For i = 0 To 5999
             If useID(i) Then
                 use += 1
