@@ -98,7 +98,7 @@ Module modDBF
         End Sub
     End Class
     ''' <summary>
-    ''' Leaves the stream one byte past the 13 terminator, which is where LoadDBF starts reading
+    ''' Leaves the stream at the stored header size, which is where LoadDBF starts reading
     ''' records.
     ''' </summary>
     Private Function ReadDBFHeader(ByVal f As FileStream) As clsDBHeader
@@ -129,12 +129,11 @@ Module modDBF
         sdec = System.Text.Encoding.ASCII
         While f.CanRead
 
-            f.Read(bField, 0, bField.GetLength(0))
+            If f.Read(bField, 0, bField.GetLength(0)) = 0 Then Exit While
 
             If bField(0) = 13 Then    'end of header always 13
-                ' The 32-byte read went 31 bytes past the terminator, so stepping back 31 lands
-                ' just after it.
-                f.Position = f.Position - (bField.GetLength(0) - 1)
+                ' Records start at the stored header size, which may lie past the terminator.
+                f.Position = DBHeader.iSizeHeader
                 Exit While
             End If
             ReDim Preserve DBHeader.cFields(DBHeader.cFields.GetUpperBound(0) + 1)
@@ -173,7 +172,8 @@ Module modDBF
             Return
         End If
         curDBF.sDbfFilename = TableName & ".dbf"
-        Dim instream = New FileStream(path & TableName & ".dbf", FileMode.Open)
+        Dim instream = New FileStream(path & TableName & ".dbf", FileMode.Open, FileAccess.Read)
+        Try
         Dim dbf As clsDBHeader = ReadDBFHeader(instream)
         ' The sort is by name and ignores case. Fields and Words follow this sorted order, and
         ' each field still keeps its own iPos.
@@ -242,9 +242,11 @@ Module modDBF
                 Select Case curDBF.Fields(j).eFieldType
                     Case eDBFtype.eDouble
                         Dim dbl As Double = 0
-                        ' Parsing uses the current culture. A value that fails to parse leaves
+                        ' Parsing uses the invariant culture. A value that fails to parse leaves
                         ' Words(j) as Nothing, not "".
-                        If Double.TryParse(s, dbl) Then
+                        If dbf.cFields(j).cFieldType = "B"c Then
+                            curDBF.cRecord(sRecordCount).Words(j) = BitConverter.ToDouble(bRecord, dbf.cFields(j).iPos).ToString
+                        ElseIf Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dbl) Then
                             curDBF.cRecord(sRecordCount).Words(j) = dbl.ToString
                         End If
                     Case eDBFtype.eString
@@ -285,7 +287,9 @@ Module modDBF
         Next
         pro.Visible = False
         prolbl.Text = "Done"
+        Finally
         instream.Close()
         instream.Dispose()
+        End Try
     End Sub
 End Module
