@@ -1001,7 +1001,7 @@ Module modDatabase
         ' TableID stays -1. Otherwise TableID 0 plus a fraction is used, e.g. 50 / 69 ≈ 0.72.
         If InitalStemsHa < iDensityStems(1) Then
             If cSettingItems(enumSettings.UnexpectedVal).bVal = True Then 'use requested density then
-                cs.err.Add("Stems below min SPH", "Initial stems must be at least " & iDensityStems(1).ToString() & "/ha", enumErrorType.Warning, cs, 0)
+                If Not cs Is Nothing Then cs.err.Add("Stems below min SPH", "Initial stems must be at least " & iDensityStems(1).ToString() & "/ha", enumErrorType.Warning, cs, 0)
             Else
                 TableID = 0
                 Offset = InitalStemsHa / iDensityStems(1)
@@ -1353,9 +1353,9 @@ Module modDatabase
         ' The second stage blends across the two PCT densities, with dOffsetHi2 as the weight of
         ' Data, the upper table.
         If loid2 = hiid2 Then
-            ' Here no interpolation happened, so retData is the stored run array itself, and the
-            ' calculations below write into the loaded table.
-            retData = PCTdata
+            ' Here no PCT table brackets the target, so retData is a copy of the unthinned data,
+            ' and the calculations below do not write into the loaded table.
+            retData = CType(Data.Clone(), Double(,))
         ElseIf loid2 = 0 Then
             retData = interpolate(Data, Nothing, dOffsetHi2)
         Else
@@ -1438,9 +1438,9 @@ Module modDatabase
             Next
         Else
             Dim ageDiff As Boolean = False
-            ' A different column count or any row with differing years sends both tables through
-            ' FixDifferentAges. Any rows already blended here are then discarded.
-            If lo.GetUpperBound(0) <> hi.GetUpperBound(0) Then
+            ' A different column or row count, or any row with differing years, sends both tables
+            ' through FixDifferentAges. Any rows already blended here are then discarded.
+            If lo.GetUpperBound(0) <> hi.GetUpperBound(0) OrElse lo.GetUpperBound(1) <> hi.GetUpperBound(1) Then
                 ageDiff = True
             Else
                 'interpolating based on matching age (column 0)
@@ -1514,10 +1514,11 @@ Module modDatabase
                 xHi += 1
             End If
         End While
-        ' A trailing row whose index is past the end of one table is dropped, so the output covers
+        ' Trailing rows whose index is past the end of one table are dropped, so the output covers
         ' only years both tables reach.
-        If loID(row) > lo.GetUpperBound(1) Then row -= 1
-        If hiID(row) > hi.GetUpperBound(1) Then row -= 1
+        While loID(row) > lo.GetUpperBound(1) OrElse hiID(row) > hi.GetUpperBound(1)
+            row -= 1
+        End While
 
         ReDim Preserve retVal(lo.GetUpperBound(0), row)
         Dim tmpData(lo.GetUpperBound(0)) As Double
@@ -1839,7 +1840,7 @@ Module modDatabase
                     Case enumDBFileType.full
                         If cRun.fullData(1, lastRow) < dExtend(eType) Then
                             curRow += 1
-                            For i As Integer = 0 To 27
+                            For i As Integer = 0 To enumFullColumns.last
                                 cRun.fullData(i, curRow) = cRun.fullData(i, lastRow)
                             Next
                             cRun.fullData(1, curRow) = dExtend(eType)
@@ -1896,7 +1897,7 @@ Module modDatabase
                             Dim cRun_B As clsTASSrun = ccsc.cTASSrun(cST + 1)
                             ' Both neighbours are needed. A gap of two or more densities is only
                             ' reported.
-                            If cRun_B Is Nothing Then
+                            If cRun_A Is Nothing OrElse cRun_B Is Nothing Then
                                 AddMsg("ERROR MORE THAN 1 TASS RUN IS MISSING", eMsgTyp.err)
                             Else 'Create the RUN with interpolated data
                                 'Calculate the DensityOffset
