@@ -209,7 +209,7 @@ Module modDispSortFilt
     ''' Index 0 is the empty text for none. The numeric entries follow enumNumericOperator order.
     ''' </summary>
     Friend sNumericOperator() As String = {"", "=", ">", "<", ">=", "<=", "!="}
-    Friend sStringOperator() As String = {"", "Starts With", "Ends With", "Equals", "Contains"}
+    Friend sStringOperator() As String = {"", "Equals", "Starts With", "Ends With", "Contains"}
 
     Public Enum enumNumericOperator
         none = 0
