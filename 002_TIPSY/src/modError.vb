@@ -75,7 +75,7 @@ Module modError
 
       With Me
         For i = 0 To .cError.GetUpperBound(0)
-          If .cError(i).eErrorType = enumErrorType.Conversion OrElse .cError(i).eErrorType = enumErrorType.TSRerror Then
+          If .cError(i) IsNot Nothing AndAlso (.cError(i).eErrorType = enumErrorType.Conversion OrElse .cError(i).eErrorType = enumErrorType.TSRerror) Then
             If .cError(i).eErrorType = enumErrorType.Conversion Then .iConversionCnt += 1
             If .cError(i).eErrorType = enumErrorType.TSRerror Then .iTSRcnt += 1
             ' The kept count minus one is the next write position, which is never past i.
@@ -227,16 +227,22 @@ Module modError
     End Function
 
     Public Function ToCSV() As String
+      Dim sId As String = If(sIdent, "")
+      If sId.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then sId = CsvField(sId)
       If eProcErr = eProcessingErrors.info Then
         ' The text is quoted so commas in it stay in one CSV column.
-        ToCSV = sIdent & ",""" & sDetail & """"
+        ToCSV = sId & "," & CsvField(sDetail)
       Else
         If sDetail <> "" Then
-          ToCSV = sIdent & ",""" & sProcessingErrors(eProcErr) & ": " & sDetail & """"
+          ToCSV = sId & "," & CsvField(sProcessingErrors(eProcErr) & ": " & sDetail)
         Else
-          ToCSV = sIdent & ",""" & sProcessingErrors(eProcErr) & """"
+          ToCSV = sId & "," & CsvField(sProcessingErrors(eProcErr))
         End If
       End If
+    End Function
+
+    Private Shared Function CsvField(s As String) As String
+      Return """" & If(s, "").Replace("""", """""") & """"
     End Function
   End Class
   ''' <summary>
