@@ -9,6 +9,7 @@ Module modExcel
     If xlApp IsNot Nothing Then
       Dim xlWorkBook As Excel.Workbook = Nothing
       Dim xlWorkSheet As Excel.Worksheet = Nothing
+      Dim oldCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 
       Try
         'build list of columns to visible columns
@@ -27,8 +28,8 @@ Module modExcel
 
         Dim sColName(iColCnt - 1) As String
 
-        ' Sets the culture so values reach Excel in en-US format. It is not restored, so the rest
-        ' of this thread stays en-US.
+        ' Sets the culture so values reach Excel in en-US format. The previous culture is restored
+        ' when the export ends.
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
         Dim missing As Object = System.Reflection.Missing.Value
@@ -168,7 +169,12 @@ Module modExcel
 
       Catch ex As Exception
         MessageBox.Show(ex.Message, "Warning", MessageBoxButtons.OK)
+        If Not xlApp.Visible Then
+          xlApp.DisplayAlerts = False
+          xlApp.Quit()
+        End If
       Finally
+        System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
         ' Releases the COM references. Excel stays open and visible for the user.
         If xlWorkSheet IsNot Nothing Then ReleaseObject(xlWorkSheet)
         If xlWorkBook IsNot Nothing Then ReleaseObject(xlWorkBook)

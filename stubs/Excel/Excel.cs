@@ -41,6 +41,14 @@ namespace Microsoft.Office.Interop.Excel
                 if (value) Workbooks.Write();
             }
         }
+
+        public bool DisplayAlerts { get; set; }
+
+        // Closes Excel: its workbooks are let go unwritten.
+        public void Quit()
+        {
+            Workbooks = new Workbooks();
+        }
     }
 
     public class Workbooks
