@@ -355,23 +355,23 @@ Module modExport
                             End Select
                             For Each dataCol As clsData In columnForIdent
                                 'print rows
-                                For rr = 0 To rpt.dataStand.data.GetUpperBound(0)
+                                For rr = 0 To dataCol.data.GetUpperBound(0)
                                     Call AddTextident(rpt, sb, strIdentText, dataCol, db)
                                     'print columns
-                                    For cc = 0 To rpt.dataStand.data.GetUpperBound(1)
+                                    For cc = 0 To dataCol.data.GetUpperBound(1)
                                         ' Each value is preceded by the delimiter, so the
                                         ' identifier written above needs no trailing delimiter
                                         ' here.
                                         sb.Append(db)
-                                        If Double.IsNaN(rpt.dataStand.data(rr, cc)) Then
+                                        If Double.IsNaN(dataCol.data(rr, cc)) Then
                                             sb.Append(rpt.cOutputReport.sNullValue)
                                         Else
                                             ' An empty format appends the Double with its default
                                             ' text form.
                                             If fieldFormatString(cc) = "" Then
-                                                sb.Append(rpt.dataStand.data(rr, cc))
+                                                sb.Append(dataCol.data(rr, cc))
                                             Else
-                                                sb.Append(rpt.dataStand.data(rr, cc).ToString(fieldFormatString(cc)))
+                                                sb.Append(dataCol.data(rr, cc).ToString(fieldFormatString(cc)))
                                             End If
                                         End If
                                     Next cc
