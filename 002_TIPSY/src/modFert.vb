@@ -106,7 +106,7 @@ Module modFert
                 Case enumFertItem.Enabled
                     ' Only the first character decides. Y, 1 or T enable the treatment and
                     ' anything else disables it.
-                    Select Case sValue.Substring(0, 1).ToUpper
+                    Select Case (sValue & " ").Substring(0, 1).ToUpper
                         Case "Y", "1", "T"
                             If Not bEnabled Then
                                 bEnabled = True
@@ -125,7 +125,7 @@ Module modFert
                         Return True    ' value was changed
                     End If
                 Case enumFertItem.Year
-                    d = toDouble(sValue, 0, 100, -1, -1)
+                    d = toDouble(sValue, 0, 400, -1, -1)
                     If d <> dYear Then
                         dYear = d
                         Return True    ' value was changed
@@ -157,7 +157,7 @@ Module modFert
                 b = " (" & b & " only)"
             End If
             ' Units is indexed by the enum value, so its order must match enumResponseType.
-            Return sRespCode & " - " & cSiteIndexSpecies.sCode & " - " & Units(eResponseType) & b
+            Return sRespCode & " - " & If(cSiteIndexSpecies Is Nothing, "", cSiteIndexSpecies.sCode) & " - " & Units(eResponseType) & b
         End Function
 
         Friend Function createResponse(SI As Double, age As Double) As Double
@@ -384,6 +384,7 @@ Module modFert
                 ElseIf ln.Chars(0) = "["c Then
                     ' get the header 
                     Dim pEnd As Integer = ln.IndexOf("]")
+                    If pEnd < 0 Then pEnd = ln.Length
                     ' The expected header is [code, species, site index, BEC...], and fewer than
                     ' three fields skip the line.
                     Dim itms() As String = ln.Substring(1, pEnd - 1).Split(","c)
@@ -497,8 +498,8 @@ Module modFert
         ReDim sortedFert(cFert.GetUpperBound(0))
         Dim CurrFert As Integer = -1
         For i As Integer = 0 To fert.GetUpperBound(0)
-            If fert(i) IsNot Nothing AndAlso CurrFert > -1 AndAlso
-               sortedFert(CurrFert) IsNot fert(i) Then
+            If fert(i) IsNot Nothing AndAlso Not fert(i).bTmp AndAlso
+               (CurrFert = -1 OrElse sortedFert(CurrFert) IsNot fert(i)) Then
                 CurrFert += 1
                 sortedFert(CurrFert) = fert(i)
                 sortedFert(CurrFert).bTmp = True
