@@ -34,6 +34,7 @@ Module modGW
                 If cS.cSpecVRI IsNot Nothing AndAlso cS_SIbtc Is Nothing Then
                     cS_SIbtc = cS.cSpecVRI.cSINDEX(cS.cTU.cStand.eCalcCstInt)
                 End If
+                If cS_SIbtc Is Nothing Then GWgain = 0
                 If GWgain = -1 Then
                     If cS_SIbtc.cDefaultGW Is Nothing Then
                         GWgain = 0
@@ -114,6 +115,7 @@ Module modGW
 
         sFilename_GW = filename
         cDefaultGW = {}
+        sSource_GW = ""
 
         If IO.File.Exists(filename) Then
             Dim fileLines() As String = IO.File.ReadAllLines(filename)
