@@ -221,8 +221,12 @@ Module modGraph
                         AddScale(cScl, cBaseCaseGraph.data, cGL, dCalcProportion)
                         ' FromArgb(80, colour) replaces the alpha rather than multiplying it, so
                         ' repeated redraws keep the base case at the same translucency.
-                        cGL.pPen1 = New Pen(Color.FromArgb(80, cGL.pPen1.Color), cGL.pPen1.Width)
-                        cGL.pPen2 = New Pen(Color.FromArgb(80, cGL.pPen2.Color), cGL.pPen2.Width)
+                        Dim oldPen1 As Pen = cGL.pPen1
+                        Dim oldPen2 As Pen = cGL.pPen2
+                        cGL.pPen1 = New Pen(Color.FromArgb(80, oldPen1.Color), oldPen1.Width)
+                        cGL.pPen2 = New Pen(Color.FromArgb(80, oldPen2.Color), oldPen2.Width)
+                        oldPen1.Dispose()
+                        oldPen2.Dispose()
                     Next
                 End If
             End If
@@ -541,7 +545,9 @@ Module modGraph
 
                                                 If Not Double.IsInfinity(cGraphLine.cScl.scl) Then
                                                     Dim sglY As Single = y - CSng(dValue * cGraphLine.cScl.scl)
-                                                    g.FillRectangle(cGraphLine.pPen1.Brush, sglX - (3 * pWidth), sglY - (3 * pWidth), (6 * pWidth), (6 * pWidth))
+                                                    Using br As Brush = cGraphLine.pPen1.Brush
+                                                        g.FillRectangle(br, sglX - (3 * pWidth), sglY - (3 * pWidth), (6 * pWidth), (6 * pWidth))
+                                                    End Using
                                                 End If
                                             End If
                                         End If
@@ -623,6 +629,7 @@ Module modGraph
                 ' 5 * scl inside the plot.
                 Dim colY As Single = rect.Y + graphHt - amtForLegend + (10 * scl) - colXfirst
                 g.FillRectangle(whiteBrush, colX, colY, colWidth, amtForLegend)
+                whiteBrush.Dispose()
                 g.DrawRectangle(Pens.Gray, colX, colY, colWidth, amtForLegend)
                 colY += (10 * scl)
                 colX += (5 * scl)
@@ -685,6 +692,13 @@ Module modGraph
 
                 g.DrawRectangle(Pens.Gray, rect.X + (50 * scl), rect.Y + (10 * scl), graphWd, graphHt)
             End If
+
+            fntSmall.Dispose()
+            fntLegend.Dispose()
+            fntLegendHead.Dispose()
+            sfRight.Dispose()
+            sfCenter.Dispose()
+            sfLeft.Dispose()
         End If
 
     End Sub
