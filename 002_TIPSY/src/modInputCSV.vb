@@ -40,6 +40,7 @@ Module modInputCSV
                             If c(i + 1) = Chr(34) Then '"
                                 'double " is in quotes, add single "
                                 wrd(iCell) &= Chr(34)
+                                i += 1
                             Else
                                 'end the quote
                                 bQuote = False
@@ -50,7 +51,7 @@ Module modInputCSV
                         End If
                     Else
                         'start the quote
-                        wrd(iCell) &= Chr(34)
+                        bQuote = True
                     End If
 
                 Case Chr(44) '  - " " " " " " " " ,
@@ -155,6 +156,10 @@ Module modInputCSV
         Dim cDBF As modDBF.clsDBF = curFile.cDBF
 
         ReDim curImport.cTemplate.cColumns(cDBF.Fields.GetUpperBound(0))
+        Dim bFoundFeatureID As Boolean = False
+        For iField As Integer = 0 To cDBF.Fields.GetUpperBound(0)
+            If cDBF.Fields(iField).Name.Trim = "FEATURE_ID" Then bFoundFeatureID = True
+        Next
         For iField As Integer = 0 To cDBF.Fields.GetUpperBound(0)
             curImport.cTemplate.cColumns(iField) = New clsColumn(cDBF.Fields(iField).Name, iField)
             curImport.cTemplate.cColumns(iField).iColumn = iField
@@ -165,7 +170,6 @@ Module modInputCSV
             Dim sWord As String = ""
             Dim iIDtmp As Integer = -1
             SplitWordID(cDBF.Fields(iField).Name.Trim, sWord, iIDtmp)
-            Dim bFoundFeatureID As Boolean = False
 
             Select Case sWord
 'F - Stand Fields
