@@ -333,6 +333,7 @@ Module modOutput
                                     cReport.bUseIntegerStandID = False
                                     If Boolean.TryParse(sVal, cReport.bUseIntegerStandID) Then
                                     Else
+                                        cReport.bUseIntegerStandID = (sVal = "1")
                                     End If
                                 Case "IconID"
                                     ' Integer.TryParse writes 0 on failure, replacing the
@@ -373,29 +374,29 @@ Module modOutput
                             Dim sVal As String = line.Substring(iEqual + 1).Trim
                             Select Case sVar
                                 Case "ModelVersion"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bModelDescription)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bModelDescription) Then cReport.cOutputHeader.bModelDescription = (sVal = "1")
                                 Case "TU_InitDensity"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_InitialDensity)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_InitialDensity) Then cReport.cOutputHeader.bTU_InitialDensity = (sVal = "1")
                                 Case "TU_RegenType"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenType)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenType) Then cReport.cOutputHeader.bTU_RegenType = (sVal = "1")
                                 Case "TU_RegenDelay"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenDelay)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenDelay) Then cReport.cOutputHeader.bTU_RegenDelay = (sVal = "1")
                                 Case "TU_Treatments"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Treatments)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Treatments) Then cReport.cOutputHeader.bTU_Treatments = (sVal = "1")
                                 Case "TU_Area"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Area)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Area) Then cReport.cOutputHeader.bTU_Area = (sVal = "1")
                                 Case "Species_SiteCurve"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_SiteCurve)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_SiteCurve) Then cReport.cOutputHeader.bSpecies_SiteCurve = (sVal = "1")
                                 Case "Species_TopHeight"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_TopHeight)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_TopHeight) Then cReport.cOutputHeader.bSpecies_TopHeight = (sVal = "1")
                                 Case "Species_InitDensity"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_InitialStems)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_InitialStems) Then cReport.cOutputHeader.bSpecies_InitialStems = (sVal = "1")
                                 Case "Species_StockHeight"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_StockHeight)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_StockHeight) Then cReport.cOutputHeader.bSpecies_StockHeight = (sVal = "1")
                                 Case "Species_GenWorth"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_GW)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_GW) Then cReport.cOutputHeader.bSpecies_GW = (sVal = "1")
                                 Case "Species_Fertilization"
-                                    Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_Fert)
+                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_Fert) Then cReport.cOutputHeader.bSpecies_Fert = (sVal = "1")
                             End Select
 
 
@@ -526,7 +527,7 @@ Module modOutput
             ReDim cAllColumns(allRows.GetUpperBound(0))
             Dim colCount As Integer = -1
             For Each Row As String In allRows
-                Row = Row.Trim
+                Row = Row.Trim(" "c).TrimEnd
                 If Row.StartsWith("'") OrElse Row.StartsWith("#") Then
                     'skip documentation
                 Else
@@ -591,7 +592,6 @@ Module modOutput
                             If Col.GetUpperBound(0) >= 9 Then
                                 'process action
                                 For Each val As String In Col(9).Trim.Split({" ", ","}, StringSplitOptions.RemoveEmptyEntries)
-                                    c.eOAFApply = enumOAFApply.none
                                     Select Case val.Trim
                                         Case "R"
                                             c.eOAFApply = enumOAFApply.ReduceOnly
