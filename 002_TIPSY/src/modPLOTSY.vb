@@ -378,7 +378,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
         .DefaultExt = ".rgm"
         ' The stand name is the suggested file name, and DefaultExt adds .rgm when the user types
         ' no extension.
-        .FileName = cStnd(0).ToString
+        If cStnd(0) IsNot Nothing Then .FileName = cStnd(0).ToString
         .Filter = "Regime (*.rgm)|*.rgm|All Files (*.*)|*.*"
         .ValidateNames = True
         .InitialDirectory = pathSave
@@ -541,7 +541,7 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
     End If
 
     'Run TIPSY to ZENREMEX
-    RestoreWindow(New String() {"TIPSY to ZENREMEX"}, pathZENREMEXExe)
+    RestoreWindow(New String() {IO.Path.GetFileNameWithoutExtension(pathZENREMEXExe)}, pathZENREMEXExe)
 
   End Sub
 
@@ -1120,9 +1120,10 @@ Module modPlotsy 'http://stackoverflow.com/questions/3560622/execute-other-progr
         End If
       End If
     Next cTU
-    sb.AppendLine("TreeImp1" & vbTab & vbTab & "NO" & vbTab & "0" & vbTab & "1")
-    sb.AppendLine("TreeImp2" & vbTab & vbTab & "HIDE" & vbTab & "0" & vbTab & "1")
-    sb.AppendLine("TreeImp3" & vbTab & vbTab & "HIDE" & vbTab & "0" & vbTab & "1")
+    If iTreeImp = 0 Then sb.AppendLine("TreeImp1" & vbTab & vbTab & "NO" & vbTab & "0" & vbTab & "1")
+    For iHide As Integer = Math.Max(iTreeImp, 1) + 1 To 3
+      sb.AppendLine("TreeImp" & iHide.ToString & vbTab & vbTab & "HIDE" & vbTab & "0" & vbTab & "1")
+    Next iHide
 
     'fertilization
     Dim iFert As Integer = 0
