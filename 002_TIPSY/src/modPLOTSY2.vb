@@ -251,6 +251,7 @@ Module modPlotsy2
     End Sub
 
     Private Sub AddPalette(itm() As String)
+        If itm.GetUpperBound(0) < 1 Then Exit Sub
 
         Dim P As Integer = -1
         For j As Integer = 0 To cPalettes.GetUpperBound(0)
@@ -270,6 +271,7 @@ Module modPlotsy2
         Dim Colours(ColorCodes.GetUpperBound(0)) As clsColor
 
         For i As Integer = 0 To ColorCodes.GetUpperBound(0)
+            If ColorCodes(i) = "" Then Continue For
             c += 1
             ' Each palette colour is also appended to the global Colours list, named by its own
             ' code.
@@ -324,6 +326,10 @@ Module modPlotsy2
                 Else
                     Try
                         .SolidColour = Color.FromName(colorname)
+                        If Not .SolidColour.IsKnownColor Then
+                            .name = "ERR - " & .name
+                            .SolidColour = Color.Black
+                        End If
                     Catch Ex As Exception
                         .name = "ERR - " & .name
                         .SolidColour = Color.Black
@@ -580,7 +586,9 @@ Module modPlotsy2
                 ' The swatch is 47 pixels wide; the name starts at 50 to leave a gap.
                 Dim r As Rectangle = New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, 47, e.Bounds.Height - 3)
                 ' Colour swatch
-                e.Graphics.FillRectangle(New SolidBrush(.SolidColour), r)
+                Using SwatchBrush As New SolidBrush(.SolidColour)
+                    e.Graphics.FillRectangle(SwatchBrush, r)
+                End Using
                 e.Graphics.DrawRectangle(PenColour, r) ' Colour Border
                 ' Name of Color
                 e.Graphics.DrawString(.name, e.Font, BrushesColour,
@@ -616,8 +624,8 @@ Module modPlotsy2
                 e.Graphics.DrawString(.name, e.Font, TextBrush, New RectangleF(e.Bounds.X + 50, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
             End With
             e.DrawFocusRectangle()
-            Pen.Dispose()
         End If
+        Pen.Dispose()
     End Sub
 
 End Module
