@@ -102,7 +102,7 @@ Module modRangeNew
             ' Scanned back to front so the first HEIGHT or YEAR word on the line sets the type.
             ' This runs before any range is read because the step defaults depend on it.
             For wd As Integer = words.GetUpperBound(0) To 0 Step -1
-                Select Case words(wd)
+                Select Case words(wd).Trim
                     Case "HEIGHT"
                         eRangeType = enumRangeType.SiteHeight
                     Case "YEAR"
@@ -150,7 +150,7 @@ Module modRangeNew
                         For dAge = dMin To dMax Step dStep
                             repCount += 1
                             ' Each range adds at most 1000 items.
-                            If repCount > max Then Exit For
+                            If repCount > max OrElse iCount >= cReportItem.GetUpperBound(0) Then Exit For
                             iCount += 1
                             cReportItem(iCount) = addReportItem(dAge, node)
                         Next
@@ -162,7 +162,7 @@ Module modRangeNew
                     Select Case sStuff
                         Case "INC"
                             dInc = 1.0
-                            Double.TryParse(sValue, dInc)
+                            If Not Double.TryParse(sValue, dInc) Then dInc = 1.0
                         Case "MAX"
                             ' Sets the class field, not the range-local dMax, so the grid reaches
                             ' at least this value even when no item does.
@@ -212,7 +212,7 @@ Module modRangeNew
                 ' 25 gives 2.5, which CInt rounds to 2, and since slot 2 holds 20, 25 is appended
                 ' after the grid.
                 Dim ind As Integer = CInt(Math.Round((cReportItem(r).dValue - dMin) / dInc, iRound))
-                If cReportItem(r).dValue = dValues(ind) Then
+                If ind <= iAmountRange AndAlso cReportItem(r).dValue = dValues(ind) Then
                     cReportItem(r).iIndex = ind
                 Else
                     iAmountExtra += 1
