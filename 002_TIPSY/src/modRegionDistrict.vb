@@ -264,8 +264,8 @@ Module modRegionDistrict
                 End If
             Next
         Next
-        Dim reg As Integer = 6
-        ' Next come rows 6-9 of older names. The empty padding ends each row, so an empty name
+        Dim reg As Integer = 0
+        ' Next come rows 0-9 of older names. The empty padding ends each row, so an empty name
         ' never matches.
         Do While reg <= 9
             For dist As Integer = 0 To sDistrictName.GetUpperBound(1)
@@ -294,7 +294,7 @@ Module modRegionDistrict
                                        {7, 7, 7, 7, 7, 7, 6, -1, -1, -1, -1, -1},
                                        {6, 6, 6, 6, 6, 6, 6, 6, 6, -1, -1, -1},
                                        {16, 15, 14, 16, 16, 16, 15, 15, -1, -1, -1, -1},
-                                       {12, 13, 14, 13, 14, 12, 13, 14, 12, -1, -1, -1},
+                                       {12, 13, 14, 13, 14, 12, 13, 14, 13, -1, -1, -1},
                                        {9, 11, 10, 9, 9, 11, 10, 10, 11, 10, 9, 11}}
         Dim districtMap(,) As Integer = {{4, 3, 10, 3, 0, -1, -1, -1, -1, -1, -1, -1},
                                          {6, 7, 2, 2, 9, 9, 9, -1, -1, -1, -1, -1},
