@@ -248,7 +248,7 @@ Module modSINDEX
             Case Else
                 '-- successful
                 '
-                If sbLog IsNot Nothing Then sbLog.Append(vbTab & iRtn.ToString)
+                If sbLog IsNot Nothing Then sbLog.AppendLine(vbTab & iRtn.ToString)
 
                 Return (Convert.ToInt32(iRtn))
 
@@ -389,7 +389,7 @@ Module modSINDEX
             Case Else
                 '-- successful
                 '
-                If sbLog IsNot Nothing Then sbLog.Append(vbTab & iRtn.ToString)
+                If sbLog IsNot Nothing Then sbLog.AppendLine(vbTab & iRtn.ToString)
 
                 Return (Convert.ToInt32(iRtn))
 
@@ -413,6 +413,7 @@ Module modSINDEX
 ByRef bGrowthIntercept As Boolean)
 
         Dim iRtn As Integer = Sindex_CurveUse(Convert.ToInt16(CurveIDX))
+        If iRtn < 0 Then iRtn = 0
 
         bHeight = (iRtn And &H1) = 1
         bSiteIndex = (iRtn And &H2) = 2
@@ -474,8 +475,8 @@ eEst.ToString & ", RESULT)"
     End Function
     ''' <summary>
     ''' Below breast height on total age, the age is taken from a power curve Height = a x Age ^ b
-    ''' that passes through the origin and through the curve height at the first whole year at or
-    ''' past breast height. In every other case, and whenever that step fails, the library's
+    ''' that passes through the origin and through the curve height at the first whole year past
+    ''' breast height. In every other case, and whenever that step fails, the library's
     ''' Sindex_HtSIToAge result is used.
     ''' </summary>
     Friend Function calcAge(ByVal CurveIDX As Integer, ByVal SI As Double, ByVal Height As Double, ByVal YrsToBreastHeight As Double,
@@ -496,9 +497,8 @@ eEst.ToString & ", RESULT)"
                     '
                     If UseBH = eAgeType.Total Then
 
-                        ' Ceiling keeps a whole number unchanged: 4.3 gives 5, but 4.0 gives 4.
-                        ' calcHeight uses Fix + 1, which gives 5 for 4.0.
-                        Dim dBH As Double = Math.Ceiling(YrsToBreastHeight)
+                        ' Fix + 1 matches calcHeight: 4.3 gives 5, and 4.0 gives 5.
+                        Dim dBH As Double = Fix(YrsToBreastHeight) + 1
                         Dim dHT As Double = 0.0
                         Dim iRtn As Integer = 0
 
@@ -804,6 +804,7 @@ YrsToBreastHeight.ToString & ", " & SeedlingAge.ToString & ", " & SeedlingHeight
         ' cSiteClass and cCstIntFIZ supply the single-character codes the library expects for site
         ' class and FIZ.
         Dim sCmd As String = "Sindex_SCToSI(" & SpeciesIDX.ToString & ", " & cSiteClass(eSiteClass).sCode & ", " & cCstIntFIZ(eCstIntFIZ) & ", RESULT)"
+        If sbLog IsNot Nothing Then sbLog.Append(sCmd)
 
         iRtn = Sindex_SCToSI(Convert.ToInt16(SpeciesIDX), cSiteClass(eSiteClass).sCode, cCstIntFIZ(eCstIntFIZ), dSite)
 
