@@ -59,7 +59,7 @@ Module modSINDEXbtc
             Else
                 cCurv = cSpec.cPlantCurve
             End If
-            sCurve = cCurv.iCurveIdx.ToString
+            If Not (cCurv Is Nothing) Then sCurve = cCurv.iCurveIdx.ToString
             If Not (cSpec Is Nothing) Then
                 cGI = cSpec.GIcurve.cCurve
                 If Not (cGI Is Nothing) Then sGICurve = cGI.iCurveIdx.ToString
@@ -116,6 +116,11 @@ Module modSINDEXbtc
                     cCurv = cCurves(ii)
                     sCurve = ii.ToString
                 Else
+                    If eRgn = eRegen.Natural Then
+                        cCurv = cSpec.cNatCurve
+                    Else
+                        cCurv = cSpec.cPlantCurve
+                    End If
                     sCurve = ""
                 End If
             End If
@@ -132,6 +137,7 @@ Module modSINDEXbtc
                 ElseIf ii = -1 Then
                     sGICurve = "-1"
                 Else
+                    cGI = cSpec.GIcurve.cCurve
                     sGICurve = ""
                 End If
             End If
