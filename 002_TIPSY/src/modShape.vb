@@ -160,7 +160,7 @@ Module modShape
         Dim dbX(0 To 5) As Double
         If File.Exists(Filename) Then
             Dim NumParts, NumPoints, ShapeBase, PointBase, SegBase, PolygonBase As Integer
-            Dim sr As BinaryReader = New BinaryReader(File.Open(Filename, FileMode.Open))
+            Dim sr As BinaryReader = New BinaryReader(File.Open(Filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
 
             AddMsg("Importing shape file: " & Filename.Substring(Filename.LastIndexOf("\"c) + 1), eMsgTyp.info)
 
