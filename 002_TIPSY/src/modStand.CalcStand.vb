@@ -175,9 +175,9 @@ SkipDefault:
             Dim tTbaSum As Double = 0
             If ctu.bUsingEqualProportion Then ctu.err.Add("TU Proportion Missing", "Using equal proportions for TU without proportion specified", enumErrorType.Warning, ctu, 0)
             For Each Spec As clsSpecies In ctu.cSpecies
-                ' Only species with VRI data add to tTbaSum, but every included species is divided
+                ' Every included species adds to tTbaSum, and every included species is divided
                 ' by it below.
-                If Not Spec Is Nothing AndAlso Not Spec.cSpecVRI Is Nothing AndAlso Not Spec.bExcludeSpecies Then tTbaSum += Spec.dCalcProportionFactor100
+                If Not Spec Is Nothing AndAlso Not Spec.bExcludeSpecies Then tTbaSum += Spec.dCalcProportionFactor100
             Next
             For Each Spec As clsSpecies In ctu.cSpecies
                 If Not Spec Is Nothing AndAlso Not Spec.bExcludeSpecies Then
@@ -510,7 +510,7 @@ SkipDefault:
                                     tSp._PCTage = 0
                                     ' The PCT model runs only when the target stems/ha is positive
                                     ' and below the initial density.
-                                    If tu.bPCT AndAlso tu.dPCTstemsHa > 0 AndAlso tu.dPCTstemsHa < tu.dCalcInitialSPH Then
+                                    If tu.bPCT AndAlso tu.dPCTstemsHa > 0 AndAlso tu.dPCTstemsHa < tSp.dCalcInitialSPH Then
                                         'run the pct model here
                                         loadPCTdatabase()
                                         Dim LoRowP As Integer
