@@ -49,6 +49,9 @@ Partial Module modStand
                             bSpecNonCommercial = cSpAgHt(i).cS.cUserTASSdb.isNonCommercial
                         End If
 
+                        For iRows As Integer = 0 To curRange.dValues.GetUpperBound(0)
+                            dTmp(iRows, j) = Double.NaN
+                        Next
                         FillColumn2(dTmp, j, cOC, cSpAgHt(i), curRange, iLastValidRow)
                         ' The weight is the product of the species and unit proportions. For
                         ' example, a column value of 200 with factors 0.5 and 0.4 contributes 40.
@@ -523,7 +526,7 @@ Partial Module modStand
                     ' For example, refAge 25 between rows at 20 and 30 gives a multiplier of 0.5.
                     Dim dTmpMultiplier As Double = (refAge - data(r - 1, 0)) / (data(r, 0) - data(r - 1, 0))
                     calcReferenceHeight = data(r - 1, 5) + dTmpMultiplier * (data(r, 5) - data(r - 1, 5))
-                    If calcReferenceHeight = -1 Then
+                    If calcReferenceHeight = -1 AndAlso System.Diagnostics.Debugger.IsAttached Then
                         System.Diagnostics.Debugger.Break()
                     End If
                     Dim TSPH As Double = data(r - 1, 8) + dTmpMultiplier * (data(r, 8) - data(r - 1, 8))
