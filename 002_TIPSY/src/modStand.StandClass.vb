@@ -405,7 +405,7 @@ Partial Module modStand
                                 ' species, volume-curve or height-curve filter, but the factor is
                                 ' applied either way.
                                 If cOAFs(i).sFilterSpecies.GetUpperBound(0) > -1 OrElse cOAFs(i).sFilterVolumeCurve.GetUpperBound(0) > -1 OrElse cOAFs(i).sFilterHeightCurve.GetUpperBound(0) > -1 Then
-                                    If oafPos = -1 Then
+                                    If cOAFs(i).sField <> "ARM" Then
                                         ' Both name widths make the lines align: 4 spaces + 26 +
                                         ' an 11-character label is column 41, which matches the 34
                                         ' spaces + "Factor:" prefix below, so each factor sits
@@ -556,7 +556,7 @@ Partial Module modStand
                         viewIDs(j) = -1
                         ' A column heading that is not an integer stays -1, and that column is
                         ' ignored.
-                        Integer.TryParse(sField(j), viewIDs(j))
+                        If Not Integer.TryParse(sField(j), viewIDs(j)) Then viewIDs(j) = -1
                         curViewIDs(j) = viewIDs(j)
                     Next
                 Else
