@@ -57,7 +57,7 @@ Partial Module modStand
             ' even distribution algorithm or whether to use the Proportions that the forester gave.
             '
             For Each oTU As clsTreatmentUnit In cTreatmentUnit
-                oTU.bUsingEqualProportion = False
+                If oTU IsNot Nothing Then oTU.bUsingEqualProportion = False
                 If oTU IsNot Nothing AndAlso Not oTU.bExcludedTU Then
                     If oFirst Is Nothing Then ' keep track of first TU for situations when there is only 1 TU.
                         oFirst = oTU
@@ -180,7 +180,7 @@ Partial Module modStand
                                 oTU.dCalcProportionSUM = oTU.dProportionPercent / dTotalProportions              ' Need to use dTotalProportions for doing total sum,
                             End If
                             oTU.dCalcProportion100 = oTU.dProportionPercent / 100.0                  ' but use the individual proportion for the calcProportion100 value.
-                            oTU.dCalcAreaHa = dAreaHa * oTU.dCalcProportionSUM                      ' calculate the new area.
+                            oTU.dCalcAreaHa = dAreaHa * (oTU.dProportionPercent / 100.0) / dTotalProportions ' calculate the new area.
                         End If
                     Next
 
@@ -361,14 +361,16 @@ Partial Module modStand
 
                     dCalcAreaHa = dAreaHa
 
-                    If dTotalProportions < dAreaHa Then       ' figure out area for those without areas
+                    If dTotalAreaTUs < dAreaHa Then       ' figure out area for those without areas
                         ' as we split up the remaining, assume that area is in terms of proportions.
-                        Dim dRemainingArea As Double = (dAreaHa - dTotalProportions) / (iNumberValidTUs - iNumberWithArea) ' figure out area for each TU without a specified Area
+                        Dim dRemainingArea As Double = (dAreaHa - dTotalAreaTUs) / (iNumberValidTUs - iNumberWithArea) ' figure out area for each TU without a specified Area
 
                         For Each oTU As clsTreatmentUnit In cTreatmentUnit
                             If oTU IsNot Nothing AndAlso Not oTU.bExcludedTU Then
                                 If oTU.dAreaHa = -1 Then                                 ' for TU that is missing Area, assign the balance to this one.
                                     oTU.dCalcAreaHa = dRemainingArea
+                                Else
+                                    oTU.dCalcAreaHa = oTU.dAreaHa
                                 End If
                                 oTU.bUsingEqualProportion = True
                                 oTU.dCalcProportion100 = oTU.dCalcAreaHa / dAreaHa
@@ -426,12 +428,14 @@ Partial Module modStand
             If iNumberValidTUs > 1 Then
                 Dim dTotalPerCentProportionSUMs As Double = 0.0
                 For Each oTU As clsTreatmentUnit In cTreatmentUnit
-                    If Not oTU.bNoSpeciesComp Then
+                    If oTU IsNot Nothing AndAlso Not oTU.bExcludedTU AndAlso Not oTU.bNoSpeciesComp Then
                         dTotalPerCentProportionSUMs += oTU.dCalcProportionSUM
                     End If
                 Next
                 For Each oTU As clsTreatmentUnit In cTreatmentUnit
-                    If oTU.bNoSpeciesComp Then
+                    If oTU Is Nothing OrElse oTU.bExcludedTU Then
+                        ' not part of the stand's totals
+                    ElseIf oTU.bNoSpeciesComp Then
                         oTU.dCalcProportionSUM = 0R
                     Else
                         ' Divides by the total over TUs that have species composition, so
@@ -799,10 +803,10 @@ Partial Module modStand
                 Case eFieldStand.SiteIndex
                     ' The reference species is picked lazily on the largest TU, which
                     ' calcTUporportions sets.
-                    If cLargestTU.cReferenceSpecies Is Nothing Then                                                 ' select the reference species based on of the largest TU
+                    If cLargestTU IsNot Nothing AndAlso cLargestTU.cReferenceSpecies Is Nothing Then                                                 ' select the reference species based on of the largest TU
                         cLargestTU.setReferenceSpecies()
                     End If
-                    If cLargestTU.cReferenceSpecies Is Nothing Then
+                    If cLargestTU Is Nothing OrElse cLargestTU.cReferenceSpecies Is Nothing Then
                         GetValue = ""
                     Else
                         GetValue = cLargestTU.cReferenceSpecies.dCalcSiteIndex.ToString(fmt)
