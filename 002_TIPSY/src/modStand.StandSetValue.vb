@@ -184,6 +184,7 @@ Partial Friend Module modStand
                     ' at the final Return False even when the value changed, but the raw edit is
                     ' still counted above.
                     Case 15
+                        If sValue Is Nothing Then sValue = ""
                         If sValue.Length > 4 Then sValue = sValue.Substring(0, 4)
                         Dim i As Integer = toInteger(sValue, 0, 9999, 0, 0)
                         If i > 1500 And i < 2300 Then
@@ -196,6 +197,7 @@ Partial Friend Module modStand
 
                     ' Setting this directly replaces any negative placeholder left by case 17.
                     Case 16
+                        If sValue Is Nothing Then sValue = ""
                         If sValue.Length > 4 Then sValue = sValue.Substring(0, 4)
                         Dim i As Integer = toInteger(sValue, 0, 9999, 0, 0)
                         If i > 1500 And i < 2300 Then
@@ -552,7 +554,7 @@ Partial Friend Module modStand
                     If cRefSpecies IsNot Nothing AndAlso cSpec IsNot cRefSpecies Then
                         Select Case cRefSpecies.eCalcSImode
                             Case enumSImode.calcAgeHeight, enumSImode.userSpecifiedSiteIndex, enumSImode.userStandSiteProductivity
-                                If cRefSpecies.dCalcSiteIndex > 0 Then
+                                If cRefSpecies.dCalcSiteIndex > 0 AndAlso cRefSpecies.cSpecVRI IsNot Nothing AndAlso cSpec.cSpecVRI IsNot Nothing Then
                                     Dim dNewSI As Double = 0
                                     dNewSI = calcConvertSite(cRefSpecies.cSpecVRI.cSINDEX(cStand.eCalcCstInt).idx, cRefSpecies.dCalcSiteIndex, cSpec.cSpecVRI.cSINDEX(cStand.eCalcCstInt).idx)
                                     ' Negative infinity means no conversion exists between the two
@@ -584,7 +586,11 @@ Partial Friend Module modStand
                 If cSpec.eSImode = enumSImode._none OrElse cSpec.eSImode = enumSImode.calcStandSiteClass Then
                     If cStand.eSiteClass <> enumSiteClass._none Then
                         Dim d As Double = 0
-                        d = calcSiteClassToSiteIndex(cSpec.cSpecVRI.cSINDEX(cStand.eCalcCstInt).idx, cStand.eSiteClass, cStand.eCalcCstInt)
+                        If cSpec.cSpecVRI IsNot Nothing Then
+                            d = calcSiteClassToSiteIndex(cSpec.cSpecVRI.cSINDEX(cStand.eCalcCstInt).idx, cStand.eSiteClass, cStand.eCalcCstInt)
+                        ElseIf cSpec.cUserSINDEX IsNot Nothing Then
+                            d = calcSiteClassToSiteIndex(cSpec.cUserSINDEX.idx, cStand.eSiteClass, cStand.eCalcCstInt)
+                        End If
                         If d > 0 Then
                             cSpec.dCalcSiteIndex = d
                             ' eCalcSImode is not reset in this method, so the warning appears only
