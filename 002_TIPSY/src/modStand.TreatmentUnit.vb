@@ -89,7 +89,7 @@ Partial Module modStand
                         ' further down, so the value from the previous calculation or load is
                         ' used.
                         cSpecies(nsp).dCalcStemsHa = cSpecies(nsp).cTU.dCalcInitialSPH * cSpecies(nsp).dStandInitializationProportion
-                        dSumCalcStemsHa += cSpecies(nsp).dProportionStemsHa
+                        dSumCalcStemsHa += cSpecies(nsp).dCalcStemsHa
                     End If
                 Next
             Else
