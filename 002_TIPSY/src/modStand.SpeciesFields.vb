@@ -270,7 +270,8 @@ Partial Friend Module modStand
                                 sTmp = cSpecVRI.sSINDEX(cTU.cStand.eCalcCstInt)
                                 'sSINDEX is mutually exclusive
                             Case enumStandSpecies.vricSINDEX
-                                sTmp = cSpecVRI.cSINDEX(cTU.cStand.eCalcCstInt).sCode
+                                Dim cSI As modSINDEXbtc.clsSiteSpecies = cSpecVRI.cSINDEX(cTU.cStand.eCalcCstInt)
+                                If cSI Is Nothing Then sTmp = "" Else sTmp = cSI.sCode
                             Case enumStandSpecies.vrieTmpUtiliz
                                 sTmp = cSpecVRI.eTmpUtiliz(cTU.cStand.eCalcCstInt).ToString
                             Case Else
