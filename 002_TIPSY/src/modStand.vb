@@ -257,10 +257,8 @@ Partial Module modStand
         If sVal.Trim = "" Then Return -1
         dRet = -1
         If Double.TryParse(sVal, dRet) = False Then Return -1 ' If input value can not be converted to a number then return invalid
-        ' Unlike the other converters, a negative value does not return here. The -1 still passes
-        ' through the clamps below. With dmin of 0 a negative entry comes back as 0, and with dmin
-        ' of 0.5 it comes back as 0.5.
-        If dRet < 0 Then dRet = -1 ' Negative values are invalid
+        ' As in the other converters, a negative value returns -1 here before the clamps below.
+        If dRet < 0 Then Return -1 ' Negative values are invalid
         If dRet < dmin Then dRet = dmin ' Truncate values smaller than the minimum
         If dRet > dmax Then dRet = dmax ' Truncate values larger than the maximum
         Return dRet
