@@ -123,7 +123,7 @@ Friend Module modStandInit
                 End If
 
 
-                If cSI Is Nothing Then
+                If cSI Is Nothing AndAlso Not cSIRegen Is Nothing Then
                     'No volumes were available for this site index.
                     'First check if the problem is because the SI is above MAX or below MIN
                     Dim maxSI As modDatabase.clsTASSsi = Nothing
@@ -222,13 +222,14 @@ Friend Module modStandInit
         Dim indexStemsRange As Integer = -1
         ' Scans density columns upward, where val is the sum of each species' stems over its
         ' capacity. The first column k with 0 < val < 1 brackets the target between k - 1 and k. A
-        ' zero res gives a Double Infinity (or NaN for 0/0), which fails the test.
+        ' zero res gives a Double Infinity, which fails the test; species with no stems are skipped.
         For k = 1 To iDensityStems.GetUpperBound(0)
             Dim val As Double = 0
 
             'Total up all species against their max at iDensityStems(indexStemsRange)
             For i = 0 To cTU.cSpecies.GetUpperBound(0)
                 Dim c As clsSpecies = cTU.cSpecies(i)
+                If c.dCalcStemsHa = 0 Then Continue For
 
                 'Get the max stems which is non-zero
                 Dim indexStemsMaxNotZero = k
@@ -278,6 +279,10 @@ Friend Module modStandInit
                     indexStemsMaxNotZero -= 1
                 End While
 
+                If res(i, indexStemsMaxNotZero) = 0 Then
+                    c.dStandInitializationProportion = 0
+                    Continue For
+                End If
                 c.dStandInitializationProportion = c.dCalcStemsHa / res(i, indexStemsMaxNotZero)
                 maximum_val += c.dCalcStemsHa / res(i, indexStemsMaxNotZero)
             Next
@@ -287,7 +292,7 @@ Friend Module modStandInit
                 Dim c As clsSpecies = cTU.cSpecies(j)
                 ' dStandInitializationProportion still holds the raw ratio from the previous loop,
                 ' so the two loops must stay in this order.
-                c.dStandInitializationProportion /= maximum_val
+                If maximum_val > 0 Then c.dStandInitializationProportion /= maximum_val
 
                 c.dCalcProportionFactor100 = c.dStandInitializationProportion
 
@@ -358,8 +363,8 @@ Friend Module modStandInit
                 End While
 
                 If current_proportion = 0 Then
-                    'In the case of PW,SX mostly, go back one range to get a value other than 0
-                    Dim new_density_index = indexStemsRange - 1
+                    'In the case of PW,SX mostly, use the upper end of the range to get a value other than 0
+                    Dim new_density_index = indexStemsRange + 1
                     While res(j, new_density_index) = 0
                         new_density_index -= 1
                     End While
