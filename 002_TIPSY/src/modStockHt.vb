@@ -40,10 +40,12 @@ Module modStockHt
                         index += 1
                         cDefaultStockHeight(index) = New clsDefaultStockHeight
                         cDefaultStockHeight(index).sCode = words(0)
-                        ' Field 1 is not read. This is an Integer parse, so "150.5" fails and
-                        ' stores 0, while the species table below parses it as a Double and gets
-                        ' 150.5.
-                        Integer.TryParse(words(2), cDefaultStockHeight(index).iHeightCM)
+                        ' Field 1 is not read. The height is parsed as a Double, as in the species
+                        ' table below, and rounded to whole centimetres.
+                        Dim dHeightCM As Double = 0
+                        If Double.TryParse(words(2), dHeightCM) AndAlso Math.Abs(dHeightCM) <= Integer.MaxValue Then
+                            cDefaultStockHeight(index).iHeightCM = CInt(dHeightCM)
+                        End If
                         cDefaultStockHeight(index).iAge = 1
                         cDefaultStockHeight(index).bWeighted = False
                         If words.GetUpperBound(0) >= 3 Then
