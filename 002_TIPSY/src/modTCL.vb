@@ -115,17 +115,19 @@ Module modTCL
                                             For c As Integer = 0 To strCols.GetUpperBound(0)
                                                 If strCols(c).Contains("-") Then
                                                     Dim strLUs() As String = strCols(c).Split("-")
-                                                    ' Only spans with exactly one dash are expanded. Any
-                                                    ' other span adds nothing.
+                                                    ' Only ascending spans with exactly one dash are expanded.
+                                                    ' Any other span adds nothing.
                                                     If strLUs.GetUpperBound(0) = 1 Then
                                                         Dim iRange(1) As Integer
                                                         If IsNumeric(strLUs(0)) Then iRange(0) = Convert.ToInt32(strLUs(0))
                                                         If IsNumeric(strLUs(1)) Then iRange(1) = Convert.ToInt32(strLUs(1))
-                                                        Dim r As Integer = .ColID.GetUpperBound(0) + 1
-                                                        ReDim Preserve .ColID(r + iRange(1) - iRange(0))
-                                                        For i As Integer = 0 To iRange(1) - iRange(0)
-                                                            .ColID(r + i) = iRange(0) + i
-                                                        Next i
+                                                        If iRange(1) >= iRange(0) Then
+                                                            Dim r As Integer = .ColID.GetUpperBound(0) + 1
+                                                            ReDim Preserve .ColID(r + iRange(1) - iRange(0))
+                                                            For i As Integer = 0 To iRange(1) - iRange(0)
+                                                                .ColID(r + i) = iRange(0) + i
+                                                            Next i
+                                                        End If
                                                     End If
                                                 Else
                                                     ReDim Preserve .ColID(.ColID.GetUpperBound(0) + 1)
