@@ -436,6 +436,7 @@ Module modTIP
         ' A missing file throws from File.Open, and a file shorter than this layout throws
         ' EndOfStreamException from a later read.
         Dim br As New BinaryReader(File.Open(filename, FileMode.Open, FileAccess.Read))
+        Try
 
         ' Keeps the text after the last backslash, so "C:\runs\a.tip" gives "a.tip". With no
         ' backslash, LastIndexOf gives -1 and the whole string is kept.
@@ -609,8 +610,10 @@ Module modTIP
         myTIP.windthrow_al = br.ReadSingle
         myTIP.windthrow_ccwt = br.ReadSingle
 
-        br.Close()
-        br = Nothing
+        Finally
+            br.Close()
+            br = Nothing
+        End Try
 
         LoadTIP = myTIP
     End Function
