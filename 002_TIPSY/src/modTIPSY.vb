@@ -35,8 +35,7 @@ Module modTIPSY
         "dBase IV (*.dbf)|*.dbf",
         "ArcView Shape (shp + dbf)|*.shp",
         "FAN$IER Regime (rgm/tdt)|*.rgm;*.tdt",
-        "Composer",
-        "(*.txt;*.csv)|*.txt;*.csv|All Files (*.*)|*.*"}
+        "Composer (*.txt;*.csv)|*.txt;*.csv|All Files (*.*)|*.*"}
     Friend bMultiFile() As Boolean = {False, False, True, True, True, True, False, False, True, False}
     'VAR_CTE  = any custom equation expressions
     'VAR_FIZ  = as available in FIZ file
@@ -666,16 +665,17 @@ Module modTIPSY
             Dim k As Single
             Dim ystart As Integer
             Dim yfinish As Integer
-            ystart = (MinMax.minY \ nround) * nround
-            yfinish = ((CInt(b.Height / scl) + MinMax.minY) \ nround + 1) * nround
+            ystart = ((MinMax.maxY - CInt(b.Height / scl)) \ nround) * nround
+            yfinish = (MinMax.maxY \ nround + 1) * nround
             For k = ystart To yfinish Step nround
-                Dim yPos As Single = (k - MinMax.minY) * scl
+                Dim yPos As Single = (MinMax.maxY - k) * scl
                 g.DrawLine(mypen, 0, yPos, b.Width, yPos)
             Next k
         End If
         g.DrawRectangle(Pens.Black, 0, 0, b.Width - 1, b.Height - 1)
         g.DrawPath(Pens.Green, gP)
         gP.Dispose()
+        mypen.Dispose()
 
         ' calcArea divided by 10,000 is shown as hectares, e.g. 254,000 gives "25.4 ha".
         Dim sTot As String = (cShp.calcArea / 10000).ToString("#,0.0") + " ha"
