@@ -100,9 +100,9 @@ Module modUtiliz
 
                 Else
                     If tmp.ToUpper.StartsWith("OLDGROWTH") Then
-                        ' Substring(10) drops the nine-letter keyword and one separator. An age
+                        ' Substring(9) drops the nine-letter keyword; Trim drops the separator. An age
                         ' that does not parse falls back to DefaultOldGrowthAge.
-                        If Not Integer.TryParse(tmp.Substring(10).Trim, tmpOG) Then
+                        If Not Integer.TryParse(tmp.Substring(9).Trim, tmpOG) Then
                             tmpOG = DefaultOldGrowthAge
                         End If
                     End If
@@ -120,6 +120,7 @@ Module modUtiliz
 
                         If Not sVals.GetUpperBound(0) >= 3 Then
                             'bad data
+                            ReDim Preserve tmpGroup.cUItem(tmpGroup.cUItem.GetUpperBound(0) - 1)
 
                         Else
                             'load
