@@ -122,6 +122,7 @@ Module modVRI
             ss.sTASSdb(1) = parts(10).Trim
 
             curIdx += 1
+            If curIdx > cSpeciesVRI.GetUpperBound(0) Then ReDim Preserve cSpeciesVRI(curIdx + 200)
             cSpeciesVRI(curIdx) = ss
 
             Dim rIdx() As Integer = getSpeciesVRIidx(ss.sCode)
