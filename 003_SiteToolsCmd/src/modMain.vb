@@ -130,7 +130,7 @@ Module modMain
                 ' The location is an index into cSpecCurve, so only Coast or Interior may reach
                 ' the curve calls.
                 Select Case sFlds(1).Trim.ToLower
-                    Case "c", "cs", "coast", "coastal" : eLoc = eLocation.Coast
+                    Case "c", "cs", "cst", "coast", "coastal" : eLoc = eLocation.Coast
                     Case "i", "int", "interior" : eLoc = eLocation.Interior
                     Case Else : err &= "IntCst=" & sFlds(1)
                 End Select
@@ -199,9 +199,10 @@ Module modMain
                 If Not Double.TryParse(sFlds(3), Age1) Then err &= "Age1=" & sFlds(3)
                 If Not Double.TryParse(sFlds(6), Age2) Then err &= "Age2=" & sFlds(6)
                 If Not Double.TryParse(sFlds(4), Ht1) Then err &= "Ht1=" & sFlds(4)
+                Dim bParsed As Boolean = (err = "")
 
                 Select Case sFlds(1).Trim.ToLower
-                    Case "c", "cst", "coast", "coastal" : eLoc = eLocation.Coast
+                    Case "c", "cs", "cst", "coast", "coastal" : eLoc = eLocation.Coast
                     Case "i", "int", "interior" : eLoc = eLocation.Interior
                     Case Else : err &= "IntCst=" & sFlds(1)
                 End Select
@@ -243,7 +244,7 @@ Module modMain
                 If err = "" Then
                     y2bh2 = modSINDEX.calcY2BH(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, SI2)
                     Ht2 = modSINDEX.calcHeight(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, SI2, Age2, y2bh2, modSINDEX.eAgeType.Total)
-                ElseIf pSp2 IsNot Nothing Then
+                ElseIf pSp1 IsNot Nothing AndAlso pSp2 IsNot Nothing AndAlso bParsed Then
                     y2bh2 = modSINDEX.calcY2BH(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, SI1)
                     Ht2 = modSINDEX.calcHeight(pSp2.cSpecCurve(0, eLoc).cCurv.cidx, SI1, Age2, y2bh2, modSINDEX.eAgeType.Total)
                     err &= "No conversion Using SI1"
