@@ -95,9 +95,9 @@ Public Class frmImport
             With cBatch.cTemplate
                 If Not .eInDel = -1 AndAlso Not BrushHeadFoot Is Nothing Then
                     ' 269 is grpTemplate's designed width, so the S* base sizes are used unchanged
-                    ' at that width and otherwise scaled by 269 over the current width, rounded to
+                    ' at that width and otherwise scaled by the current width over 269, rounded to
                     ' whole pixels.
-                    Dim scale As Double = 269 / grpTemplate.Width
+                    Dim scale As Double = grpTemplate.Width / 269
                     cht = Scht * scale
                     cwd = Scwd * scale
                     hdrwd = Shdrwd * scale
@@ -166,6 +166,7 @@ Public Class frmImport
                     picReport.Width = szwd + 1
                     If Not rept2B Is Nothing Then rept2B.Dispose()
                     rept2B = New Bitmap(picReport.Width, picReport.Height)
+                    If Not rept2G Is Nothing Then rept2G.Dispose()
                     rept2G = Graphics.FromImage(rept2B)
                     rept2G.Clear(Color.LightGray)
 
@@ -263,6 +264,7 @@ Public Class frmImport
                         ' LinearGradientBrush needs a non-empty rectangle, so the previous brush
                         ' is kept when the width is zero.
                         If rcf.Width > 0 Then
+                            bbrush.Dispose()
                             bbrush = New LinearGradientBrush(rcf, colButtonLight, colButtonDark, LinearGradientMode.Vertical)
                         End If
                         For i = 0 To rphmax
@@ -308,6 +310,7 @@ Public Class frmImport
                                 ' field, where the next field starts; the delimiter itself is not
                                 ' drawn.
                                 If ch(j) = delim Then
+                                    If curcol > cols.GetUpperBound(0) Then Exit For
                                     rcf.X = hdrwd + cols(curcol) * cwd
                                     curcol += 1
                                 Else
@@ -318,9 +321,13 @@ Public Class frmImport
                             rept2G.DrawLine(Pens.DarkGray, hdrwd, rcf.Bottom, rept2B.Width, rcf.Bottom)
                             rcf.Y += cht
                         Next
+                        bbrush.Dispose()
                     End If
 
                     picReport.Image = rept2B
+                    fnt.Dispose()
+                    fntb.Dispose()
+                    fmt.Dispose()
                 End If
             End With
         End If
@@ -678,6 +685,7 @@ Public Class frmImport
                 End If
             End If
         End With
+        f.Dispose()
         ShowInput()
         DrawInput(0)
     End Sub
