@@ -47,12 +47,13 @@ Public Class frmOutput
             ' Contains is case-sensitive, so the pattern is lowered first.
             txtUserVar.Visible = sOutputPattern(eCurrentOpt).ToLower().Contains("{user}")
             If optExtension.Checked Then
-                ' Normalizes the stored value only, e.g. "txt" becomes ".txt" and "out" becomes
-                ' "out\".
+                ' Normalizes the value and shows it in the text box, e.g. "txt" becomes ".txt" and
+                ' "out" becomes "out\".
                 If Not userVars(eCurrentOpt).StartsWith(".") Then userVars(eCurrentOpt) = "." & userVars(eCurrentOpt)
             ElseIf optFolder.Checked Then
                 If Not userVars(eCurrentOpt).EndsWith("\") Then userVars(eCurrentOpt) &= "\"
             End If
+            txtUserVar.Text = userVars(eCurrentOpt)
             Dim outfile As String = ""
             lblInput.Text = inputFilename
             lblOutput.Text = OutputFileName(inputFilename, sOutputPattern(eCurrentOpt), userVars(eCurrentOpt), outfile)
