@@ -39,7 +39,7 @@ Partial Public Class frmSiteTools
             optAgeTotal.Checked = True
         End If
         chkY2BH.Checked = cPref.bOverrideY2BH
-        optSpeciesCommon.Checked = ViewAllSpecies
+        If ViewAllSpecies Then optSpeciesAll.Checked = True Else optSpeciesCommon.Checked = True
         chkConvert.Checked = cInteractive.calcConvert
         chkColumnHeaders.Checked = cBatch.cTemplate.OutputColumHeaders
         chkFileHeader.Checked = cBatch.cTemplate.OutputFileHeader
@@ -670,6 +670,7 @@ Partial Public Class frmSiteTools
                         For i = 0 To .Data.GetUpperBound(1)
                             For c As Integer = 0 To .Data.GetUpperBound(0)
                                 If Double.IsNaN(.Data(c, i)) Then
+                                    sHead(c) = ""
                                 Else
                                     ' -99999 marks a value shown as "Y2BH", and negative infinity
                                     ' gives an empty cell.
