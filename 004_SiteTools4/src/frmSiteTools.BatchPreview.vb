@@ -511,7 +511,7 @@ Partial Public Class frmSiteTools
             Dim Align() As modReport.eAlign = {modReport.eAlign.Right, modReport.eAlign.Right, modReport.eAlign.Right, modReport.eAlign.Right,
                 modReport.eAlign.Right, modReport.eAlign.Right,
                 modReport.eAlign.Right, modReport.eAlign.Left, modReport.eAlign.Left,
-                modReport.eAlign.Left, modReport.eAlign.Left, modReport.eAlign.Right, modReport.eAlign.Left, modReport.eAlign.Right}
+                modReport.eAlign.Left, modReport.eAlign.Right, modReport.eAlign.Left, modReport.eAlign.Right}
 
             For iCalc = 0 To calcs.GetUpperBound(0)
                 If calcs(iCalc) <> eBCalc.none Then
