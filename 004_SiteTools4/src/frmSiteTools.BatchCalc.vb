@@ -218,7 +218,12 @@ Partial Public Class frmSiteTools
                     ' Y2BH is declared outside the row loop, so every branch below assigns it.
                     ' Otherwise a previous row's value would carry into this row.
                     If Y2BH_in <> -1 Then
-                        Y2BH = Convert.ToDouble(cBatch.cFiles(FileID).inputCells(Y2BH_in, r))
+                        If IsNumeric(cBatch.cFiles(FileID).inputCells(Y2BH_in, r)) Then
+                            Y2BH = Convert.ToDouble(cBatch.cFiles(FileID).inputCells(Y2BH_in, r))
+                        Else
+                            Y2BH = Double.NegativeInfinity
+                        End If
+                        If SI = -1 And Not (refSI <> -1 And refSpec <> -1) And Age <> -1 And Height <> -1 Then sSI = calcSite(idx, ht, ag, AgeType, Est)
                     ElseIf SI <> -1 Or (refSI <> -1 And refSpec <> -1) Then
                         Y2BH = calcY2BH(idx, sSI)
                     Else
@@ -335,35 +340,34 @@ Partial Public Class frmSiteTools
                                         Case eBCalc.SpeciesName
                                             cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.name
                                         Case eBCalc.SiteIndexSpecies
-                                            ' These descriptive columns use the region and
-                                            ' location from cPref, not the per-row Rgn and loc
-                                            ' used in the calculation above.
-                                            If sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cSpec Is Nothing Then
+                                            ' These descriptive columns use the per-row Rgn and
+                                            ' loc used in the calculation above.
+                                            If sp.cSpecCurve(Rgn, loc).cSpec Is Nothing Then
                                                 cBatch.cFiles(FileID).OutputCells(xIdx, r) = "not specified"
                                             Else
-                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cSpec.name
+                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cSpec.name
                                             End If
                                         Case eBCalc.SiteIndexSpeciesCode
-                                            If sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cSpec Is Nothing Then
+                                            If sp.cSpecCurve(Rgn, loc).cSpec Is Nothing Then
                                                 cBatch.cFiles(FileID).OutputCells(xIdx, r) = "??"
                                             Else
-                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cSpec.code
+                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cSpec.code
                                             End If
                                         Case eBCalc.Curve
-                                            cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cCurv.CurveName
+                                            cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cCurv.CurveName
                                         Case eBCalc.CurveID
-                                            cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cCurv.cidx.ToString
+                                            cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cCurv.cidx.ToString
                                         Case eBCalc.GICurve
-                                            If sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cGI Is Nothing Then
+                                            If sp.cSpecCurve(Rgn, loc).cGI Is Nothing Then
                                                 cBatch.cFiles(FileID).OutputCells(xIdx, r) = ""
                                             Else
-                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cGI.CurveName
+                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cGI.CurveName
                                             End If
                                         Case eBCalc.GICurveID
-                                            If sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cGI Is Nothing Then
+                                            If sp.cSpecCurve(Rgn, loc).cGI Is Nothing Then
                                                 cBatch.cFiles(FileID).OutputCells(xIdx, r) = ""
                                             Else
-                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(cPref.Rgn.iValue, cPref.Loc.iValue).cGI.cidx.ToString
+                                                cBatch.cFiles(FileID).OutputCells(xIdx, r) = sp.cSpecCurve(Rgn, loc).cGI.cidx.ToString
                                             End If
                                         Case Else
                                             cBatch.cFiles(FileID).OutputCells(xIdx, r) = "???"
@@ -517,6 +521,7 @@ Partial Public Class frmSiteTools
             cBatch.cTemplate.NumChanges += 1
             cBatch.cTemplate.ChangedOn = Now
         End If
+        f.Dispose()
         ' The batch view is refreshed even when the dialog is cancelled.
         ShowBatch(True)
     End Sub
