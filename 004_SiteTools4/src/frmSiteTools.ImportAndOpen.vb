@@ -164,10 +164,11 @@ Partial Public Class frmSiteTools
 
         aText = File.ReadAllLines(filename)
         For i = 0 To aText.GetUpperBound(0)
-            ' The line is split on every single space, so runs of spaces give empty entries; the
-            ' fixed indexes 1, 3, 5 and 7 read below therefore depend on the exact spacing used in
-            ' the file.
-            Dim aLine() As String = aText(i).Trim.Split(spc)
+            ' Runs of spaces are collapsed and the fields laid out again, so the fixed indexes 1,
+            ' 3, 5 and 7 read below hold the first four fields after the key, whatever the
+            ' spacing used in the file.
+            Dim aTok() As String = aText(i).Trim.Split(New Char() {spc}, StringSplitOptions.RemoveEmptyEntries)
+            Dim aLine() As String = If(aTok.Length < 2, aTok, (aTok(0) & spc & String.Join(spc & spc, aTok, 1, aTok.Length - 1)).Split(spc))
             If aLine.GetUpperBound(0) > 0 Then
                 Dim sKey As String = aLine(0).ToUpper
                 Select Case sKey
@@ -187,10 +188,10 @@ Partial Public Class frmSiteTools
                                 AddMsg("Input file not found: " & .cFiles(0).InputFilename, eMsgTyp.warn)
                                 ' Fallback: keep the input file's name but look in the .bth's own
                                 ' folder, e.g. C:\old\plots.txt with D:\new\run.bth becomes
-                                ' D:\new\plots.txt. The kept name starts with its backslash, so no
-                                ' separator is added.
-                                Dim newFolder = filename.Substring(0, filename.LastIndexOf("\"c))
-                                .cFiles(0).InputFilename = newFolder & .cFiles(0).InputFilename.Substring(.cFiles(0).InputFilename.LastIndexOf("\"c))
+                                ' D:\new\plots.txt. The system's separator ("/" under Mono) is
+                                ' added between the .bth's folder and the kept name.
+                                Dim newFolder = filename.Substring(0, filename.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                                .cFiles(0).InputFilename = newFolder & IO.Path.DirectorySeparatorChar & .cFiles(0).InputFilename.Substring(.cFiles(0).InputFilename.LastIndexOf("\"c) + 1)
                                 If System.IO.File.Exists(.cFiles(0).InputFilename) Then
                                     AddMsg("Found input file in folder with .bth: " & .cFiles(0).InputFilename, eMsgTyp.info)
                                     LoadFile(.cFiles(0).InputFilename, 0)
@@ -373,12 +374,6 @@ Partial Public Class frmSiteTools
     ''' Place a single import from memory or clipboard
     ''' </summary>
     Private Sub cmdPaste_Click(sender As Object, e As EventArgs) Handles cmdPaste.Click
-        ' The current files are discarded before the prompts below, so cancelling still leaves an
-        ' empty file in slot 0.
-        cBatch.curFileID = 0
-        ReDim cBatch.cFiles(cBatch.curFileID)
-        cBatch.cFiles(cBatch.curFileID) = New clsFileInfo
-
         ' CRLF is listed before CR so a Windows line break counts as one break, not two. Text
         ' using only LF is not split into rows.
         Dim strSplit() As String = New String() {vbCrLf, vbCr}
@@ -393,6 +388,10 @@ Partial Public Class frmSiteTools
                 If MessageBox.Show("The Clipboard contains only one row of data.  Continue importing it?", "Single row Clipboard", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.Cancel Then Exit Sub
             End If
         End If
+        ' The current files are discarded only after the prompts, so cancelling keeps them.
+        cBatch.curFileID = 0
+        ReDim cBatch.cFiles(cBatch.curFileID)
+        cBatch.cFiles(cBatch.curFileID) = New clsFileInfo
         ' Empty entries are kept, so text ending in a line break yields a final empty row.
         cBatch.cFiles(cBatch.curFileID).DataRows = cbs.Split(strSplit, StringSplitOptions.None)
         cBatch.cFiles(cBatch.curFileID).FromClipboard = True
