@@ -109,7 +109,7 @@ Public Class frmSpecies
             lsvSpecies.Items(lsvpos) = lsvItm
             ' Reselecting the rebuilt row raises SelectedIndexChanged, which refreshes the details
             ' panel.
-            lsvSpecies.Items(lsvpos).Selected = True
+            lsvItm.Selected = True
             lsvSpecies.Select()
         End With
     End Sub
