@@ -87,8 +87,8 @@ Module modColumns
         {"", "", "yrs", "yrs", "yrs",
         "m", "m",
         "", "", "",
-        "", "",
-        "", "yrs", "m"}
+        "", "m",
+        "yrs", "m"}
 
     ''' <summary>
     ''' One input column of a template, saved as one tab row under [COLUMNSIN]. ToString shows Name
@@ -308,8 +308,8 @@ Module modColumns
             ' load.
             sb.AppendLine("OutputFilePattern=" & sOutputPattern(.OutputOption))
             sb.AppendLine("UserExt=" & .UserExt.ToString)
-            sb.AppendLine("UserFolder=" & .UserFilename.ToString)   'deliberate besides some  version of siteTools uses UserVar
-            sb.AppendLine("UserFilename=" & .UserFolder.ToString)
+            sb.AppendLine("UserFolder=" & .UserFolder.ToString)   'deliberate besides some  version of siteTools uses UserVar
+            sb.AppendLine("UserFilename=" & .UserFilename.ToString)
             sb.AppendLine("UserCustom=" & .UserCustom.ToString)
             sb.AppendLine("")
             ' Row order is Name, Process, ColumnNumber, firstChar, numbChar, eType, dScaler. A tab
@@ -488,7 +488,7 @@ Module modColumns
                             ' The last array element is passed ByRef, so the clsRange that
                             ' ProcessRange creates on the first line of a section lands directly
                             ' in cInteractive.cRange.
-                            ProcessRange(ln, cInteractive.cRange(cInteractive.cRange.GetUpperBound(0)))
+                            ProcessRange(lines(e).TrimStart(), cInteractive.cRange(cInteractive.cRange.GetUpperBound(0)))
                         Case eSectTemplate.Pref
                             ProcessPref(ln, cPref)
                         Case eSectTemplate.AllSpecies
@@ -610,9 +610,9 @@ Module modColumns
                                 ' read as a header or comment.
                                 .cFiles(id).DataRows(.cFiles(id).DataRows.GetUpperBound(0)) = lines(e)
                             Case eSectTemplate.Template
-                                ProcessTemplate(ln, cBatch.cTemplate)
+                                ProcessTemplate(lines(e).TrimStart(), cBatch.cTemplate)
                             Case eSectTemplate.ColIn
-                                ProcessColin(ln, cBatch.cTemplate)
+                                ProcessColin(lines(e), cBatch.cTemplate)
                             Case eSectTemplate.ColOut
                                 ProcessColout(ln, cBatch.cTemplate)
                         End Select
@@ -661,9 +661,9 @@ Module modColumns
                     Select Case state
                         Case eSectTemplate.none
                         Case eSectTemplate.Template
-                            ProcessTemplate(ln, cTemplate)
+                            ProcessTemplate(lines(e).TrimStart(), cTemplate)
                         Case eSectTemplate.ColIn
-                            ProcessColin(ln, cTemplate)
+                            ProcessColin(lines(e), cTemplate)
                         Case eSectTemplate.ColOut
                             ProcessColout(ln, cTemplate)
                     End Select
