@@ -58,6 +58,7 @@ Module modPDF
     'build PDF by writing text from top of next page
     For I = 0 To repRows.GetUpperBound(0)
       'skip to the next page if this row won't fit
+      If repRows(I) Is Nothing Then Exit For
       If repRows(I).Top - TabsY + repRows(I).Height > htMainCharts Then
         PDF.CreatePage()
         pageY = mgnT
@@ -66,7 +67,6 @@ Module modPDF
         TextID = -1
       End If
 
-      If repRows(I) Is Nothing Then Exit For
       ' Writes only cells that have both text and a tab position.
       For K As Integer = 0 To Math.Min(repRows(I).Text.GetUpperBound(0), repTabs(repRows(I).TabsID).Width.GetUpperBound(0))
         'write each tab in this row
@@ -96,9 +96,9 @@ Module modPDF
     'save PDF
     Try
       If File.Exists(Filename) Then File.Delete(Filename)
-      ' Xref offsets and stream lengths are character counts, so they equal byte positions only
-      ' while each written character takes one byte.
-      File.WriteAllText(Filename, PDFstr.ToString)
+      ' Xref offsets and stream lengths are character counts; code page 1252 writes each character
+      ' as one byte, so they equal byte positions.
+      File.WriteAllText(Filename, PDFstr.ToString, Encoding.GetEncoding(1252))
       Return 0
     Catch ex As Exception
       AddMsg("Error saving PDF: " & ex.Message, eMsgTyp.warn)
@@ -339,7 +339,6 @@ Module modPDF
             If viFont <> .iFont Or vdSize <> .dSize Then
               SB.Append("/F" & .iFont.ToString & " " & .dSize.ToString("0.###") & " Tf" & vbCrLf)
               viFont = .iFont : vdSize = .dSize
-              Dim tempFont As New Font("Arial", CType(.dSize, Single))
             End If
             Dim txt() As String = .sText.Split(CrLf, StringSplitOptions.None)
             Dim sTextLines As Integer = txt.GetUpperBound(0) + 1
