@@ -189,7 +189,7 @@ Friend Module modSINDEX
                 If sbError IsNot Nothing Then sbError.AppendLine(sCall & vbTab & GetSINDEXerrMsg(res))
                 Return -1
             Case Else
-                If sbLog IsNot Nothing Then sbLog.Append(vbTab & res.ToString)
+                If sbLog IsNot Nothing Then sbLog.AppendLine(vbTab & res.ToString)
                 Return res
         End Select
     End Function
@@ -274,7 +274,7 @@ Friend Module modSINDEX
                 If sbError IsNot Nothing Then sbError.AppendLine(sCall & vbTab & GetSINDEXerrMsg(res))
                 Return -1
             Case Else
-                If sbLog IsNot Nothing Then sbLog.Append(vbTab & res.ToString)
+                If sbLog IsNot Nothing Then sbLog.AppendLine(vbTab & res.ToString)
                 Return res
         End Select
     End Function
@@ -469,6 +469,7 @@ Friend Module modSINDEX
         ' An enum value outside the arrays' range throws IndexOutOfRangeException before the
         ' library is called.
         Dim sCall As String = "Sindex_SCToSI(" & SpeciesIDX.ToString & ", " & cSiteClass(eSiteClass) & ", " & cCstIntFIZ(eCstIntFIZ) & ", RESULT)"
+        If sbLog IsNot Nothing Then sbLog.Append(sCall)
         iRes = Sindex_SCToSI(SpeciesIDX, cSiteClass(eSiteClass), cCstIntFIZ(eCstIntFIZ), dRes)
 
         If iRes < 0 Then
