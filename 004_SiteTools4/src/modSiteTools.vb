@@ -636,6 +636,7 @@ Module modSiteTools
                             If cBrush(.FillBrushID).Linear AndAlso ((cBrush(.FillBrushID).rect.Y <> rect.Y) Or (cBrush(.FillBrushID).rect.Height <> rect.Height)) Then
                                 cBrush(.FillBrushID).rect.Height = rect.Height
                                 cBrush(.FillBrushID).rect.Y = rect.Y
+                                If cBrush(.FillBrushID).B IsNot Nothing Then cBrush(.FillBrushID).B.Dispose()
                                 cBrush(.FillBrushID).B = New Drawing2D.LinearGradientBrush(cBrush(.FillBrushID).rect, colButtonLight, colButtonDark, Drawing2D.LinearGradientMode.Vertical)
                             End If
                             gph.FillRectangle(cBrush(.FillBrushID).B, rect)
@@ -834,7 +835,7 @@ Module modSiteTools
                 Case DialogResult.Cancel
                     Return False
                 Case DialogResult.Yes
-                    SaveST(False)
+                    If SaveST(False) Then Return False
                 Case DialogResult.No
             End Select
         End If
