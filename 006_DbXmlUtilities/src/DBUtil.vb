@@ -283,11 +283,18 @@ Public Class DBUtil
 
     Public Shared Sub Main()
         Dim conn As OleDbConnection = connectDb("C:\CVS_TORLERO\dev\Unified\DB\ArchiveIndex_Beta_Install.mdb")
-        Dim tbls As ArrayList = GetTables(conn)
-        Dim strTbl As String
-        For Each strTbl In tbls
+        If conn Is Nothing Then
+            Return
+        End If
+        Try
+            Dim tbls As ArrayList = GetTables(conn)
+            Dim strTbl As String
+            For Each strTbl In tbls
 
-        Next
+            Next
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     Enum Numeric
