@@ -13,6 +13,7 @@ Public Class frmZENREMEX
                 "ZENREMEX toolbar button in TIPSY.", "No Regimes to Transfer to ZENREMEX", MessageBoxButtons.OK, _
                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Else
+            StoreNumValues()
             CreateDB()
         End If
     End Sub
@@ -112,7 +113,7 @@ Public Class frmZENREMEX
                 iRes = LoadRegime(file.Substring(0, i + 1), file.Substring(i + 1))
                 sRes = iRes.ToString("0")
                 ' add the file name and raw curves ID number to the text
-                lstRegime.Items.Add(New clsLstItm(file.Substring(i + 1), sRes))
+                If iRes >= 0 Then lstRegime.Items.Add(New clsLstItm(file.Substring(i + 1), sRes))
             Next
         End If
         ' select last regime
@@ -136,6 +137,7 @@ Public Class frmZENREMEX
 
     Private Sub ShowRegime(ByVal ID As Integer)
         ' shows the base regime data in the interface
+        StoreNumValues()
         curRegimeID = -1
         curRegime = Nothing
 
@@ -150,9 +152,13 @@ Public Class frmZENREMEX
             If IsNumeric(areaText) Then
                 numArea.Value = Convert.ToDecimal(areaText)
             End If
-            ' Convert.ToDecimal throws on non-numeric text, and Value throws outside 0 to 500.
-            numAgeCurrent.Value = Convert.ToDecimal(GetUserValue(cRGM(ID), gidAgeCurrent))
-            numAgeHarvest.Value = Convert.ToDecimal(GetUserValue(cRGM(ID), gidAgeHarvest))
+            ' Non-numeric ages leave the controls as they are; Value throws outside 0 to 500.
+            If IsNumeric(GetUserValue(cRGM(ID), gidAgeCurrent)) Then
+                numAgeCurrent.Value = Convert.ToDecimal(GetUserValue(cRGM(ID), gidAgeCurrent))
+            End If
+            If IsNumeric(GetUserValue(cRGM(ID), gidAgeHarvest)) Then
+                numAgeHarvest.Value = Convert.ToDecimal(GetUserValue(cRGM(ID), gidAgeHarvest))
+            End If
             txtRegimeName.Text = cRGM(ID).sName
             txtHeader.Text = cRGM(ID).Header
 
@@ -202,9 +208,16 @@ Public Class frmZENREMEX
     End Sub
 
     Private Sub numAgeHarvest_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles numAgeHarvest.Leave
-        ' Values are stored only on Leave, so a change is not saved until focus moves off the
-        ' control.
+        ' Values are stored on Leave, and also before an export or a regime switch.
         addRegimeValue(curRegime, gidAgeHarvest, numAgeHarvest.Value.ToString("0"))
+    End Sub
+
+    Private Sub StoreNumValues()
+        ' store the numeric values shown for the current regime
+        If curRegime Is Nothing Then Exit Sub
+        numAgeHarvest_Leave(Me, EventArgs.Empty)
+        numArea_Leave(Me, EventArgs.Empty)
+        numAgeCurrent_Leave(Me, EventArgs.Empty)
     End Sub
 
     Private Sub numArea_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles numArea.Leave
