@@ -93,7 +93,8 @@ Module modProgram
         Else
             ' The command is expected to start with a quoted executable path; the text between the
             ' first pair of quotes is taken.
-            pathCBMroot = openCommand.ToString.Split(ControlChars.Quote)(1)
+            Dim commandParts() As String = openCommand.ToString.Split(ControlChars.Quote)
+            If commandParts.Length > 1 Then pathCBMroot = commandParts(1)
         End If
         If pathCBMroot = "" Then
             pathCBMdb = pathProg
