@@ -275,7 +275,7 @@ Partial Public Class frmPlotsy2
             ' source and widens its columns to the longest bar list seen so far. Each cell sums
             ' bar values of the same data source and bar index across parts, so the tallest stack
             ' sets the axis maximum.
-            If cPG.cGT.bBarStacked AndAlso cP.cBar.GetUpperBound(0) > dBarStackedValues.GetUpperBound(1) Then ReDim Preserve dBarStackedValues(cPG.cDS.GetUpperBound(0), cP.cBar.GetUpperBound(0))
+            If (cPG.cGT.bBarStacked OrElse cP.bOV AndAlso cPG.cGTov.bBarStacked) AndAlso cP.cBar.GetUpperBound(0) > dBarStackedValues.GetUpperBound(1) Then ReDim Preserve dBarStackedValues(cPG.cDS.GetUpperBound(0), cP.cBar.GetUpperBound(0))
             CalcPart(cP)
             If cP.bOV Then
                 If cPG.xAxisOv Is Nothing Then
