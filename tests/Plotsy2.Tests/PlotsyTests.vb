@@ -206,4 +206,153 @@ Public Class PlotsyTests
         Assert.Equal("Dash", modPlotsy2.LineStyle(i).LineTypename)
     End Sub
 
+    <Fact>
+    Public Sub StandardCodes_StartingWithAnotherColumnsCode_KeepTheirOwnColumn()
+        MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_code_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "vpt.tdt", "*AppType" & vbLf & "STANDARD" & vbLf & "*View" & vbLf & "XAxisColID" & vbTab & "Year" & vbLf &
+                          "*ColName" & vbLf & "Year" & vbTab & "VPT" & vbTab & "VPT125" & vbTab & "Volume" & vbTab & "VolumeGross" & vbLf &
+                          "*Data" & vbLf & "10" & vbTab & "0.1" & vbTab & "0.2" & vbTab & "5" & vbTab & "6" & vbLf)
+        Dim cDS As clsDataSource = LoadDataSource(dir, "vpt.tdt", Nothing, Nothing)   ' VPT125 and VolumeGross as TIPSY writes them
+        Assert.NotEqual(cDS.iDStoAI(1), cDS.iDStoAI(2))
+        Assert.Equal(0.1, cDS.GetValueDbl(cDS.iDStoAI(1), False, 0))
+        Assert.Equal(0.2, cDS.GetValueDbl(cDS.iDStoAI(2), False, 0))
+        Assert.Equal(5.0, cDS.GetValueDbl(cDS.iDStoAI(3), False, 0))
+        Assert.Equal(6.0, cDS.GetValueDbl(cDS.iDStoAI(4), False, 0))
+    End Sub
+
+    <Fact>
+    Public Sub RowFilterList_ShownWithAnEarlierFilterChecked_KeepsEveryFilter()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_filter_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        File.WriteAllText(dir & "age.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf & "*Filter2" & vbLf &
+                          "True" & vbTab & "Age" & vbTab & ">" & vbTab & "20" & vbLf & "False" & vbTab & "Age" & vbTab & "<" & vbTab & "90" & vbLf)
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "age.grt", cDS.cAppInfo)
+        frm.edtPage = Nothing
+        frm.edtGraph = cGT
+        GetType(frmPlotsy2).GetMethod("ShowRowFilter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)   ' as the series tab does
+        Assert.Equal(2, cGT.cRowFilter.Length)
+    End Sub
+
+    <Fact>
+    Public Sub StylePalette_WithEmptyEntries_LoadsItsColoursInOrder()
+        MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_style_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "style.txt", "*PALETTES" & vbLf & "Spaced" & vbTab & "#ff0000,,#0000ff," & vbLf)
+        modPlotsy2.LoadStyles(dir, "style.txt")
+        Dim cPal As modPlotsy2.clsPalette = Array.Find(modPlotsy2.cPalettes, Function(p) p.sName = "Spaced")
+        Assert.Equal(2, cPal.ColorArray.Length)
+        Assert.Equal("Spaced:2", cPal.ColorArray(1).name)   ' the name a saved theme reads back as the second colour
+    End Sub
+
+    <Fact>
+    Public Sub TassImport_FileWithoutDashLine_FindsFixedColumns()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_tass_test.txt")
+        File.WriteAllText(f, "Age  Height" & vbLf & " 10    5.2" & vbLf & " 20   11.4" & vbLf)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.TASS}
+        modImport.LoadTxtFile(f, False)
+        Using frm As New frmImport                        ' the wizard's "Find Columns" in TASS mode
+            GetType(frmImport).GetMethod("FindColumns", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+        End Using
+        Dim cols() As modImport.clsImportColumn = modImport.cTextFile.cTemplate.cColumns
+        Assert.Equal(2, cols.Length)
+        Assert.Equal(6, cols(1).firstChar)
+    End Sub
+
+    <Fact>
+    Public Sub OverlaidSources_OfTheFirstSourcesApp_AllOnThePage()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_overlay_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "stand.rgm", "*AppType" & vbLf & "TIPSY45" & vbLf & "*ColID" & vbLf & "0" & vbTab & "21" & vbLf & "*Data" & vbLf & "50" & vbTab & "28.6" & vbLf)
+        File.WriteAllText(dir & "vol.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf &
+                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Series2" & vbLf &
+                          "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "Volume" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf)
+        Dim first As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim regime As clsDataSource = LoadDataSource(dir, "stand.rgm", Nothing, Nothing)
+        Dim last As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        first.curGraphTemplate = LoadGraphTemplate(dir, "vol.grt", first.cAppInfo)
+        If frm.cmbLayout.Items.Count = 0 Then frm.cmbLayout.Items.AddRange(modPlotsy2.cLayouts)
+        frm.cmbLayout.SelectedIndex = 0
+        frm.cmbGraphTemplate.SelectedItem = first.curGraphTemplate
+        frm.lstDataSource.Items.Clear()
+        frm.lstDataSource.Items.AddRange({first, regime, last})
+        For i As Integer = 0 To 2
+            frm.lstDataSource.SetSelected(i, True)
+        Next
+        frm.tsbOverlay.Checked = True                     ' Overlay Data Sources: one page for all
+        Try
+            frm.makePages()
+            Assert.Equal({first, last}, modGraph.cPages(0).cDS)
+        Finally
+            frm.tsbOverlay.Checked = False
+            frm.lstDataSource.Items.Clear()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MonitoredFolder_FileRenamedToTheFilter_IsLoaded()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_watch_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.Copy(SampleDir & "SampleFd30.tdt", dir & "run.tdt", True)   ' written as run.tmp, then renamed
+        Dim mon As New modMonitor.clsMonitor With {.Folder = dir, .Filter = "*.tdt", .AutoSelected = False}
+        mon.fsw = New FileSystemWatcher(dir, mon.Filter)
+        Dim monitors() As modMonitor.clsMonitor = modMonitor.cMonitor
+        modMonitor.cMonitor = {mon}
+        Try
+            GetType(frmPlotsy2).GetMethod("watch_Renamed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm,
+                {mon.fsw, New RenamedEventArgs(WatcherChangeTypes.Renamed, dir, "run.tdt", "run.tmp")})
+        Finally
+            modMonitor.cMonitor = monitors
+            mon.fsw.Dispose()
+        End Try
+        Assert.Contains(cDataSource, Function(d) d.cMonitor Is mon AndAlso d.Filename = "run.tdt")
+    End Sub
+
+    <Fact>
+    Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim head As String = "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "ShareXaxisColumn" & vbTab & "Year" & vbLf & "SeriesType" & vbTab
+        Dim series As String = "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "{0}" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf
+        File.WriteAllText(dir & "ht.grt", head & "Line" & vbLf & "*Series2" & vbLf & String.Format(series, "Height") & String.Format(series, "MAI"))
+        File.WriteAllText(dir & "stack.grt", head & "Bar" & vbLf & "BarStacked" & vbTab & "True" & vbLf & "BarGroupRows" & vbTab & "False" & vbLf &
+                          "*Themes2" & vbLf & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbTab & "False" & vbTab & "Year" & vbTab & "Equals" & vbLf &
+                          "*Series2" & vbLf & String.Format(series, "Volume - Conifer") & String.Format(series, "Volume - Deciduous"))
+        Dim main As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim ov As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "ht.grt", main.cAppInfo)
+        Dim cGTov As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "stack.grt", main.cAppInfo)
+        If frm.cmbLayout.Items.Count = 0 Then frm.cmbLayout.Items.AddRange(modPlotsy2.cLayouts)
+        frm.cmbLayout.SelectedIndex = 0
+        modPlotsy2.curLayout = modPlotsy2.cLayouts(0)
+        frm.cmbGraphTemplate.SelectedItem = cGT
+        frm.lstDataSource.Items.Clear()
+        frm.lstDataSource.Items.Add(main)
+        frm.lstDataSource.SetSelected(0, True)
+        frm.tsbOverlayDS.Checked = True                   ' Overlay Graph Templates: the stacked bars over the line
+        frm.cmbGraphTemplateOV.SelectedItem = cGTov
+        frm.lstDataSourceOV.SelectedItem = ov
+        Try
+            frm.makePages()
+            Dim cPG As modGraph.clsPage = modGraph.cPages(0)
+            Using b As New Drawing.Bitmap(1100, 850), g As Drawing.Graphics = Drawing.Graphics.FromImage(b)   ' the page printed
+                GetType(frmPlotsy2).GetMethod("RefreshCurrentPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {g, cPG})
+            End Using
+            Assert.InRange(cPG.yAxisOv(0).dMax, 502.7, 550.0)   ' 452.4 + 50.3 in year 100, rounded up to the scale step
+        Finally
+            frm.tsbOverlayDS.Checked = False
+            frm.cmbGraphTemplateOV.SelectedIndex = -1
+            frm.lstDataSource.Items.Clear()
+        End Try
+    End Sub
+
 End Class
