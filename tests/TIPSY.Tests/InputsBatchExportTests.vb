@@ -247,6 +247,67 @@ Public Class InputsBatchExportTests
         Assert.Equal("FDC HWC", Species(f.lstStands.cStands(1)).ToUpper)
     End Sub
 
+    ' The stands selected in the list are saved in the project's [Selected] section and come back
+    ' selected when it is opened.
+    <Fact>
+    Public Sub VelveroKeepsSelectedStands()
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy24_selected.velvero")
+        Dim st = Import(enumFileType.DBF, "stands.dbf")
+        For Each s As modStand.clsStand In {st(0), st(2)}
+            s.bSelected = True
+            f.lstStands.cSelectedStands.Add(s)
+        Next
+        SetBTCfilename(fn)
+        SaveVELVERO()
+        LoadVELVERO(fn)
+        Dim sel = f.lstStands.cSelectedStands
+        Assert.Equal({"A1", "A3"}, sel.Select(Function(s) s.ToString).ToArray)
+        Assert.All(sel, Sub(s) Assert.True(s.bSelected))
+        f.lstStands.ClearSelected()
+    End Sub
+
+    ' A text file whose cells are all quoted, as spreadsheets write them: the quotes are not part of
+    ' the names and values.
+    <Fact>
+    Public Sub QuotedCsvImport()
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy24_quoted.csv")
+        IO.File.WriteAllLines(fn, Array.ConvertAll(IO.File.ReadAllLines(dataDir & "text.csv"),
+                                                   Function(l) """" & l.Replace(",", """,""") & """"))
+        Dim st = Import(enumFileType.TextDelimited, fn)
+        Assert.Equal("T2", st(1).ToString)
+        Assert.Equal("FDC HWC", Species(st(1)).ToUpper)
+    End Sub
+
+    ' A report saved from the report designer and loaded again keeps its header options and
+    ' integer stand ID, which are saved as 1 and 0.
+    <Fact>
+    Public Sub SavedReportKeepsHeaderOptions()
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy24_header.rpt")
+        Dim rpt As clsOutputReport = modOutput.LoadReport(f.FindFile("Stand.rpt"), New Windows.Forms.ListBox)
+        rpt.bUseIntegerStandID = True
+        rpt.cOutputHeader.bTU_Area = False
+        rpt.SetPath(fn)
+        modOutput.SaveReport(rpt)
+        Dim back As clsOutputReport = modOutput.LoadReport(fn, New Windows.Forms.ListBox)
+        Assert.True(back.bUseIntegerStandID)
+        Assert.True(back.cOutputHeader.bModelDescription)
+        Assert.True(back.cOutputHeader.bSpecies_StockHeight)
+        Assert.False(back.cOutputHeader.bTU_Area)
+    End Sub
+
+    ' Two yield tables whose years agree but one runs two rows longer: the blend covers the years
+    ' both reach.
+    <Fact>
+    Public Sub InterpolateTablesOfDifferentLength()
+        ' (column, row): year, height, volume.
+        Dim lo(,) As Double = {{0, 10, 20, 30}, {0, 5, 10, 15}, {0, 100, 200, 300}}
+        Dim hi(,) As Double = {{0, 10}, {0, 7}, {0, 140}}
+        Dim d(,) As Double = modDatabase.interpolate(hi, lo, 0.5)
+        Assert.Equal(1, d.GetUpperBound(1))
+        Assert.Equal(10, d(0, 1))
+        Assert.Equal(120, d(2, 1), 6)
+    End Sub
+
     <Fact>
     Public Sub ShapefileImport()
         Dim st = Import(enumFileType.SHP_DBF, "map.shp")

@@ -116,6 +116,49 @@ Public Class TIPSYTests
         End Try
     End Sub
 
+    ' A database report (Stand.rpt) runs the batch as SQL; picking a table report after it gives
+    ' back the file type chosen before.
+    <Fact>
+    Public Sub BatchFileTypeComesBackAfterDatabaseReport()
+        Dim f As frmTIPSY = StartForm()
+        Dim keep As Object = f.cmbBatchReports.SelectedItem, keepType As Integer = f.cmbBatchFileType.SelectedIndex
+        Dim rpt As New Dictionary(Of String, Object)
+        For Each r As clsOutputReport In f.cmbBatchReports.Items
+            rpt(r.sReportName) = r
+        Next
+        Try
+            f.cmbBatchReports.SelectedItem = rpt("Yield")
+            f.cmbBatchFileType.SelectedIndex = 0
+            f.cmbBatchReports.SelectedItem = rpt("Stand")
+            Assert.Equal(2, modSettings.cSettingItems(modSettings.enumSettings.eOutputDelim).iVal)
+            f.cmbBatchReports.SelectedItem = rpt("Yield")
+            Assert.Equal(0, f.cmbBatchFileType.SelectedIndex)
+        Finally
+            f.cmbBatchReports.SelectedItem = keep
+            f.cmbBatchFileType.SelectedIndex = keepType
+        End Try
+    End Sub
+
+    ' Five regime files (Save Regimes of five stands) import as five stands; the progress bar steps
+    ' on the fifth, the last file.
+    <Fact>
+    Public Sub FiveRegimeFilesImport()
+        Dim f As frmTIPSY = StartForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "tipsyA_rgm5") & "/"
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        For i As Integer = 0 To 4
+            WriteFileFansier(modStand.cDefaultStands(i), glbRange, dir, True)
+        Next
+        curImport = New clsImport With {.eFileType = enumFileType.RGM}
+        CallForm(f, "CreateTemplateStandOnly", False)
+        curImport.cFiles = Array.ConvertAll(Directory.GetFiles(dir, "*.rgm"), Function(n) New clsImportFile With {.sFilename = n})
+        CallForm(f, "ShowImport", curImport)
+        f.chkInputOverwrite.Checked = True
+        CallForm(f, "cmdImportStands_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(5, f.lstStands.cStands.Count)
+    End Sub
+
     <Fact>
     Public Sub DensityBetweenTablesIsInterpolated()
         StartForm()
