@@ -147,6 +147,31 @@ Public Class FormJobs
         Assert.StartsWith("7,Sw,60,25", outB(Array.FindIndex(outB, Function(l) l.StartsWith("Plot,")) + 1))
     End Sub
 
+    ''' <summary>A linked years-to-breast-height column, blank in one row: site index still comes from age and height.</summary>
+    <Fact>
+    Public Sub Batch_LinkedY2BHColumn_SiteIndexFromAgeAndHeight()
+        f.tabsMain.SelectedIndex = 2
+        Dim a As String = Path.Combine(Path.GetTempPath(), "st4-y2bh.csv")
+        File.WriteAllText(a, "Plot,Species,BH Age,Height,Y2BH" & vbCrLf & "1,Fd,50,30,6" & vbCrLf & "2,Pl,40,20," & vbCrLf)
+        Dim t As clsBatchTemplate = Nothing
+        LoadTemplate(Path.Combine(BinDir, "templates", "plots.stt"), t)
+        ReDim Preserve t.cColIn(4)
+        t.cColIn(4) = New clsColumnIn With {.Name = "Y2BH", .Process = True, .eType = eInput.Y2BH, .ColumnNumber = 4}
+        cBatch.cTemplate = t
+        ReDim cBatch.cFiles(0)
+        cBatch.cFiles(0) = New clsFileInfo
+        cBatch.curFileID = 0
+        f.LoadFile(a, 0)
+        Run("ApplyTemplate")
+        Array.Find(t.cColOut, Function(c) c.eCalcType = eBCalc.SiteAgeHeight).Display = True
+        Run("CalcBatch", cPref, False, 0)
+        Dim lines() As String = CStr(Run("TextBatch", 0)).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim head As Integer = Array.FindIndex(lines, Function(l) l.StartsWith("Plot,"))
+        Dim si As Integer = Array.FindIndex(lines(head).Split(","c), Function(h) h.Contains("Site Index"))
+        Assert.True(CDbl(lines(head + 1).Split(","c)(si)) > 0)
+        Assert.True(CDbl(lines(head + 2).Split(","c)(si)) > 0)
+    End Sub
+
     ''' <summary>Which calculations a template offers depends on the input columns it has.</summary>
     <Fact>
     Public Sub BatchTemplate_ColumnRules()
@@ -202,6 +227,20 @@ Public Class FormJobs
         Assert.True(ink > 200, "ink " & ink)
     End Sub
 
+    ''' <summary>A saved template reads back as it was: output folder and name, a space delimiter, an unnamed column.</summary>
+    <Fact>
+    Public Sub Template_SavedAndLoaded_KeepsItsSettings()
+        Dim t As New clsBatchTemplate With {.eInDel = eDelim.Other, .OtherInDelim = " "c, .UserFolder = "runs\", .UserFilename = "plotsout"}
+        t.cColIn = {New clsColumnIn With {.Name = "", .Process = True, .ColumnNumber = 2, .eType = eInput.Height}}
+        Dim stt As String = Path.Combine(Path.GetTempPath(), "st4-saved.stt")
+        SaveTemplate(stt, t)
+        Dim back As clsBatchTemplate = Nothing
+        LoadTemplate(stt, back)
+        Assert.Equal({"runs\", "plotsout"}, {back.UserFolder, back.UserFilename})
+        Assert.Equal(" "c, back.OtherInDelim)
+        Assert.Equal(2, back.cColIn(0).ColumnNumber)
+    End Sub
+
     ''' <summary>A .bth batch file: fixed-width input, output columns at the characters it gives.</summary>
     <Fact>
     Public Sub ImportBth_FixedOutputAtItsColumns()
@@ -223,6 +262,21 @@ Public Class FormJobs
         Assert.StartsWith("Fd    25  18.5", lines(1))
         Assert.True(CDbl(lines(1).Substring(19)) > 0)
         Assert.Equal("SINDEX", lines(0).Substring(19).Trim)
+    End Sub
+
+    ''' <summary>A .bth naming its input file without a folder, with fields padded by runs of spaces.</summary>
+    <Fact>
+    Public Sub ImportBth_InputFileBesideTheBth_AnyPadding()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "st4-bth-beside")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "beside.dat"), "Fd    25  18.5" & vbCrLf)
+        Dim bth As String = Path.Combine(dir, "run.bth")
+        File.WriteAllText(bth, "INPUT_FILE_NAME beside.dat" & vbCrLf & "INPUT_THEIGHT_HEADER Y   8    13         1" & vbCrLf)
+        cBatch.cTemplate = New clsBatchTemplate
+        f.ImportBTH(bth)
+        Assert.Equal(Path.Combine(dir, "beside.dat"), cBatch.cFiles(0).InputFilename)
+        Assert.Equal("Fd    25  18.5", cBatch.cFiles(0).DataRows(0))
+        Assert.Equal({8, 6}, {cBatch.cTemplate.cColIn(0).firstChar, cBatch.cTemplate.cColIn(0).numbChar})
     End Sub
 
     <Fact>

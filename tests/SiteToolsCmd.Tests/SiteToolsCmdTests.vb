@@ -53,6 +53,15 @@ Public Class SiteToolsCmdTests
     End Sub
 
     <Fact>
+    Public Sub Conv_BadInputGivesNoHeight2_AndCsIsCoast()
+        Dim r = RunMode("CONV", "FeatureID,CstInt,Sp1,Age1,Ht1,Sp2,Age2", "1,I,Qq,40,20,Sw,40", "2,I,Pl,40,20,Sw,x", "3,cs,Pl,40,20,Sw,40")
+        Assert.Equal({"", "ERROR", "SP1=Qq"}, r(1).Skip(9).ToArray())
+        Assert.Equal({"", "ERROR", "Age2=x"}, r(2).Skip(9).ToArray())
+        Assert.Equal(10, r(3).Length)
+        Assert.True(CDbl(r(3)(9)) > 0)
+    End Sub
+
+    <Fact>
     Public Sub Lidar_NewAgeFollowsTheNewHeight()
         Dim r = RunMode("LIDAR", "FeatureID,CstInt,Sp,Age,Ht,HtNew", "1,C,Fd,50,30,30", "2,C,Fd,50,30,36")
         Assert.Equal("AgeNew", r(0)(7))
