@@ -437,7 +437,7 @@ Partial Public Class frmPlotsy2
         ' With overlay on and nothing selected, neither branch runs, and cPages keeps the pages it
         ' held before.
         If Not tsbOverlay.Checked Then
-            ' The array is sized for every selected source and trimmed at 497 to the pages
+            ' The array is sized for every selected source and trimmed below to the pages
             ' actually created. If none are created, it ends up empty.
             ReDim cPages(lstDataSource.SelectedItems.Count - 1)
             DSPageInc = -1
@@ -616,7 +616,7 @@ Partial Public Class frmPlotsy2
                         DSPageIncNew += 1
                         cPages(DSPageIncNew) = New clsPage
                         ' Arrays are reference types, so the copy shares page i's data source
-                        ' array and template. The parts array at 579 is new, so parts that
+                        ' array and template. The parts array made below is new, so parts that
                         ' CreateParts adds to the copy stay out of page i's array.
                         cPages(DSPageIncNew).cDS = cPages(i).cDS
                         cPages(DSPageIncNew).cGT = cPages(i).cGT
