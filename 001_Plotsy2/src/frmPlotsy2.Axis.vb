@@ -151,7 +151,6 @@ Partial Public Class frmPlotsy2
                 see = ss3 + ath.iTicSizeLeft / cPG.PixelInch
 
                 sss = ss - 20 / cPG.PixelInch
-                sss = ss - 20 / cPG.PixelInch
                 If ov AndAlso twoAxis Then sss = ss - 120 / cPG.PixelInch
                 ath.calcScale = cL.ay1.ht / (cA.dMax - cA.dMin)
             Case eAxisType.Y2
