@@ -254,14 +254,14 @@ Partial Public Class frmPlotsy2
         For i As Integer = 0 To cPG.cGT.cAxes.GetUpperBound(0)
             ' The rounded maximum is written back to the data axis so the graph and axis scale
             ' match.
-            If i <= cPG.yAxis.GetUpperBound(0) AndAlso Not cPG.yAxis(i) Is Nothing AndAlso i + 1 <= cPG.cGT.cAxes.GetUpperBound(0) AndAlso Not cPG.yAxis(i) Is Nothing Then
+            If i <= cPG.yAxis.GetUpperBound(0) AndAlso Not cPG.yAxis(i) Is Nothing AndAlso i + 1 <= cPG.cGT.cAxes.GetUpperBound(0) Then
                 cPG.yAxis(i).dMax = cPG.cGT.cAxes(i + 1).calcMax
             End If
         Next
 
         If Not cPG.cGTov Is Nothing Then
             For i As Integer = 0 To cPG.cGTov.cAxes.GetUpperBound(0)
-                If i <= cPG.yAxisOv.GetUpperBound(0) AndAlso Not cPG.yAxisOv(i) Is Nothing AndAlso i + 1 <= cPG.cGTov.cAxes.GetUpperBound(0) AndAlso Not cPG.yAxisOv(i) Is Nothing Then
+                If i <= cPG.yAxisOv.GetUpperBound(0) AndAlso Not cPG.yAxisOv(i) Is Nothing AndAlso i + 1 <= cPG.cGTov.cAxes.GetUpperBound(0) Then
                     cPG.yAxisOv(i).dMax = cPG.cGTov.cAxes(i + 1).calcMax
                 End If
             Next
