@@ -400,10 +400,9 @@ Partial Public Class frmPlotsy2
     ''' Clamps ID into the bounds of Trans: low values give the first entry, high values the last.
     ''' </summary>
     Private Function GetTrans(ByVal ID As Integer) As Integer
-        Dim tmp As Integer = ID
-        If tmp < Trans.GetLowerBound(0) Then
+        If ID < Trans.GetLowerBound(0) Then
             Return Trans(0)
-        ElseIf tmp > Trans.GetUpperBound(0) Then
+        ElseIf ID > Trans.GetUpperBound(0) Then
             Return Trans(Trans.GetUpperBound(0))
         Else
             Return Trans(ID)

@@ -379,7 +379,7 @@ Public Class frmRange
 
         'now add them all
         For Each sItem As String In bxcItems
-            AddThemeItem(sItem.ToString(), "")
+            AddThemeItem(sItem, "")
         Next
         cmdOk.Enabled = lstTheme.Items.Count > 0
     End Sub
