@@ -275,8 +275,7 @@ Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdAdd.Click,
         iCol.eAllColumn = jCol.eID
         ' Wraps the column id into the palette by the array's length. For example, with 8
         ' colours, eID 10 picks colour 2.
-        Dim a = (jCol.eID) Mod defaultPalette.ColorArray.Length
-        iCol.cLineColour = defaultPalette.ColorArray(a)
+        iCol.cLineColour = defaultPalette.ColorArray(jCol.eID Mod defaultPalette.ColorArray.Length)
         iCol.cLineStyle = LookupLineStyle("line1")
         lstSelected.Items.Add(iCol)
         lstSelected.SelectedItems.Add(iCol)
