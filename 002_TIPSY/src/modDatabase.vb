@@ -1831,7 +1831,7 @@ Module modDatabase
                         ' row capacity of 51 set at the RUN line must leave room for it.
                         If cRun.baseData(1, lastRow) < dExtend(eType) Then
                             curRow += 1
-                            For i As Integer = 0 To 27
+                            For i As Integer = 0 To enumBaseColumns.last
                                 cRun.baseData(i, curRow) = cRun.baseData(i, lastRow)
                             Next
                             cRun.baseData(1, curRow) = dExtend(eType)
@@ -1854,9 +1854,9 @@ Module modDatabase
                 Case enumDBFileType.base
                     ' The row count becomes curRow + 1. This works because rows are the last
                     ' dimension.
-                    ReDim Preserve cRun.baseData(27, curRow)
+                    ReDim Preserve cRun.baseData(enumBaseColumns.last, curRow)
                 Case enumDBFileType.full
-                    ReDim Preserve cRun.fullData(219, curRow)
+                    ReDim Preserve cRun.fullData(enumFullColumns.last, curRow)
             End Select
         End If
 
