@@ -33,7 +33,7 @@ Partial Public Class frmSiteTools
         cmbLocation.SelectedItem = cPref.Loc
 
 
-        If cPref.AgeType.iValue = 1 Then
+        If cPref.AgeType.iValue = eAgeType.Breast Then
             optAgeBH.Checked = True
         Else
             optAgeTotal.Checked = True
@@ -718,7 +718,7 @@ Partial Public Class frmSiteTools
 
             ' Index 1 is breast-height age and 0 is total age, matching the iValue test in
             ' ToScreen.
-            If optAgeBH.Checked Then .AgeType = cAge(1) Else .AgeType = cAge(0)
+            If optAgeBH.Checked Then .AgeType = cAge(eAgeType.Breast) Else .AgeType = cAge(eAgeType.Total)
             .bOverrideY2BH = False
             .Rgn = cmbRegen.SelectedItem
             .Loc = cmbLocation.SelectedItem

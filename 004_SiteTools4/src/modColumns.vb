@@ -519,7 +519,7 @@ Module modColumns
         Next
         ' cPref must not be Nothing here. Only a [PREF] section replaces it, so a file without one
         ' keeps the preferences active before the load.
-        If cPref.SiteIndexUseGI Then cPref.AgeType = cAge(1)
+        If cPref.SiteIndexUseGI Then cPref.AgeType = cAge(eAgeType.Breast)
     End Sub
 
     Friend Sub LoadSTB(filename As String)    'Load batch file and settings

@@ -267,7 +267,7 @@ Module modSiteTools
         Friend Rgn As clsItem = cRegen(0)
         Friend SeedlingHeight As Double = -1
         Friend SeedlingAge As Double = -1
-        Friend AgeType As clsItem = cAge(1)
+        Friend AgeType As clsItem = cAge(eAgeType.Breast)
         Friend bOverrideY2BH As Boolean = False
         Friend sFormatAge As String = "0"
         Friend sFormatHeight As String = "0.0"
