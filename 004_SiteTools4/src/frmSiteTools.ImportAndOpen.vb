@@ -522,7 +522,7 @@ Partial Public Class frmSiteTools
             ' Menu text is a single digit, a space, then the path, e.g. "3 C:\x\a.stb" gives
             ' "C:\x\a.stb".
             Dim sFile As String = sender.ToString.Substring(2).Trim
-            tabsMain.SelectedIndex = 1
+            tabsMain.SelectedIndex = eViewMode.tabular
             LoadST(sFile)
             ApplyTemplate()
         End If

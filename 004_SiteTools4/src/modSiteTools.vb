@@ -864,7 +864,7 @@ Module modSiteTools
             LoadSTB(sPath & sFile)
             frmSiteTools.ToScreen()
         Else
-            frmSiteTools.tabsMain.SelectedIndex = 1
+            frmSiteTools.tabsMain.SelectedIndex = frmSiteTools.eViewMode.tabular
             LoadSTI(sPath & sFile)
             frmSiteTools.ToScreen()
         End If
