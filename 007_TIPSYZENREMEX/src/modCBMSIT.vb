@@ -407,40 +407,40 @@ Module modCBMSIT
     Private Sub FillDisturbanceEvents(ByRef Data As UserData.UserDataSet)
         Data.DisturbanceEvents = New List(Of UserData.DisturbanceEvent)
         For x As Integer = 0 To cRGM.GetUpperBound(0)
-            Dim Event_Renamed As UserData.DisturbanceEvent = New UserData.DisturbanceEvent
+            Dim distEvent As UserData.DisturbanceEvent = New UserData.DisturbanceEvent
             ' must update this piece if the number of age classes change
-            Event_Renamed.AgeClasses(0) = -1
-            Event_Renamed.AgeClasses(1) = -1
-            Event_Renamed.AgeClasses(2) = -1
-            Event_Renamed.AgeClasses(3) = -1
+            distEvent.AgeClasses(0) = -1
+            distEvent.AgeClasses(1) = -1
+            distEvent.AgeClasses(2) = -1
+            distEvent.AgeClasses(3) = -1
 
-            Event_Renamed.ClassifierValues(Data.Classifiers(0).ID) = cRGM(x).cSpecCode(0)
-            Event_Renamed.ClassifierValues(Data.Classifiers(1).ID) = x.ToString("0")
-            Event_Renamed.ClassifierValues(Data.Classifiers(2).ID) = GetUserValue(cRGM(x), gidBEC)
-            Event_Renamed.ClassifierValues(Data.Classifiers(3).ID) = GetUserValue(cRGM(x), gidRegenMeth)
-            Event_Renamed.ClassifierValues(Data.Classifiers(4).ID) = GetUserValue(cRGM(x), gidSPU)
-            Event_Renamed.DisturbanceType = GetUserValue(cRGM(x), gidDistRecent)
+            distEvent.ClassifierValues(Data.Classifiers(0).ID) = cRGM(x).cSpecCode(0)
+            distEvent.ClassifierValues(Data.Classifiers(1).ID) = x.ToString("0")
+            distEvent.ClassifierValues(Data.Classifiers(2).ID) = GetUserValue(cRGM(x), gidBEC)
+            distEvent.ClassifierValues(Data.Classifiers(3).ID) = GetUserValue(cRGM(x), gidRegenMeth)
+            distEvent.ClassifierValues(Data.Classifiers(4).ID) = GetUserValue(cRGM(x), gidSPU)
+            distEvent.DisturbanceType = GetUserValue(cRGM(x), gidDistRecent)
             ' Convert.ToInt32 throws FormatException on non-numeric text. That exception stops
             ' CreateDB before the writer thread starts.
-            Event_Renamed.DisturbanceYear = Convert.ToInt32(GetUserValue(cRGM(x), gidAgeHarvest))
-            Event_Renamed.Efficiency = 1.0#
+            distEvent.DisturbanceYear = Convert.ToInt32(GetUserValue(cRGM(x), gidAgeHarvest))
+            distEvent.Efficiency = 1.0#
 
             ' eligibility parameters do not apply
             For y As Integer = 0 To 20
-                Event_Renamed.EligibilityParameters(y) = -1.0#
+                distEvent.EligibilityParameters(y) = -1.0#
             Next
-            Event_Renamed.Sort = UserData.SortType.GHGOnly
+            distEvent.Sort = UserData.SortType.GHGOnly
 
             ' THESE NOT USED TO DEFINE DISTURBANCE AREA
 
             ' no spatial data, so cant spatially reference
-            Event_Renamed.SpatialReference = -1
-            Event_Renamed.target = UserData.TargetType.Area
+            distEvent.SpatialReference = -1
+            distEvent.target = UserData.TargetType.Area
             ' The target is the regime's whole area, the same value FillInventory stores as the
             ' stand area.
-            Event_Renamed.TargetSum = Convert.ToDouble(GetUserValue(cRGM(x), gidArea))
+            distEvent.TargetSum = Convert.ToDouble(GetUserValue(cRGM(x), gidArea))
 
-            Data.DisturbanceEvents.Add(Event_Renamed)
+            Data.DisturbanceEvents.Add(distEvent)
         Next
     End Sub
 
