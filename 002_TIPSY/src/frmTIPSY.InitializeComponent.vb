@@ -630,7 +630,7 @@ Partial Public Class frmTIPSY
         ' ToolTips
         ' 
         ToolTips.AutoPopDelay = 10000
-        ToolTips.InitialDelay = dbRowMax
+        ToolTips.InitialDelay = 500
         ToolTips.OwnerDraw = True
         ToolTips.ReshowDelay = 100
         ' 
@@ -807,7 +807,7 @@ Partial Public Class frmTIPSY
         cmdStandSINDEXcurveNotes.Enabled = False
         cmdStandSINDEXcurveNotes.ForeColor = SystemColors.ControlText
         cmdStandSINDEXcurveNotes.Image = CType(resources.GetObject("cmdStandSINDEXcurveNotes.Image"), Image)
-        cmdStandSINDEXcurveNotes.Location = New Point(dbRowMax, 64)
+        cmdStandSINDEXcurveNotes.Location = New Point(500, 64)
         cmdStandSINDEXcurveNotes.Name = "cmdStandSINDEXcurveNotes"
         cmdStandSINDEXcurveNotes.Size = New Size(25, 24)
         cmdStandSINDEXcurveNotes.TabIndex = 8

@@ -68,7 +68,7 @@ Partial Class frmTIPSY
         '
         Me.tooStatus.AutoSize = False
         Me.tooStatus.Name = "tooStatus"
-        Me.tooStatus.Size = New System.Drawing.Size(dbRowMax, 17)
+        Me.tooStatus.Size = New System.Drawing.Size(500, 17)
         Me.tooStatus.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'tooProgress

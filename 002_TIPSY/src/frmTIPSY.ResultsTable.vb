@@ -24,17 +24,17 @@ Partial Public Class frmTIPSY
         If bShowSpecies = False Then
             Dim cTColumns(19) As enTable.clsTableColumn
 
-            cTColumns(0) = New enTable.clsTableColumn("Code", "Code", dbRowMax, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
+            cTColumns(0) = New enTable.clsTableColumn("Code", "Code", 500, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
             cTColumns(1) = New enTable.clsTableColumn("Species", "Species", 2000, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
-            cTColumns(2) = New enTable.clsTableColumn("Common", "Common", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(3) = New enTable.clsTableColumn("Decid", "Decid.", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(4) = New enTable.clsTableColumn("NC", "NC", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(5) = New enTable.clsTableColumn("C-HT", "Coast Height", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(6) = New enTable.clsTableColumn("C-VOL", "Coast Volume", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(7) = New enTable.clsTableColumn("I-HT", "Interior Height", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(8) = New enTable.clsTableColumn("I-VOL", "Interior Volume", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(9) = New enTable.clsTableColumn("MaxSI", "Coast|Max SI", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
-            cTColumns(10) = New enTable.clsTableColumn("MaxSI", "Interior|Max SI", dbRowMax, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(2) = New enTable.clsTableColumn("Common", "Common", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(3) = New enTable.clsTableColumn("Decid", "Decid.", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(4) = New enTable.clsTableColumn("NC", "NC", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(5) = New enTable.clsTableColumn("C-HT", "Coast Height", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(6) = New enTable.clsTableColumn("C-VOL", "Coast Volume", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(7) = New enTable.clsTableColumn("I-HT", "Interior Height", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(8) = New enTable.clsTableColumn("I-VOL", "Interior Volume", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(9) = New enTable.clsTableColumn("MaxSI", "Coast|Max SI", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
+            cTColumns(10) = New enTable.clsTableColumn("MaxSI", "Interior|Max SI", 500, -1, "", "", enTable.enumAlign.Centre, Nothing, Nothing)
             cTColumns(11) = New enTable.clsTableColumn("Category", "Category", 1500, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
             cTColumns(12) = New enTable.clsTableColumn("Latin", "Latin", 2500, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
             cTColumns(13) = New enTable.clsTableColumn("C-Crv", "Coast Curve", 2500, -1, "", "", enTable.enumAlign.Left, Nothing, Nothing)
@@ -179,8 +179,8 @@ Partial Public Class frmTIPSY
         End Select
 
         ent.HeaderHeight = 1000
-        ent.HeaderGroupHeight0 = dbRowMax
-        ent.HeaderGroupHeight1 = dbRowMax
+        ent.HeaderGroupHeight0 = 500
+        ent.HeaderGroupHeight1 = 500
         ent.Rows.Clear()
         ent.Columns.Clear()
         ent.Columns.AddRange(cC)
