@@ -295,7 +295,7 @@ Partial Public Class frmSiteTools
         cInteractive.Cols(0) = New clsCol(sFields(sCalc.eInputX), sFieldUnits(sCalc.eInputX), sFormatInOut(sCalc.eInputX), 600)
         If sCalc.eInputX = eFieldsIn.Age Then
           ' The age column is labelled breast height or total by the current age type.
-          If cPref.AgeType Is cAge(1) Then
+          If cPref.AgeType Is cAge(eAgeType.Breast) Then
             cInteractive.Cols(0).Name = "BH" & vbCrLf & cInteractive.Cols(0).Name
           Else
             cInteractive.Cols(0).Name = "Total" & vbCrLf & cInteractive.Cols(0).Name
