@@ -133,7 +133,7 @@ Public Class frmDispSortFilt
                     txtWidth.Text = "[auto]"
                 End If
                 txtFormat.Text = d.sFormat
-            Case modDispSortFilt.enumDisSortFilt.Filter
+            Case modDispSortFilt.enumDisSortFilt.Filter, modDispSortFilt.enumDisSortFilt.Sort
                 ' Checked must be set before showOperations, which picks the operator list from
                 ' it.
                 chkNumeric.Checked = d.isNumeric
@@ -142,14 +142,7 @@ Public Class frmDispSortFilt
                 Else
                     showOperations(modDispSortFilt.sStringOperator(d.eStringOperator))
                 End If
-                txtValue.Text = d.sVal
-            Case modDispSortFilt.enumDisSortFilt.Sort
-                chkNumeric.Checked = d.isNumeric
-                If d.isNumeric Then
-                    showOperations(modDispSortFilt.sNumericOperator(d.eNumericOperator))
-                Else
-                    showOperations(modDispSortFilt.sStringOperator(d.eStringOperator))
-                End If
+                If d.eDisSortFilt = modDispSortFilt.enumDisSortFilt.Filter Then txtValue.Text = d.sVal
         End Select
         ' curC is set only after the editor is filled. The next selection change then saves these
         ' values back into this field.
