@@ -262,8 +262,6 @@ Module modStandard
                     vTmpCode = "," & vTmpCode.Substring(slc.sParts(0).Length)
                 End If
             End If
-            ' A code that is a single literal part must match the whole imported code.
-            If slc.sParts.GetUpperBound(0) = 0 AndAlso Not slc.sParts(0).StartsWith("{") AndAlso vCode <> slc.sParts(0) Then Continue For
             ' A trailing literal part must be a suffix; it is checked only when there is more than
             ' one part.
             If slc.sParts.GetUpperBound(0) > 0 _
