@@ -257,6 +257,15 @@ Module modOutput
         cOR.bSaveRequried = False
     End Sub
 
+    ''' <summary>
+    ''' A saved flag: True or False, or 1 for true as SaveReport writes it; anything else is false.
+    ''' </summary>
+    Private Function ReadFlag(sVal As String) As Boolean
+        Dim bFlag As Boolean
+        If Boolean.TryParse(sVal, bFlag) Then Return bFlag
+        Return sVal = "1"
+    End Function
+
     Friend Function LoadReport(ByVal filename As String, lst As ListBox) As clsOutputReport
         Dim eReportSection As enumReportSection = enumReportSection.none
         Dim cReport As clsOutputReport = Nothing
@@ -330,11 +339,7 @@ Module modOutput
                                     Else
                                     End If
                                 Case "IdentifierInteger"
-                                    cReport.bUseIntegerStandID = False
-                                    If Boolean.TryParse(sVal, cReport.bUseIntegerStandID) Then
-                                    Else
-                                        cReport.bUseIntegerStandID = (sVal = "1")
-                                    End If
+                                    cReport.bUseIntegerStandID = ReadFlag(sVal)
                                 Case "IconID"
                                     ' Integer.TryParse writes 0 on failure, replacing the
                                     ' constructor's -1.
@@ -374,29 +379,29 @@ Module modOutput
                             Dim sVal As String = line.Substring(iEqual + 1).Trim
                             Select Case sVar
                                 Case "ModelVersion"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bModelDescription) Then cReport.cOutputHeader.bModelDescription = (sVal = "1")
+                                    cReport.cOutputHeader.bModelDescription = ReadFlag(sVal)
                                 Case "TU_InitDensity"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_InitialDensity) Then cReport.cOutputHeader.bTU_InitialDensity = (sVal = "1")
+                                    cReport.cOutputHeader.bTU_InitialDensity = ReadFlag(sVal)
                                 Case "TU_RegenType"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenType) Then cReport.cOutputHeader.bTU_RegenType = (sVal = "1")
+                                    cReport.cOutputHeader.bTU_RegenType = ReadFlag(sVal)
                                 Case "TU_RegenDelay"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_RegenDelay) Then cReport.cOutputHeader.bTU_RegenDelay = (sVal = "1")
+                                    cReport.cOutputHeader.bTU_RegenDelay = ReadFlag(sVal)
                                 Case "TU_Treatments"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Treatments) Then cReport.cOutputHeader.bTU_Treatments = (sVal = "1")
+                                    cReport.cOutputHeader.bTU_Treatments = ReadFlag(sVal)
                                 Case "TU_Area"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bTU_Area) Then cReport.cOutputHeader.bTU_Area = (sVal = "1")
+                                    cReport.cOutputHeader.bTU_Area = ReadFlag(sVal)
                                 Case "Species_SiteCurve"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_SiteCurve) Then cReport.cOutputHeader.bSpecies_SiteCurve = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_SiteCurve = ReadFlag(sVal)
                                 Case "Species_TopHeight"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_TopHeight) Then cReport.cOutputHeader.bSpecies_TopHeight = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_TopHeight = ReadFlag(sVal)
                                 Case "Species_InitDensity"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_InitialStems) Then cReport.cOutputHeader.bSpecies_InitialStems = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_InitialStems = ReadFlag(sVal)
                                 Case "Species_StockHeight"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_StockHeight) Then cReport.cOutputHeader.bSpecies_StockHeight = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_StockHeight = ReadFlag(sVal)
                                 Case "Species_GenWorth"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_GW) Then cReport.cOutputHeader.bSpecies_GW = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_GW = ReadFlag(sVal)
                                 Case "Species_Fertilization"
-                                    If Not Boolean.TryParse(sVal, cReport.cOutputHeader.bSpecies_Fert) Then cReport.cOutputHeader.bSpecies_Fert = (sVal = "1")
+                                    cReport.cOutputHeader.bSpecies_Fert = ReadFlag(sVal)
                             End Select
 
 
