@@ -163,8 +163,8 @@ Public Class XmlUtil
         writer.Formatting = Formatting.Indented
         ' Write document to writer (console)
         doc.WriteTo(writer)
+        ' Flushed, not closed: closing the writer would close Console.Out for later output
         writer.Flush()
-        writer.Close()
     End Sub
 
     ''' <summary>

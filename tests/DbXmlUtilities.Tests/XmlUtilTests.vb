@@ -36,4 +36,20 @@ Public Class XmlUtilTests
         Assert.Null(XmlUtil.getNodeByTypeAndKey(doc.DocumentElement, 1))
     End Sub
 
+    <Fact>
+    Public Sub ConsoleOutputGoesOnAfterWriteToConsole()
+        Dim doc As New XmlDocument
+        doc.LoadXml("<Runs><Run/></Runs>")
+        Dim before As IO.TextWriter = Console.Out, sw As New IO.StringWriter
+        Console.SetOut(sw)
+        Try
+            XmlUtil.writeToConsole(doc)
+            XmlUtil.listNodeByName(doc, "Run")
+        Finally
+            Console.SetOut(before)
+        End Try
+        Assert.Contains("<Run />", sw.ToString())
+        Assert.EndsWith("List of nodes..." & Environment.NewLine & "Run" & vbCrLf, sw.ToString())
+    End Sub
+
 End Class
