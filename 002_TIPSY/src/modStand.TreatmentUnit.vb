@@ -85,11 +85,11 @@ Partial Module modStand
                     If cSpecies(nsp) IsNot Nothing AndAlso Not cSpecies(nsp).bExcludeSpecies Then
                         cSpecies(nsp).dCalcProportionFactor100 = cSpecies(nsp).dStandInitializationProportion
                         cSpecies(nsp).dCalcProportionFactorSUM = cSpecies(nsp).dStandInitializationProportion
-                        ' The unit's dCalcInitialSPH is read here before this method reassigns it
-                        ' further down, so the value from the previous calculation or load is
-                        ' used.
+                        ' PrepStandInit sets the unit's dCalcInitialSPH just before it calls
+                        ' this with a reference age, so the sum below is the stems given at the
+                        ' reference age (-1 where none) that dCalcRefSPH takes further down.
                         cSpecies(nsp).dCalcStemsHa = cSpecies(nsp).cTU.dCalcInitialSPH * cSpecies(nsp).dStandInitializationProportion
-                        dSumCalcStemsHa += cSpecies(nsp).dCalcStemsHa
+                        dSumCalcStemsHa += cSpecies(nsp).dProportionStemsHa
                     End If
                 Next
             Else

@@ -33,6 +33,18 @@ Public Class StandTests
         Assert.True(sp._PCTgrossStemsRemoved > 0, "stems removed by spacing: " & sp._PCTgrossStemsRemoved)
     End Sub
 
+    ' A unit given by its species' stems at a reference age shows their sum (700 + 300) as its stems/ha.
+    <Fact>
+    Public Sub ReferenceStemsGivenBySpeciesStayTheirSum()
+        Dim s As modStand.clsStand = modStand.cDefaultStands(1).DeepCopy()
+        s.SetValue(1009, "20") : s.SetValue(1003, "")
+        s.SetValue(1101, "") : s.SetValue(1102, "700")
+        s.SetValue(1201, "") : s.SetValue(1202, "300")
+        Dim iLast As Integer = -1
+        modStand.CalcStand(s, modRangeNew.getRange("0-150:10"), iLast, False)
+        Assert.Equal("[1000]", s.cTreatmentUnit(0).GetValue(3, "0", False))
+    End Sub
+
     ' An item off the INC grid past its last slot is appended after the grid.
     <Fact>
     Public Sub RangeItemPastTheGridIsAppended()
