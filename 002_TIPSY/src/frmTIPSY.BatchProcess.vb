@@ -564,6 +564,8 @@ Partial Public Class frmTIPSY
                                 sqlOut.AppendLine(sqlID)
                                 iSQLrows = 0
                         End Select
+                        ' Once per output file: custom mode's later input files add to this one.
+                        bSkipOutputSet = False
                     End If
                     'Set a blank
                     Dim sNullTransRow As String = ""
@@ -767,8 +769,8 @@ Partial Public Class frmTIPSY
                                                 ElseIf iSQLrows > 0 Then
                                                     sqlOut.AppendLine("),")
                                                 End If
-                                                ' Reset to 0 for each file when the CREATE TABLE
-                                                ' block is written.
+                                                ' Reset to 0 for each output file when its CREATE
+                                                ' TABLE block is written.
                                                 iErrNumber += 1
                                                 iSQLrows += 1
                                                 AddDBident(cReport, sqlOut, iErrNumber, sGetIdent, cD, sOutputDelim, iLineNumber)
@@ -907,11 +909,14 @@ Partial Public Class frmTIPSY
                             sqlOut.AppendLine(");")
                             File.AppendAllText(sOutputFile, sqlOut.ToString)
                             sqlOut.Clear()
+                            ' In custom mode the next input file's rows go on in a new INSERT.
+                            If optBatchCustom.Checked Then sqlOut.AppendLine(sqlID) : iSQLrows = 0
                         End If
                         If iSQLrowsErr > 0 Then
                             sqlErr.AppendLine(");")
                             File.AppendAllText(sErrorFile, sqlErr.ToString)
                             sqlErr.Clear()
+                            If optBatchCustom.Checked Then sqlErr.AppendLine(dbInsertErr) : iSQLrowsErr = 0
                         End If
                     Else
                         ' Writes the rows left since the last flush.

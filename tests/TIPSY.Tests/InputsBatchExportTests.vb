@@ -178,6 +178,34 @@ Public Class InputsBatchExportTests
         Assert.NotEqual(fdc, hwc)
     End Sub
 
+    ' Two input files batched in custom mode into one SQL script: one CREATE TABLE, and the second
+    ' file's rows go on with new row ids in a statement of their own, so the script loads whole.
+    <Fact>
+    Public Sub TwoFilesBatchToOneSqlScript()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy26_sql2") & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(dataDir & "text.csv", dir & "a.csv")
+        IO.File.Copy(dataDir & "text.csv", dir & "b.csv")
+        curImport = New clsImport With {.eFileType = enumFileType.TextDelimited}
+        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "a.csv"}, New clsImportFile With {.sFilename = dir & "b.csv"}}
+        Run(f, "ShowImport", curImport)
+        f.optBatchCustom.Checked = True
+        f.txtBatchFileOutput.Text = dir & "out.sql"
+        f.chkBatchError.Checked = True
+        f.txtBatchError.Text = dir & "err.sql"
+        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
+        f.cmbBatchFileType.SelectedIndex = 2
+        Run(f, "BatchProcess")
+        Dim psi As New ProcessStartInfo("sqlite3", "-bail :memory: "".read " & dir & "out.sql"" ""SELECT COUNT(*) - COUNT(DISTINCT RowID), COUNT(DISTINCT StandID) FROM VELVERO_SPECIES""") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(psi)
+            Dim res As String = p.StandardOutput.ReadToEnd & p.StandardError.ReadToEnd
+            p.WaitForExit()
+            Assert.Equal("0|6", res.Trim)
+        End Using
+    End Sub
+
     ' Auto-detect of fixed widths with "Begin Processing at line" 2 counts both data lines below the header.
     <Fact>
     Public Sub FixedWidthAutoDetectFromSecondLine()
