@@ -703,6 +703,8 @@ End Sub
 Private Sub cmbReportStand_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbReportStand.SelectedIndexChanged
     cmdStandEditReport.Enabled = cmbReportStand.SelectedIndex <> -1
     Dim oP = DirectCast(cmbReportStand.SelectedItem, clsOutputReport)
+    ' Removing the chosen report leaves no selection until its remover picks the first one.
+    If oP Is Nothing Then Exit Sub
 
     ' An override range pins glbRange and locks the range combo. It is set before
     ' UpdateCurrentStand so the stand is rebuilt with that range.

@@ -116,6 +116,26 @@ Public Class TIPSYTests
         End Try
     End Sub
 
+    ' Turning the report chosen on the Stands tab into a graph takes it out of that combo, which then
+    ' falls back to the first report.
+    <Fact>
+    Public Sub StandsTabReportMadeGraphLeavesFirstReport()
+        Dim f As frmTIPSY = StartForm()
+        f.lstStands.cSelectedStand = f.lstStands.cStands(0)
+        f.cmbReportStand.SelectedIndex = 1
+        Dim rpt As clsOutputReport = f.cmbReportStand.SelectedItem, eType As enumReportType = rpt.eReportType
+        f.lstReports.SelectedItem = rpt
+        Try
+            f.cmbReportType.SelectedIndex = enumReportType.graph
+            CallForm(f, "cmbReportType_Validated", Nothing, EventArgs.Empty)
+            Assert.Equal(0, f.cmbReportStand.SelectedIndex)
+        Finally
+            f.cmbReportType.SelectedIndex = eType
+            CallForm(f, "cmbReportType_Validated", Nothing, EventArgs.Empty)
+            f.cmbReportStand.SelectedIndex = 0
+        End Try
+    End Sub
+
     ' A database report (Stand.rpt) runs the batch as SQL; picking a table report after it gives
     ' back the file type chosen before.
     <Fact>
