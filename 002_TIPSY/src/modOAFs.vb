@@ -437,11 +437,9 @@ Module modOAFs
 
             ReDim cOAF.dSlopes(imaxLevel, iPos)
 
-            ' Tables with "f" cells keep zero slopes here. ApplyOAF builds them when it receives
-            ' an f different from lastF.
-            If Not cOAF.hasF Then
-                UpdateSlopes(cOAF)
-            End If
+            ' "f" cells hold 1.0 here, the lastF set above, so their slopes are built for it too.
+            ' ApplyOAF rebuilds them when it receives an f different from lastF.
+            UpdateSlopes(cOAF)
         Next
     End Sub
 

@@ -197,6 +197,26 @@ Public Class TIPSYTests
         Assert.Equal(lo + (hi - lo) * off, d(3, 8), 6)
     End Sub
 
+    ' An OAF table whose last cell is "f", applied with f = 1.0: year 50 lies halfway from 0.8 to 1.0.
+    <Fact>
+    Public Sub OAFWithFCellInterpolatesAtFOne()
+        StartForm()
+        Dim fn As String = Path.Combine(Path.GetTempPath(), "tipsy26_oaf.txt")
+        File.WriteAllLines(fn, {"[T, Test]", "Type=Volume", "ApplyAt=Year", "0" & vbTab & "0.8", "100" & vbTab & "f"})
+        Dim keep() As modOAFs.clsOAF = modOAFs.cOAFs
+        Try
+            modOAFs.cOAFs = {}
+            modOAFs.LoadOAFs(fn)
+            modOAFs.calcOAFs()
+            Dim site(0, 10) As Double, oafs(0, 0) As Double
+            site(0, modDatabase.enumSiteColumns.Year) = 50
+            modOAFs.ApplyOAF(site, oafs, modOAFs.cOAFs(0), 0, 1.0)
+            Assert.Equal(0.9, oafs(0, 0), 6)
+        Finally
+            modOAFs.cOAFs = keep
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SettingsFileRoundTrip()
         StartForm()
