@@ -794,8 +794,9 @@ Partial Public Class frmTIPSY
                                             Next
                                         Next
                                     End If
-                                    ' Errors are written for every stand, including skipped ones.
-                                    OutputErrorsDB(cStand, sqlErr, iTotalErrNumber, iNumError, ",", iErrNumberDB, sGetIdent, iLineNumber, iSQLrowsErr, sErrorFile, cReport.cOutputReport)
+                                    ' Errors are written for every stand, including skipped ones,
+                                    ' when an error file was asked for.
+                                    If sLineErrors <> "" Then OutputErrorsDB(cStand, sqlErr, iTotalErrNumber, iNumError, ",", iErrNumberDB, sGetIdent, iLineNumber, iSQLrowsErr, sErrorFile, cReport.cOutputReport)
                                 Case enumReportType.transposed	'1.2.2
                                     ' Transposed output is one line per stand, with each report
                                     ' column spread across the range values.

@@ -206,6 +206,26 @@ Public Class InputsBatchExportTests
         End Using
     End Sub
 
+    ' A database report of stands with errors and no error file asked for: the batch still writes
+    ' its output.
+    <Fact>
+    Public Sub SqlBatchWithoutErrorFile()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy26_sqlnoerr") & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(dataDir & "tsr.csv", dir & "tsr.csv")
+        curImport = New clsImport With {.eFileType = enumFileType.Tass_Input}
+        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "tsr.csv"}}
+        Run(f, "ShowImport", curImport)
+        f.optBatchCustom.Checked = True
+        f.txtBatchFileOutput.Text = dir & "out.sql"
+        f.chkBatchError.Checked = False
+        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
+        f.cmbBatchFileType.SelectedIndex = 2
+        Run(f, "BatchProcess")
+        Assert.Contains("(1,1,'S1',", IO.File.ReadAllText(dir & "out.sql"))
+    End Sub
+
     ' Auto-detect of fixed widths with "Begin Processing at line" 2 counts both data lines below the header.
     <Fact>
     Public Sub FixedWidthAutoDetectFromSecondLine()
