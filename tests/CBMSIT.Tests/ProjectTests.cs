@@ -1,8 +1,11 @@
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using CBMSIT.Controllers;
 using CBMSIT.Mapping;
@@ -192,6 +195,27 @@ namespace CBMSIT.Tests
             // the appended PL inventory takes the PL curve the project already has
             Assert.Equal(lookups + 2, Count("tblStandInitHistoricGCLookup"));
             Assert.Equal(2, Count("tblStandInitHistoricGCLookup", "HistoricGCID = (SELECT GCID FROM tblGC WHERE Name LIKE 'PL,PM %')"));
+        }
+
+        [Fact]
+        public void OptionsFileReadsBackOnlyTheOptionsTypes()
+        {
+            UserDataSet data = ReadInputs();
+            data.DisturbanceEvents.Clear(); // Mono writes no DisturbanceEvent: its CanFire field's type is not [Serializable]
+            MappingOptions mapping = Mapping(data);
+            mapping.Userdata = data;
+            string path = Path.Combine(dir, "options.bin");
+            OptionsSerialization.Serialize(path, mapping, true);
+            MappingOptions read = OptionsSerialization.DeSerialize(path);
+            Assert.Equal("Western hemlock", read.SpeciesOptions.SpeciesTypeMappings["Western hemlock"]);
+            Assert.Equal(new[] { 0.0, 10, 60, 120 }, read.Userdata.Yields[1].YieldCurve);
+
+            string other = Path.Combine(dir, "other.bin");
+            using (FileStream fs = File.Create(other))
+            {
+                new BinaryFormatter().Serialize(fs, new ArrayList { "not options" });
+            }
+            Assert.Throws<SerializationException>(() => OptionsSerialization.DeSerialize(other));
         }
 
         [Fact]
