@@ -198,6 +198,16 @@ namespace CBMSIT.Tests
         }
 
         [Fact]
+        public void AppendedForestSpeciesGetsItsTurnoverRow()
+        {
+            WriteNewProject();
+            Assert.Equal(2, Count("tblRunBiomassTurnoverScenarioLookup"));
+            WriteInput("Classifiers", "/* 'Species'\nPL 'Lodgepole pine'\nHW 'Western hemlock'\nSS 'Sitka spruce'\n*/\n/* 'SPU'\nPM 'British Columbia - Pacific Maritime'\n*/\n");
+            Append();
+            Assert.Equal(1, Count("tblRunBiomassTurnoverScenarioLookup", "SpeciesID = (SELECT SpeciesTypeID FROM tblSpeciesType WHERE SpeciesTypeName = 'Sitka spruce')"));
+        }
+
+        [Fact]
         public void OptionsFileReadsBackOnlyTheOptionsTypes()
         {
             UserDataSet data = ReadInputs();

@@ -23,6 +23,8 @@ namespace CBMSIT.ProjectCreation.Writers
                 if (defaultRowMapping.DefaultNonForestTypeRowsByName.ContainsKey(speciesType))
                 {
                     speciesType = NonForestSpeciesType;
+                }
+                {
                     int SpeciesID = projectCreationLookups.SpeciesTypeIDByClassifierName[cv.Name];
 
                     DataRow speciesTypeRow = defaultRowMapping.DefaultSpeciesTypeRowsByName[speciesType];
