@@ -93,6 +93,16 @@ namespace CBMSIT.Tests
         }
 
         [Fact]
+        public void BlockStartOfTwoCharactersKeepsTheBlockContents()
+        {
+            Lexer lexer = new Lexer(new ReadAheadStream(File.OpenRead(Write("block.txt", "a //note\n"))));
+            lexer.AddTokenData(new TokenData { Name = "LineComment", ExactMatch = "//", BlockType = true,
+                BlockTerminator = new[] { new TokenData { Name = TokenType.LF, ExactMatch = "\n" } } });
+            Assert.Equal("//", lexer.GetNextToken(false).Value);
+            Assert.Equal("note", lexer.GetNextToken(false).Value);
+        }
+
+        [Fact]
         public void ParseErrorsGiveTheMessageLineAndPosition()
         {
             TextImporter importer = ParseDefinitions();

@@ -317,10 +317,6 @@ namespace CBMSIT.TextImport
                                     DoingBlockContent = true;
                                     ignoreBlockContent = ExactMatchCandidate.Ignore;
 
-                                    // Consume chars upto token length, 
-                                    this.stream.Consume(ExactMatchCandidate.ExactMatch.Length - 1);
-
-
                                     // change lexer match to look for block terminator
                                     BuildTokenMatchLookup(ExactMatchCandidate.BlockTerminator);
 
