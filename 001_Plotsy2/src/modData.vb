@@ -52,22 +52,24 @@ Module modData
     Friend cDataSource(-1) As clsDataSource
     ''' <summary>
     ''' Parses a data file into a clsDataSource, reusing the entry already registered for the same
-    ''' path and file name. Returns Nothing only when the named AppType column file cannot be found;
-    ''' the data source is then removed from cDataSource. Errors collected on the way are shown in
-    ''' one message box at the end.
+    ''' path and file name. Returns Nothing when the file can't be read, and when the named AppType
+    ''' column file cannot be found (the data source is then removed from cDataSource). Errors
+    ''' collected on the way are shown in one message box at the end.
     ''' </summary>
     Friend Function LoadDataSource(ByVal path As String, ByVal Filename As String, ByVal lstDS As ListBox, ByVal cMonitor As modMonitor.clsMonitor) As clsDataSource
         Dim ErrMsg As String = ""
         Dim Line() As String
         Dim iTry As Integer = 0
-        ' The loop only leaves after a successful read, so a file that is locked or still being
-        ' written is retried until it can be opened.
+        ' A file that is locked or still being written is retried for about a second; one that
+        ' still can't be read (missing or unreadable) gives Nothing.
         Do
             Try
                 iTry += 1
                 Line = IO.File.ReadAllLines(path & Filename)
                 Exit Do
             Catch ex As Exception
+                If iTry = 10 Then Return Nothing
+                Threading.Thread.Sleep(100)
             End Try
         Loop
         Dim curFileTopic As eFileTopic = eFileTopic.None

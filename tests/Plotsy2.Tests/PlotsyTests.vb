@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Threading.Tasks
 Imports Plotsy2
 Imports Plotsy2.modData
 Imports Plotsy2.modFilter
@@ -294,6 +295,14 @@ Public Class PlotsyTests
             frm.tsbOverlay.Checked = False
             frm.lstDataSource.Items.Clear()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub DataFile_Missing_IsGivenUp()
+        MainForm()
+        Dim load As Task(Of clsDataSource) = Task.Run(Function() LoadDataSource(Path.GetTempPath(), "plotsy_missing_test.tdt", Nothing, Nothing))
+        Assert.True(load.Wait(20000))                    ' not read again and again without end
+        Assert.Null(load.Result)
     End Sub
 
     <Fact>
