@@ -575,7 +575,7 @@ Partial Public Class frmPlotsy2
                 If dFirst.cAppInfo Is d.cAppInfo Then
                     DSPageInc += 1
                     cPages(0).cDS(DSPageInc) = d
-                    CreateParts(d, cPages(0), DSPageInc, i, False)
+                    CreateParts(d, cPages(0), DSPageInc, DSPageInc, False)
                 End If
             Next
 

@@ -272,12 +272,13 @@ Public Class PlotsyTests
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_overlay_test") & Path.DirectorySeparatorChar
         Directory.CreateDirectory(dir)
         File.WriteAllText(dir & "stand.rgm", "*AppType" & vbLf & "TIPSY45" & vbLf & "*ColID" & vbLf & "0" & vbTab & "21" & vbLf & "*Data" & vbLf & "50" & vbTab & "28.6" & vbLf)
-        File.WriteAllText(dir & "vol.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Line" & vbLf &
-                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Series2" & vbLf &
-                          "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & "Volume" & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf)
+        File.WriteAllText(dir & "vol.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Bar" & vbLf & "BarStacked" & vbTab & "True" & vbLf &
+                          "ShareXaxisColumn" & vbTab & "Year" & vbLf & "*Themes2" & vbLf & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbTab & "False" & vbTab & "Year" & vbTab & "Equals" & vbLf & "*Series2" & vbLf &
+                          String.Concat(From c In {"Volume - Conifer", "Volume - Deciduous"} Select "[ColName]" & vbTab & vbTab & "[ColUnit]" & vbTab & c & vbTab & "-1" & vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbLf))
         Dim first As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
         Dim regime As clsDataSource = LoadDataSource(dir, "stand.rgm", Nothing, Nothing)
-        Dim last As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        File.Copy(SampleDir & "SampleFd30.tdt", dir & "other.tdt", True)
+        Dim last As clsDataSource = LoadDataSource(dir, "other.tdt", Nothing, Nothing)
         first.curGraphTemplate = LoadGraphTemplate(dir, "vol.grt", first.cAppInfo)
         If frm.cmbLayout.Items.Count = 0 Then frm.cmbLayout.Items.AddRange(modPlotsy2.cLayouts)
         frm.cmbLayout.SelectedIndex = 0
@@ -291,6 +292,9 @@ Public Class PlotsyTests
         Try
             frm.makePages()
             Assert.Equal({first, last}, modGraph.cPages(0).cDS)
+            Using b As New Drawing.Bitmap(1100, 850), g As Drawing.Graphics = Drawing.Graphics.FromImage(b)   ' their stacked bars printed
+                GetType(frmPlotsy2).GetMethod("RefreshCurrentPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {g, modGraph.cPages(0)})
+            End Using
         Finally
             frm.tsbOverlay.Checked = False
             frm.lstDataSource.Items.Clear()
