@@ -31,6 +31,28 @@ Public Class InputsBatchExportTests
         Return f.lstStands.cStands
     End Function
 
+    ' Batches copies of one data file, in custom mode, with the per-species Stand report to out.sql
+    ' (and err.sql when an error file is asked for) in a new temp folder, which it returns.
+    Private Shared Function StandSqlBatch(folder As String, eType As enumFileType, errorFile As Boolean, source As String, ParamArray copies() As String) As String
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), folder) & "/"
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        IO.Directory.CreateDirectory(dir)
+        For Each c As String In copies
+            IO.File.Copy(dataDir & source, dir & c)
+        Next
+        curImport = New clsImport With {.eFileType = eType}
+        curImport.cFiles = copies.Select(Function(c) New clsImportFile With {.sFilename = dir & c}).ToArray()
+        Run(f, "ShowImport", curImport)
+        f.optBatchCustom.Checked = True
+        f.txtBatchFileOutput.Text = dir & "out.sql"
+        f.chkBatchError.Checked = errorFile
+        If errorFile Then f.txtBatchError.Text = dir & "err.sql"
+        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
+        f.cmbBatchFileType.SelectedIndex = 2
+        Run(f, "BatchProcess")
+        Return dir
+    End Function
+
     Private Shared Function Species(s As modStand.clsStand) As String
         Return String.Join(" ", Array.ConvertAll(s.cTreatmentUnit(0).cSpecies, Function(p) If(p Is Nothing OrElse p.cSpecVRI Is Nothing, "?", p.cSpecVRI.sCode)))
     End Function
@@ -157,20 +179,7 @@ Public Class InputsBatchExportTests
     ' a SQL script: the stands get rows, and each species row holds that species' own values.
     <Fact>
     Public Sub TextSiteIndexColumnBatchToSqlPerSpecies()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy15_sql") & "/"
-        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
-        IO.Directory.CreateDirectory(dir)
-        IO.File.Copy(dataDir & "text.csv", dir & "text.csv")
-        curImport = New clsImport With {.eFileType = enumFileType.TextDelimited}
-        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "text.csv"}}
-        Run(f, "ShowImport", curImport)
-        f.optBatchCustom.Checked = True
-        f.txtBatchFileOutput.Text = dir & "out.sql"
-        f.chkBatchError.Checked = True
-        f.txtBatchError.Text = dir & "err.sql"
-        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
-        f.cmbBatchFileType.SelectedIndex = 2
-        Run(f, "BatchProcess")
+        Dim dir As String = StandSqlBatch("tipsy15_sql", enumFileType.TextDelimited, True, "text.csv", "text.csv")
         Dim sql As String = IO.File.ReadAllText(dir & "out.sql")
         Dim fdc As String = Regex.Match(sql, "'T2',[^,]*,'FDC',60,([^)]*)").Groups(1).Value
         Dim hwc As String = Regex.Match(sql, "'T2',[^,]*,'HWC',60,([^)]*)").Groups(1).Value
@@ -182,21 +191,7 @@ Public Class InputsBatchExportTests
     ' file's rows go on with new row ids in a statement of their own, so the script loads whole.
     <Fact>
     Public Sub TwoFilesBatchToOneSqlScript()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy26_sql2") & "/"
-        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
-        IO.Directory.CreateDirectory(dir)
-        IO.File.Copy(dataDir & "text.csv", dir & "a.csv")
-        IO.File.Copy(dataDir & "text.csv", dir & "b.csv")
-        curImport = New clsImport With {.eFileType = enumFileType.TextDelimited}
-        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "a.csv"}, New clsImportFile With {.sFilename = dir & "b.csv"}}
-        Run(f, "ShowImport", curImport)
-        f.optBatchCustom.Checked = True
-        f.txtBatchFileOutput.Text = dir & "out.sql"
-        f.chkBatchError.Checked = True
-        f.txtBatchError.Text = dir & "err.sql"
-        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
-        f.cmbBatchFileType.SelectedIndex = 2
-        Run(f, "BatchProcess")
+        Dim dir As String = StandSqlBatch("tipsy26_sql2", enumFileType.TextDelimited, True, "text.csv", "a.csv", "b.csv")
         Dim psi As New ProcessStartInfo("sqlite3", "-bail :memory: "".read " & dir & "out.sql"" ""SELECT COUNT(*) - COUNT(DISTINCT RowID), COUNT(DISTINCT StandID) FROM VELVERO_SPECIES""") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Using p As Process = Process.Start(psi)
@@ -210,19 +205,7 @@ Public Class InputsBatchExportTests
     ' its output.
     <Fact>
     Public Sub SqlBatchWithoutErrorFile()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy26_sqlnoerr") & "/"
-        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
-        IO.Directory.CreateDirectory(dir)
-        IO.File.Copy(dataDir & "tsr.csv", dir & "tsr.csv")
-        curImport = New clsImport With {.eFileType = enumFileType.Tass_Input}
-        curImport.cFiles = {New clsImportFile With {.sFilename = dir & "tsr.csv"}}
-        Run(f, "ShowImport", curImport)
-        f.optBatchCustom.Checked = True
-        f.txtBatchFileOutput.Text = dir & "out.sql"
-        f.chkBatchError.Checked = False
-        f.cmbBatchReports.SelectedItem = f.cmbBatchReports.Items.Cast(Of clsOutputReport).First(Function(r) r.sReportName = "Stand")
-        f.cmbBatchFileType.SelectedIndex = 2
-        Run(f, "BatchProcess")
+        Dim dir As String = StandSqlBatch("tipsy26_sqlnoerr", enumFileType.Tass_Input, False, "tsr.csv", "tsr.csv")
         Assert.Contains("(1,1,'S1',", IO.File.ReadAllText(dir & "out.sql"))
     End Sub
 
