@@ -856,9 +856,9 @@ Partial Module modStand
             Select Case ID
                 Case 0 'Species code
                     ' This handles the "code:suffix" form. All four lookups are cleared first so
-                    ' that no stale link survives. s(0) must match a cTASSspecies code (case
-                    ' ignored) whenever a suffix follows, because cUserTASSdb is read when the
-                    ' stored code is built.
+                    ' that no stale link survives. The suffix is looked at only when s(0) matches a
+                    ' cTASSspecies code (case ignored), because cUserTASSdb is read when the stored
+                    ' code is built.
                     If sValue.Contains(":") Then
                         Dim s() As String = sValue.Split(":")
                         Me.cSpecVRI = Nothing
@@ -872,7 +872,7 @@ Partial Module modStand
                                 Exit For
                             End If
                         Next
-                        If s.GetUpperBound(0) >= 1 Then
+                        If s.GetUpperBound(0) >= 1 AndAlso Me.cUserTASSdb IsNot Nothing Then
                             'look for a specified sindex processor
                             s(1) = s(1).Trim
                             If s(1).Trim <> "" Then

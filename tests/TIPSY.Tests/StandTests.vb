@@ -20,6 +20,14 @@ Public Class StandTests
         Assert.Equal(7.5, s.cTreatmentUnit(1).dCalcAreaHa, 6)
     End Sub
 
+    ' A species code with a curve suffix whose prefix is no known species is not taken.
+    <Fact>
+    Public Sub SuffixedCodeWithUnknownPrefixIsNotTaken()
+        Dim s As modStand.clsStand = modStand.cDefaultStands(0).DeepCopy()
+        Assert.False(s.SetValue(1100, "ZZZ:FDC"))
+        Assert.Null(s.cTreatmentUnit(0).cSpecies(0).cUserTASSdb)
+    End Sub
+
     ' A unit given by its stems at a reference age is spaced (PCT) when its initial density is above the target.
     <Fact>
     Public Sub ReferenceAgeUnitIsSpaced()
