@@ -545,7 +545,7 @@ Partial Module modStand
                     GetName = "TU" & (i + 1).ToString & " - " & clsTreatmentUnit.GetName(ID - eFieldTU(i))
                 Case Is >= 500
                     Dim i As Integer = (ID - 500) \ 10
-                    GetName = "Fert. " & (i + 1).ToString & " - " & clsTreatmentUnit.GetName(ID - eFieldFert(i))
+                    GetName = "Fert. " & (i + 1).ToString & " - " & cFertFields(ID - eFieldFert(i)).sTitle
 
                 Case Is >= eFieldStand.BCparms
                     GetName = "OAF"

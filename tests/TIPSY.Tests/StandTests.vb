@@ -28,6 +28,12 @@ Public Class StandTests
         Assert.Null(s.cTreatmentUnit(0).cSpecies(0).cUserTASSdb)
     End Sub
 
+    ' A fertilization field is named by its own title.
+    <Fact>
+    Public Sub FertilizationFieldNames()
+        Assert.Equal("Fert. 2 - Year", modStand.clsStand.GetName(511))
+    End Sub
+
     ' A unit given by its stems at a reference age is spaced (PCT) when its initial density is above the target.
     <Fact>
     Public Sub ReferenceAgeUnitIsSpaced()
