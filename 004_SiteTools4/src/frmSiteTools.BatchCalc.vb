@@ -223,7 +223,14 @@ Partial Public Class frmSiteTools
                         Else
                             Y2BH = Double.NegativeInfinity
                         End If
-                        If SI = -1 And Not (refSI <> -1 And refSpec <> -1) And Age <> -1 And Height <> -1 Then sSI = calcSite(idx, ht, ag, AgeType, Est)
+                        If SI = -1 And Not (refSI <> -1 And refSpec <> -1) And Age <> -1 And Height <> -1 Then
+                            sSI = calcSite(idx, ht, ag, AgeType, Est)
+                            ' The giIDX curve as below, with a total age converted by the linked years.
+                            If giIDX <> -1 Then
+                                If AgeType = eAgeType.Breast Then tAge = ag Else tAge = calcAgeBreastHeight(idx, ag, Y2BH)
+                                If (tAge >= 1 And tAge <= 50) Then gSI = calcSite(giIDX, ht, tAge, eAgeType.Breast, eEstimate.Direct)
+                            End If
+                        End If
                     ElseIf SI <> -1 Or (refSI <> -1 And refSpec <> -1) Then
                         Y2BH = calcY2BH(idx, sSI)
                     Else

@@ -38,10 +38,10 @@ Public Class FormJobs
     End Sub
 
     ''' <summary>Site index from age and height for two species; a height of 0 gives no answer.</summary>
-    Private Shared Function Calc(code As String, age As String, ht As String) As String
+    Private Shared Function Calc(code As String, age As String, ht As String, Optional method As Integer = 1) As String
         f.tabsMain.SelectedIndex = 0
         SelectSpecies(code)
-        f.cmbMethod.SelectedIndex = 1 ' Site index - by age and height
+        f.cmbMethod.SelectedIndex = method ' 1: Site index - by age and height, 2: by growth intercept
         Run("UpdateCalcuTable")
         f.txtVar1.Text = age
         f.txtVar2.Text = ht
@@ -147,12 +147,12 @@ Public Class FormJobs
         Assert.StartsWith("7,Sw,60,25", outB(Array.FindIndex(outB, Function(l) l.StartsWith("Plot,")) + 1))
     End Sub
 
-    ''' <summary>A linked years-to-breast-height column, blank in one row: site index still comes from age and height.</summary>
+    ''' <summary>A linked years-to-breast-height column, blank in one row: site index still comes from age and height, by the growth-intercept curve where it applies.</summary>
     <Fact>
     Public Sub Batch_LinkedY2BHColumn_SiteIndexFromAgeAndHeight()
         f.tabsMain.SelectedIndex = 2
         Dim a As String = Path.Combine(Path.GetTempPath(), "st4-y2bh.csv")
-        File.WriteAllText(a, "Plot,Species,BH Age,Height,Y2BH" & vbCrLf & "1,Fd,50,30,6" & vbCrLf & "2,Pl,40,20," & vbCrLf)
+        File.WriteAllText(a, "Plot,Species,BH Age,Height,Y2BH" & vbCrLf & "1,Fd,50,30,6" & vbCrLf & "2,Pl,40,20," & vbCrLf & "3,Fd,30,20,6" & vbCrLf)
         Dim t As clsBatchTemplate = Nothing
         LoadTemplate(Path.Combine(BinDir, "templates", "plots.stt"), t)
         ReDim Preserve t.cColIn(4)
@@ -170,6 +170,8 @@ Public Class FormJobs
         Dim si As Integer = Array.FindIndex(lines(head).Split(","c), Function(h) h.Contains("Site Index"))
         Assert.True(CDbl(lines(head + 1).Split(","c)(si)) > 0)
         Assert.True(CDbl(lines(head + 2).Split(","c)(si)) > 0)
+        ' Breast-height age 30 is in the growth-intercept range: the calculator's growth-intercept site index.
+        Assert.Equal(CDbl(Calc("Fd", "30", "20", 2)), CDbl(lines(head + 3).Split(","c)(si)), 1)
     End Sub
 
     ''' <summary>Which calculations a template offers depends on the input columns it has.</summary>
