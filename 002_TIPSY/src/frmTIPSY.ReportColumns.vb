@@ -160,44 +160,36 @@ Private Sub EditSelectedColumns()
             If bChosenUtil = False Then
                 iCol.eUtil = jCol.eUtil
                 bChosenUtil = True
-            End If
-            lblReportColumnUtil.Visible = True
-            cmbReportColumnUtil.Visible = True
-            If jCol.eUtil = iCol.eUtil Then
                 ' The combo index is the enum value, so combo item order must match the eUtil
                 ' values.
                 cmbReportColumnUtil.SelectedIndex = jCol.eUtil
-            Else
-                cmbReportColumnUtil.SelectedIndex = -1
             End If
+            lblReportColumnUtil.Visible = True
+            cmbReportColumnUtil.Visible = True
+            ' A column that differs blanks the combo, and no later column sets it back.
+            If jCol.eUtil <> iCol.eUtil Then cmbReportColumnUtil.SelectedIndex = -1
         End If
 
         If cAllColumns(jCol.eAllColumn).bChooseConifDecid Then
             If bChosenSpec = False Then
                 iCol.eSpec = jCol.eSpec
                 bChosenSpec = True
+                cmbReportColumnSpecies.SelectedIndex = jCol.eSpec
             End If
             lblReportColumnSpecies.Visible = True
             cmbReportColumnSpecies.Visible = True
-            If jCol.eSpec = iCol.eSpec Then
-                cmbReportColumnSpecies.SelectedIndex = jCol.eSpec
-            Else
-                cmbReportColumnSpecies.SelectedIndex = -1
-            End If
+            If jCol.eSpec <> iCol.eSpec Then cmbReportColumnSpecies.SelectedIndex = -1
         End If
         If cAllColumns(jCol.eAllColumn).bChooseOAF Then
             If bChosenOAF = False Then
                 iCol.iOAFid = jCol.iOAFid
                 bChosenOAF = True
+                ' The combo index is the OAF id, so combo items must be in cOAFs order.
+                cmbReportColumnOAF.SelectedIndex = jCol.iOAFid
             End If
             lblReportColumnOAF.Visible = True
             cmbReportColumnOAF.Visible = True
-            If jCol.iOAFid = iCol.iOAFid Then
-                ' The combo index is the OAF id, so combo items must be in cOAFs order.
-                cmbReportColumnOAF.SelectedIndex = jCol.iOAFid
-            Else
-                cmbReportColumnOAF.SelectedIndex = -1
-            End If
+            If jCol.iOAFid <> iCol.iOAFid Then cmbReportColumnOAF.SelectedIndex = -1
         End If
 
         ' The first selected column is skipped because every other column is compared against it.

@@ -179,6 +179,30 @@ Public Class TIPSYTests
         Assert.Equal(5, f.lstStands.cStands.Count)
     End Sub
 
+    ' Three report columns selected together whose utilizations differ (12.5 between two totals): the
+    ' utilization box shows them as mixed (blank), not the first column's value, which leaving the box
+    ' would write over the middle one.
+    <Fact>
+    Public Sub MixedUtilizationColumnsLeaveUtilizationBlank()
+        Dim f As frmTIPSY = StartForm()
+        Dim eCol As enumAllColumns = CType(Array.FindIndex(cAllColumns, Function(c) c.bChooseUtilization), enumAllColumns)
+        Dim keepTab As System.Windows.Forms.TabPage = f.tabsModel.SelectedTab
+        f.tabsModel.SelectedTab = f.tabOutputReport
+        CallForm(f, "ShowModelTab")
+        Try
+            For Each u As enumColUtil In {enumColUtil.Total000, enumColUtil.Util125, enumColUtil.Total000}
+                f.lstSelected.Items.Add(New clsOutputColumn With {.eAllColumn = eCol, .eUtil = u})
+            Next
+            For i As Integer = 0 To 2
+                f.lstSelected.SetSelected(i, True)
+            Next
+            Assert.Equal(-1, f.cmbReportColumnUtil.SelectedIndex)
+        Finally
+            f.lstSelected.Items.Clear()
+            f.tabsModel.SelectedTab = keepTab
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DensityBetweenTablesIsInterpolated()
         StartForm()
