@@ -270,6 +270,9 @@ Module modDBF
                         curDBF.cRecord(sRecordCount).Words(j) = s
 
                     Case eDBFtype.eDateAndTime
+                        ' Two binary integers: the julian day (1721426 is 1 January of year 1) and
+                        ' the milliseconds since midnight. A blank field stays "".
+                        If s <> "" Then s = New DateTime(1, 1, 1).AddDays(BitConverter.ToInt32(bRecord, dbf.cFields(j).iPos) - 1721426).AddMilliseconds(BitConverter.ToInt32(bRecord, dbf.cFields(j).iPos + 4)).ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                         curDBF.cRecord(sRecordCount).Words(j) = s
                     Case eDBFtype.eBoolean
                         ' With Option Compare Text, "t" also matches. Blank, "?", "F" and anything

@@ -108,6 +108,22 @@ Public Class InputsBatchExportTests
         Assert.Equal("FDC", Species(st(2)).ToUpper)
     End Sub
 
+    ' A T (date and time) field holds its julian day and milliseconds as two binary integers.
+    <Fact>
+    Public Sub DbfDateTimeField()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tipsy28_dbf")
+        IO.Directory.CreateDirectory(dir)
+        Using w As New IO.BinaryWriter(IO.File.Create(IO.Path.Combine(dir, "stamp.dbf")))
+            w.Write(New Byte() {3, 124, 6, 15}) : w.Write(1) : w.Write(CShort(65)) : w.Write(CShort(9)) : w.Write(New Byte(19) {})
+            w.Write(Text.Encoding.ASCII.GetBytes("STAMP")) : w.Write(New Byte(5) {}) : w.Write(CByte(AscW("T"c))) : w.Write(New Byte(3) {})
+            w.Write(CByte(8)) : w.Write(New Byte(14) {}) : w.Write(CByte(13))
+            w.Write(CByte(32)) : w.Write(2460477) : w.Write((13 * 60 + 30) * 60000)
+        End Using
+        Dim dbf As modDBF.clsDBF = Nothing
+        modDBF.LoadDBF(New Windows.Forms.ToolStripProgressBar, New Windows.Forms.ToolStripStatusLabel, dir, "stamp", dbf)
+        Assert.Equal("20240615 13:30:00", dbf.cRecord(0).Words(0))
+    End Sub
+
     ' The TSR batch as timStart_Tick runs it for "/TSR in.csv out.csv err.csv", in each output format:
     ' one output row per stand, and the error file names the row with the unknown species and the one
     ' with no site index.
