@@ -109,6 +109,7 @@ Module modData
             ReDim .ViewColumns(-1)
             .ViewTitle = ""
             .ViewColStr = ""
+            .Header = ""
 
             .curGraphTemplate = Nothing
             .RowAmt = -1

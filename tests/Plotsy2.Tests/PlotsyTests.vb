@@ -330,6 +330,15 @@ Public Class PlotsyTests
     End Sub
 
     <Fact>
+    Public Sub DataFile_LoadedAgain_KeepsItsHeaderOnce()
+        MainForm()
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        Dim header As String = cDS.Header
+        LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)   ' the same file read again, as a monitored folder does
+        Assert.Equal(header, cDS.Header)
+    End Sub
+
+    <Fact>
     Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
         Dim frm As frmPlotsy2 = MainForm()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
