@@ -645,6 +645,7 @@ Module modImport
                         Next
                     Else
                         Dim delim As Char = cDelim(cTextFile.cTemplate.eDel)
+                        If cTextFile.cTemplate.eDel = eDelim.Other Then delim = cTextFile.cTemplate.OtherDelim
                         'For all other delimited files
                         For yy As Integer = RowFirst To cTextFile.DataRows.GetUpperBound(0)
                             'Get columns from row (all files are delimited at this point)

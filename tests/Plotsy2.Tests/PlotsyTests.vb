@@ -339,6 +339,25 @@ Public Class PlotsyTests
     End Sub
 
     <Fact>
+    Public Sub DelimitedImport_OtherDelimiter_SplitsRowsByTheTemplatesCharacter()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_other_test.txt")
+        File.WriteAllText(f, "Plot|Age" & vbLf & "P1|10" & vbLf & "P2|20" & vbLf)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Other, .OtherDelim = "|"c, .RowHeader = 0, .RowFirst = 1}
+        modImport.LoadTxtFile(f, False)
+        Using frm As New frmImport                        ' the wizard's "Find Columns" with the template's character
+            frm.ProcessColumns(modImport.cTextFile.DataRows(0), "|"c)
+        End Using
+        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
+            c.Process = True
+        Next
+        modImport.cTextFile.cTemplate.TemplateName = "OtherDelimTest"
+        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Assert.Equal(20.0, cDS.GetValueDbl(ColumnOf(cDS, "Age"), False, 1))
+    End Sub
+
+    <Fact>
     Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
         Dim frm As frmPlotsy2 = MainForm()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
