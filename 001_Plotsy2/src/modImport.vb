@@ -214,7 +214,8 @@ Module modImport
     End Sub
 
     ''' <summary>
-    ''' Lines are trimmed; blank lines and lines starting with ' are skipped. Lines before the first
+    ''' Lines are trimmed of spaces, keeping the tabs that separate their fields; blank lines and
+    ''' lines starting with ' are skipped. Lines before the first
     ''' section header, or under an unknown header, are ignored. Malformed numbers throw out of this
     ''' call, because nothing here catches them.
     ''' </summary>
@@ -234,7 +235,7 @@ Module modImport
         Dim sa() As String = System.IO.File.ReadAllLines(filename)
         For ln As Integer = 0 To sa.GetUpperBound(0)
             Dim sLine As String = sa(ln)
-            sLine = sLine.Trim
+            sLine = sLine.Trim(" "c)
             If (sLine <> "") AndAlso (Not sLine.StartsWith("'")) Then
 
                 If sLine.StartsWith("[") Then

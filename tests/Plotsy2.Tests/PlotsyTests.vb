@@ -358,6 +358,20 @@ Public Class PlotsyTests
     End Sub
 
     <Fact>
+    Public Sub ImportTemplate_SavedImportTypeWithoutTypeOrUnits_LoadsAgain()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_types_test.int")
+        Dim saved As New modImport.clsTextTemplate
+        saved.cImportTypes = {New modImport.clsImportType With {.FieldName = "Ht", .lbl = {"Top", "Height", ""}}}
+        modImport.SaveTemplate(f, saved)
+        Dim loaded As modImport.clsTextTemplate = Nothing
+        modImport.LoadTemplate(f, loaded)
+        Assert.Equal(1, loaded.cImportTypes.Length)
+        Assert.Equal("Ht", loaded.cImportTypes(0).FieldName)
+        Assert.Equal("Height", loaded.cImportTypes(0).lbl(1))
+    End Sub
+
+    <Fact>
     Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
         Dim frm As frmPlotsy2 = MainForm()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
