@@ -491,8 +491,8 @@ Partial Public Class frmPlotsy2
                         ReDim Preserve cL.x(iMax)
                         ReDim Preserve cL.y1(iMax)
 
-                        cL.x(iStep) = cDS.GetValueDbl(curGT.cShareXaxisColumn.aiColID, False, iPointIndex(jj))
-                        cL.y1(iStep) = cDS.GetValueDbl(curGT.cPointYaxisColumn.aiColID, False, iPointIndex(jj))
+                        cL.x(iStep) = cP(ii).cPoint(jj).x
+                        cL.y1(iStep) = cP(ii).cPoint(jj).y
                         'loop through to find the next point
                         Dim jj2 As Integer
                         For jj2 = jj + 1 To iPoint
@@ -511,8 +511,8 @@ Partial Public Class frmPlotsy2
                                         ReDim Preserve cL.x(iMax)
                                         ReDim Preserve cL.y1(iMax)
                                     End If
-                                    cL.x(iStep) = cDS.GetValueDbl(curGT.cShareXaxisColumn.aiColID, False, iPointIndex(jj2))
-                                    cL.y1(iStep) = cDS.GetValueDbl(curGT.cPointYaxisColumn.aiColID, False, iPointIndex(jj2))
+                                    cL.x(iStep) = cP(ii).cPoint(jj2).x
+                                    cL.y1(iStep) = cP(ii).cPoint(jj2).y
                                     bDoneAlready(jj2) = True
                                 End If
                             End If

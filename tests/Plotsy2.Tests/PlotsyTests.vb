@@ -372,6 +372,24 @@ Public Class PlotsyTests
     End Sub
 
     <Fact>
+    Public Sub PointGraph_JoinedWithoutAnXAxisColumn_GetsItsLine()
+        Dim frm As frmPlotsy2 = MainForm()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_join_test") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        Dim cDS As clsDataSource = LoadDataSource(SampleDir, "SampleFd30.tdt", Nothing, Nothing)
+        File.WriteAllText(dir & "pt.grt", "*Graph" & vbLf & "AppType" & vbTab & "STANDARD" & vbLf & "SeriesType" & vbTab & "Point" & vbLf &
+                          "PointYaxisColumn" & vbTab & "Height" & vbLf & "PointJoin" & vbTab & "True" & vbLf & "*Themes2" & vbLf &
+                          vbTab & "Default:1" & vbTab & "0" & vbTab & "30" & vbTab & "Line1" & vbTab & "False" & vbTab & "False" & vbTab & "False" & vbTab & "Year" & vbTab & "Equals" & vbLf)
+        Dim cGT As modGraph.clsGraphTemplate = LoadGraphTemplate(dir, "pt.grt", cDS.cAppInfo)
+        modPlotsy2.curLayout = modPlotsy2.cLayouts(0)
+        Dim cPG As New modGraph.clsPage With {.cGT = cGT, .cDS = {cDS}}
+        GetType(frmPlotsy2).GetMethod("CreateParts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {cDS, cPG, -1, 0, False})   ' as makePages does
+        Dim cL As modPlotsy2.clsGLine = cGT.tmpParts(0).cLine(0)
+        Assert.Equal(10, cL.x.GetUpperBound(0))           ' one line through the 11 rows
+        Assert.Equal(32.6, cL.y1(10))
+    End Sub
+
+    <Fact>
     Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
         Dim frm As frmPlotsy2 = MainForm()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
