@@ -1948,6 +1948,7 @@ Module modData
             ' Lookup columns hold word indexes, so the word is returned as a number only if it
             ' parses: a word "12" gives 12 and "North" gives BADVAL.
             If Me.cAppInfo.cLookup(iDSC).FieldType = eFieldType.lookup Then
+                If Me.Data(iAIC, RowID) = BADVAL Then Return BADVAL
                 Dim s As String = Me.cAppInfo.cLookup(iDSC).Words(CInt(Me.Data(iAIC, RowID)))
                 Dim dblRet As Double = BADVAL
                 If Double.TryParse(s, dblRet) Then
@@ -1971,6 +1972,7 @@ Module modData
             If RowID > Me.RowAmt Then Return ""
             ' As in GetValueDbl, iAIC indexes Data and the app info column indexes cLookup.
             If Me.cAppInfo.cLookup(DS_ColID).FieldType = eFieldType.lookup Then
+                If Me.Data(iAIC, RowID) = BADVAL Then Return ""
                 Return Me.cAppInfo.cLookup(DS_ColID).Words(CInt(Me.Data(iAIC, RowID)))
             Else
                 Return Me.Data(iAIC, RowID).ToString

@@ -390,6 +390,28 @@ Public Class PlotsyTests
     End Sub
 
     <Fact>
+    Public Sub TextColumn_EmptyBeforeItsFirstWord_ReadsAsMissing()
+        MainForm()
+        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_word_test.csv")
+        File.WriteAllText(f, "Plot,Species" & vbLf & "P1," & vbLf & "P2,Fd" & vbLf)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
+        modImport.LoadTxtFile(f, False)
+        Using frm As New frmImport
+            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
+        End Using
+        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
+            c.Process = True
+        Next
+        modImport.cTextFile.cTemplate.TemplateName = "WordTest"
+        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim iSp As Integer = ColumnOf(cDS, "Species")
+        Assert.Equal("Fd", cDS.GetValueStr(iSp, 1))
+        Assert.Equal("", cDS.GetValueStr(iSp, 0))         ' as a filter or theme on the column reads it
+        Assert.Equal(BADVAL, cDS.GetValueDbl(iSp, False, 0))
+    End Sub
+
+    <Fact>
     Public Sub StackedBarOverlay_OnALineGraph_ReachesTheTallestStack()
         Dim frm As frmPlotsy2 = MainForm()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "plotsy_stackov_test") & Path.DirectorySeparatorChar
