@@ -36,6 +36,23 @@ Public Class PlotsyTests
         Return -1
     End Function
 
+    ''' <summary>A delimited file imported as the wizard does it: "Find Columns" on the header row, every column taken.</summary>
+    Private Shared Function WizardImport(name As String, text As String, template As modImport.clsTextTemplate, delim As Char) As clsDataSource
+        Dim f As String = Path.Combine(Path.GetTempPath(), name)
+        File.WriteAllText(f, text)
+        modImport.cTextFile = New modImport.clsTextFile
+        modImport.cTextFile.cTemplate = template
+        Assert.True(modImport.LoadTxtFile(f, False))
+        Using frm As New frmImport
+            frm.ProcessColumns(modImport.cTextFile.DataRows(0), delim)
+        End Using
+        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
+            c.Process = True
+        Next
+        modImport.cTextFile.cTemplate.TemplateName = Path.GetFileNameWithoutExtension(name)
+        Return modImport.ImportFile(Nothing, New ListBox)
+    End Function
+
     <Fact>
     Public Sub TdtReader_LoadsStandardColumnsRowsAndXAxis()
         MainForm()
@@ -72,19 +89,8 @@ Public Class PlotsyTests
     <Fact>
     Public Sub DelimitedImport_WizardColumns_ReadEveryFieldOfEachRow()
         MainForm()
-        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_import_test.csv")
-        File.WriteAllText(f, "Plot,Age,Volume (m3/ha)" & vbLf & "P1,10,6.5" & vbLf & "P2,20,36.5" & vbLf)
-        modImport.cTextFile = New modImport.clsTextFile
-        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
-        Assert.True(modImport.LoadTxtFile(f, False))
-        Using frm As New frmImport                        ' the wizard's "Find Columns" on the header row
-            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
-        End Using
-        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
-            c.Process = True
-        Next
-        modImport.cTextFile.cTemplate.TemplateName = "ImportTest"
-        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim cDS As clsDataSource = WizardImport("plotsy_import_test.csv", "Plot,Age,Volume (m3/ha)" & vbLf & "P1,10,6.5" & vbLf & "P2,20,36.5" & vbLf,
+                                                New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}, ","c)
         Dim iVol As Integer = ColumnOf(cDS, "Volume")
         Assert.Equal("m3/ha", cDS.cAppInfo.cCol(iVol).units)
         Assert.Equal(1, cDS.RowAmt)
@@ -155,19 +161,8 @@ Public Class PlotsyTests
     <Fact>
     Public Sub ImportedSource_SplitByAColumn()
         MainForm()
-        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_split_test.csv")
-        File.WriteAllText(f, "Plot,Species" & vbLf & "P1,Fd" & vbLf & "P2,Hw" & vbLf & "P3,Fd" & vbLf)
-        modImport.cTextFile = New modImport.clsTextFile
-        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
-        modImport.LoadTxtFile(f, False)
-        Using frm As New frmImport
-            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
-        End Using
-        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
-            c.Process = True
-        Next
-        modImport.cTextFile.cTemplate.TemplateName = "SplitTest"
-        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim cDS As clsDataSource = WizardImport("plotsy_split_test.csv", "Plot,Species" & vbLf & "P1,Fd" & vbLf & "P2,Hw" & vbLf & "P3,Fd" & vbLf,
+                                                New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}, ","c)
         modSplitDS.SplitByCol(cDS.cAppInfo, cDS, cDS.cAppInfo.cCol(ColumnOf(cDS, "Species")))
         Assert.Equal("Fd (2)|Hw (1)", String.Join("|", CType(modSplitDS.cSplit, Object())))
     End Sub
@@ -341,19 +336,8 @@ Public Class PlotsyTests
     <Fact>
     Public Sub DelimitedImport_OtherDelimiter_SplitsRowsByTheTemplatesCharacter()
         MainForm()
-        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_other_test.txt")
-        File.WriteAllText(f, "Plot|Age" & vbLf & "P1|10" & vbLf & "P2|20" & vbLf)
-        modImport.cTextFile = New modImport.clsTextFile
-        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Other, .OtherDelim = "|"c, .RowHeader = 0, .RowFirst = 1}
-        modImport.LoadTxtFile(f, False)
-        Using frm As New frmImport                        ' the wizard's "Find Columns" with the template's character
-            frm.ProcessColumns(modImport.cTextFile.DataRows(0), "|"c)
-        End Using
-        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
-            c.Process = True
-        Next
-        modImport.cTextFile.cTemplate.TemplateName = "OtherDelimTest"
-        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim cDS As clsDataSource = WizardImport("plotsy_other_test.txt", "Plot|Age" & vbLf & "P1|10" & vbLf & "P2|20" & vbLf,
+                                                New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Other, .OtherDelim = "|"c, .RowHeader = 0, .RowFirst = 1}, "|"c)
         Assert.Equal(20.0, cDS.GetValueDbl(ColumnOf(cDS, "Age"), False, 1))
     End Sub
 
@@ -392,19 +376,8 @@ Public Class PlotsyTests
     <Fact>
     Public Sub TextColumn_EmptyBeforeItsFirstWord_ReadsAsMissing()
         MainForm()
-        Dim f As String = Path.Combine(Path.GetTempPath(), "plotsy_word_test.csv")
-        File.WriteAllText(f, "Plot,Species" & vbLf & "P1," & vbLf & "P2,Fd" & vbLf)
-        modImport.cTextFile = New modImport.clsTextFile
-        modImport.cTextFile.cTemplate = New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}
-        modImport.LoadTxtFile(f, False)
-        Using frm As New frmImport
-            frm.ProcessColumns(modImport.cTextFile.DataRows(0), ","c)
-        End Using
-        For Each c As modImport.clsImportColumn In modImport.cTextFile.cTemplate.cColumns
-            c.Process = True
-        Next
-        modImport.cTextFile.cTemplate.TemplateName = "WordTest"
-        Dim cDS As clsDataSource = modImport.ImportFile(Nothing, New ListBox)
+        Dim cDS As clsDataSource = WizardImport("plotsy_word_test.csv", "Plot,Species" & vbLf & "P1," & vbLf & "P2,Fd" & vbLf,
+                                                New modImport.clsTextTemplate With {.eDel = modImport.eDelim.Comma, .RowHeader = 0, .RowFirst = 1}, ","c)
         Dim iSp As Integer = ColumnOf(cDS, "Species")
         Assert.Equal("Fd", cDS.GetValueStr(iSp, 1))
         Assert.Equal("", cDS.GetValueStr(iSp, 0))         ' as a filter or theme on the column reads it
